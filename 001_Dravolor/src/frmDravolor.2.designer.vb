@@ -1,0 +1,55 @@
+Partial Class frmDravolor
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents picBenefits As System.Windows.Forms.PictureBox
+    Friend WithEvents tsbPage As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbPrintPreview As System.Windows.Forms.ToolStripButton
+    Friend WithEvents diaPageSetup As System.Windows.Forms.PageSetupDialog
+    Friend WithEvents diaPrint As System.Windows.Forms.PrintDialog
+    Friend WithEvents sptMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents tabReport As System.Windows.Forms.TabPage
+    Friend WithEvents txtHeadStone As System.Windows.Forms.TextBox
+    Friend WithEvents cmbRegime As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdCompare As System.Windows.Forms.Button
+    Friend WithEvents lblRegime As System.Windows.Forms.Label
+    Friend WithEvents cmbHarvAge As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbProducts As System.Windows.Forms.ComboBox
+    Friend WithEvents lblHarv As System.Windows.Forms.Label
+    Friend WithEvents lblProducts As System.Windows.Forms.Label
+    Friend WithEvents lblHarvUnit As System.Windows.Forms.Label
+    Friend WithEvents picResults As System.Windows.Forms.PictureBox
+    Friend WithEvents cmsReport As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mncReportSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mncReportPrint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TextBox5 As System.Windows.Forms.TextBox
+    Friend WithEvents txtHeader As System.Windows.Forms.TextBox
+    Friend WithEvents grpHeader As System.Windows.Forms.GroupBox
+    Friend WithEvents picSensitivity As System.Windows.Forms.PictureBox
+    Friend WithEvents picReport As System.Windows.Forms.PictureBox
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mncReportPreview As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmRecentFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents timStart As System.Windows.Forms.Timer
+    Friend WithEvents prgPercent As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents cmsRegime As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tsmRegimeRemove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsHeadStone As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmsHeadStoneClipboard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsHeader As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmsClipboardHeader As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents prnTable As System.Drawing.Printing.PrintDocument
+    Friend WithEvents img As System.Windows.Forms.ImageList
+    Friend WithEvents grpRegime As System.Windows.Forms.GroupBox
+    Friend WithEvents txtDescription As System.Windows.Forms.TextBox
+    Friend WithEvents txtBaseYear As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cmdDiscountAssumptionsAdd As System.Windows.Forms.Button
+    Friend WithEvents cmdDiscountAssumptionsEdit As System.Windows.Forms.Button
+    Friend WithEvents lblDiscountAssumptions As System.Windows.Forms.Label
+    Friend WithEvents cmbDiscountAssumptions As System.Windows.Forms.ComboBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents txtSlope As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+End Class

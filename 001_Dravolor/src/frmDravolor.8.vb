@@ -1,0 +1,6 @@
+Imports System.IO
+
+Partial Public Class frmDravolor
+    Inherits Form
+
+End Class

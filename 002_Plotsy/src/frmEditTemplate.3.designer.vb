@@ -1,0 +1,56 @@
+Partial Class frmEditTemplate
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents txtAxisTitle As System.Windows.Forms.TextBox
+    Private WithEvents cmbFontAT As System.Windows.Forms.ComboBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents tabSeries As System.Windows.Forms.TabPage
+    Friend WithEvents grpSeriesTheme As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdDeleteTheme As System.Windows.Forms.Button
+    Private WithEvents txtThemeStr As System.Windows.Forms.TextBox
+    Friend WithEvents lblSize As System.Windows.Forms.Label
+    Friend WithEvents numSymbolSize As System.Windows.Forms.NumericUpDown
+    Friend WithEvents cmbSymbol As System.Windows.Forms.ComboBox
+    Friend WithEvents lblType As System.Windows.Forms.Label
+    Friend WithEvents cmbSeriesType As System.Windows.Forms.ComboBox
+    Friend WithEvents lblLabel As System.Windows.Forms.Label
+    Private WithEvents txtSeriesname As System.Windows.Forms.TextBox
+    Friend WithEvents lblYAxis As System.Windows.Forms.Label
+    Private WithEvents cmbYAxis As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSymbol As System.Windows.Forms.Label
+    Private WithEvents cmbSeriesLineStyle As System.Windows.Forms.ComboBox
+    Friend WithEvents lblColor As System.Windows.Forms.Label
+    Private WithEvents cmbSeriesColor As System.Windows.Forms.ComboBox
+    Friend WithEvents lblLineStyle As System.Windows.Forms.Label
+    Friend WithEvents grpYAxis As System.Windows.Forms.GroupBox
+    Friend WithEvents cmdThemeAdd As System.Windows.Forms.Button
+    Friend WithEvents cmdSelectColumns As System.Windows.Forms.Button
+    Friend WithEvents lstSeries As System.Windows.Forms.ListBox
+    Friend WithEvents grpGraph As System.Windows.Forms.GroupBox
+    Friend WithEvents lbltheme As System.Windows.Forms.Label
+    Friend WithEvents cmbTheme As System.Windows.Forms.ComboBox
+    Friend WithEvents lblYColID As System.Windows.Forms.Label
+    Friend WithEvents cmbYPos As System.Windows.Forms.ComboBox
+    Friend WithEvents lblGraphType As System.Windows.Forms.Label
+    Friend WithEvents lstGraphTemplateType As System.Windows.Forms.ComboBox
+    Friend WithEvents lblxpos As System.Windows.Forms.Label
+    Friend WithEvents cmbXPos As System.Windows.Forms.ComboBox
+    Friend WithEvents cmdCancel As System.Windows.Forms.Button
+    Friend WithEvents cmdOk As System.Windows.Forms.Button
+    Friend WithEvents butAddYAxis As System.Windows.Forms.Button
+    Friend WithEvents hlp As System.Windows.Forms.HelpProvider
+    Friend WithEvents lblDivisor As System.Windows.Forms.Label
+    Private WithEvents cmbDivisor As System.Windows.Forms.ComboBox
+    Friend WithEvents lblAxesUnits As System.Windows.Forms.Label
+    Friend WithEvents lbUnits As System.Windows.Forms.Label
+    Friend WithEvents butPromote2 As System.Windows.Forms.Button
+    Friend WithEvents butPromote1 As System.Windows.Forms.Button
+    Friend WithEvents cmbFormat As System.Windows.Forms.ComboBox
+    Friend WithEvents txtGraphName As System.Windows.Forms.TextBox
+    Friend WithEvents lblpath As System.Windows.Forms.Label
+    Friend WithEvents lblFileNamePath As System.Windows.Forms.Label
+    Friend WithEvents lblFilename As System.Windows.Forms.Label
+    Friend WithEvents lblFileNameCap As System.Windows.Forms.Label
+    Friend WithEvents cmdThemeSelect As System.Windows.Forms.Button
+End Class
