@@ -159,7 +159,7 @@ Partial Public Class frmPLOTSY
             ' is reached.
             Do While Dbl <= curAxis.calcMax
                 If AxisID = 0 Then
-                    gr.DrawLine(pn, CL.drw.x + curAxis.calcScale * (Dbl - curAxis.calcMin), Y1, CL.drw.x + curAxis.calcScale * (Dbl - curAxis.calcMin), Y2)
+                    gr.DrawLine(pn, CSng(CL.drw.x + curAxis.calcScale * (Dbl - curAxis.calcMin)), Y1, CSng(CL.drw.x + curAxis.calcScale * (Dbl - curAxis.calcMin)), Y2)
                     ' Scatter labels are centred half an increment after their tic. The last
                     ' interval gets no label. Dbl must also be a valid row index of Data, and CInt
                     ' rounds it to the row.
@@ -203,7 +203,7 @@ Partial Public Class frmPLOTSY
                 Else
                     ' Vertical axes grow upward, so pixel y is measured from the bottom of the
                     ' drawing area.
-                    gr.DrawLine(pn, Y1, CL.drw.y + CL.drw.ht - curAxis.calcScale * (Dbl - curAxis.calcMin), Y2, CL.drw.y + CL.drw.ht - curAxis.calcScale * (Dbl - curAxis.calcMin))
+                    gr.DrawLine(pn, Y1, CSng(CL.drw.y + CL.drw.ht - curAxis.calcScale * (Dbl - curAxis.calcMin)), Y2, CSng(CL.drw.y + CL.drw.ht - curAxis.calcScale * (Dbl - curAxis.calcMin)))
                     gr.DrawString((Dbl / curAxis.ScaleDivisorCalc).ToString(strlbl), fntLabel, brlbl, YS, CL.drw.y + CL.drw.ht - curAxis.calcScale * (Dbl - curAxis.calcMin), strfmt)
                 End If
                 ' TicMinor is the number of parts each major interval is split into. With calcInc
@@ -217,9 +217,9 @@ Partial Public Class frmPLOTSY
                         dMinor = Dbl + (i * dblMinor)
                         If dMinor <= curAxis.calcMax Then
                             If AxisID = 0 Then
-                                gr.DrawLine(pnm, CL.drw.x + curAxis.calcScale * (dMinor - curAxis.calcMin), LY1, CL.drw.x + curAxis.calcScale * (dMinor - curAxis.calcMin), LY2)
+                                gr.DrawLine(pnm, CSng(CL.drw.x + curAxis.calcScale * (dMinor - curAxis.calcMin)), LY1, CSng(CL.drw.x + curAxis.calcScale * (dMinor - curAxis.calcMin)), LY2)
                             Else
-                                gr.DrawLine(pnm, LY1, CL.drw.y + CL.drw.ht - curAxis.calcScale * (dMinor - curAxis.calcMin), LY2, CL.drw.y + CL.drw.ht - curAxis.calcScale * (dMinor - curAxis.calcMin))
+                                gr.DrawLine(pnm, LY1, CSng(CL.drw.y + CL.drw.ht - curAxis.calcScale * (dMinor - curAxis.calcMin)), LY2, CSng(CL.drw.y + CL.drw.ht - curAxis.calcScale * (dMinor - curAxis.calcMin)))
                             End If
                         End If
                     Next

@@ -138,7 +138,7 @@ Partial Public Class frmPLOTSY
                             DisplayLogic = -3
                             ' Each of these is a single separator character. An empty part after
                             ' trimming matches only an empty entry in Words.
-                            Dim ss() As String = .SerThm(serid).ThemeString.Split(",", ";", ":")
+                            Dim ss() As String = .SerThm(serid).ThemeString.Split(","c, ";"c, ":"c)
                             For x As Integer = 0 To ss.Length - 1
                                 Dim s = ss(x).Trim
                                 For y As Integer = 0 To AppInfo(curDataSource(runid).AppTypeID).Lookup(.SerThm(serid).ThemeColID).Words.GetUpperBound(0)

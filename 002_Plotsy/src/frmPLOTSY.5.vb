@@ -213,7 +213,7 @@ Partial Public Class frmPLOTSY
                 ' Legend and borders are skipped in graph-only layouts. A partial redraw needs the
                 ' Legend bit set.
                 If CL.GraphOnly = False Then
-                    If CL.eLegend <> clsComponentLayout.eLegendPosition.Off _
+                    If CL.eLegend <> eLegend.Off _
                     AndAlso (redraw And eRedraw.Legend) = eRedraw.Legend Then
 
                         If redraw <> 1023 Then
@@ -370,8 +370,8 @@ Partial Public Class frmPLOTSY
                 If .gr IsNot Nothing Then .gr.Dispose()
             End With
         Next
-        If b IsNot Nothing Then b.Dispose()
-        If g IsNot Nothing Then g.Dispose()
+        If bm IsNot Nothing Then bm.Dispose()
+        If gr IsNot Nothing Then gr.Dispose()
 
         If OnExitDeleteTemp = True Then
             Dim FileList() As String

@@ -80,8 +80,8 @@ Partial Public Class frmPLOTSY
 
 #End Region
 
-    Dim b As Drawing.Bitmap
-    Dim g As Graphics
+    Dim bm As Drawing.Bitmap
+    Dim gr As Graphics
 
     Private Sub tsOpenGraph_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbOpenGraph.Click, tsmOpenGraph.Click, tsmOpenDataSource.Click, tsmOpenGraphTemplate.Click, tscOpenGraphTemplate.Click, tscOpenDataSource.Click
 

@@ -725,7 +725,7 @@ Module modPLOTSY
                                 If Graph(G).SerThm(S).ThemeColID = .ColOrder(colID) Then
                                     ' Theme lists may be separated by commas, semicolons or
                                     ' colons. "Pine; Fir" yields "Pine" and "Fir" after Trim.
-                                    Dim words() As String = Graph(G).SerThm(S).ThemeString.Split(",", ";", ":")
+                                    Dim words() As String = Graph(G).SerThm(S).ThemeString.Split(","c, ";"c, ":"c)
                                     For Each w As String In words
                                         If (String.Equals(str, w.Trim, StringComparison.OrdinalIgnoreCase)) Then
                                             stp = True
@@ -3816,6 +3816,7 @@ Module modPLOTSY
         LinearXAxis = 1
         BarSeries = 2
         oldMap = 3
+        Scatter = 0
     End Enum
 
     Public Enum eLegend
@@ -3848,11 +3849,18 @@ Module modPLOTSY
         Graph = 128
         Legend = 256
         Table = 512
+        Axes = 16
+        Axis1 = 32
+        Axis2 = 64
+        RefreshAll = 1023
+        screens = 1023
+        All = 1023
     End Enum
 
     Public Enum eScaleMode
         normal = 0
         [override] = 1
+        None = 0
     End Enum
 
     Public Enum eSelMode
@@ -3872,6 +3880,7 @@ Module modPLOTSY
         Cluster = 2
         oldColumnID = 3
         oldThemeID = 4
+        Normal = 0
     End Enum
 
     ''' <summary>
@@ -3889,6 +3898,7 @@ Module modPLOTSY
     ''' outline and filled are flags added to one shape bit. 7 is a filled, outlined circle.
     ''' </summary>
     Public Enum eShape
+        off = 0
         outline = 1
         filled = 2
         circle = 4
