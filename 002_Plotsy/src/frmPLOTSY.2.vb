@@ -84,6 +84,7 @@ Partial Public Class frmPLOTSY
                         ' without changing its size.
                         tmppos.x += XOffset
                         tmppos.y += YOffset
+                        tmppos.ItemID = j
                         Select Case .typ
                             Case eFileTopic.layGraph : CL.grp = tmppos
                             Case eFileTopic.layTable : CL.table = tmppos

@@ -471,16 +471,15 @@ Partial Public Class frmPLOTSY
         End If
 
         If IO.Directory.Exists(pathProg) Then
-            ' Program-folder layouts load before user layouts. Because each path ends in "\", the
-            ' Substring leaves just the file name.
+            ' Program-folder layouts load before user layouts.
             For Each lay As String In IO.Directory.GetFiles(pathProg, "*.lay")
-                LoadLayout(pathProg, lay.Substring(pathProg.Length))
+                LoadLayout(pathProg, IO.Path.GetFileName(lay))
             Next
         End If
 
         If IO.Directory.Exists(pathUser) Then
             For Each lay As String In IO.Directory.GetFiles(pathUser, "*.lay")
-                LoadLayout(pathUser, lay.Substring(pathUser.Length))
+                LoadLayout(pathUser, IO.Path.GetFileName(lay))
             Next
         End If
 
@@ -502,6 +501,8 @@ Partial Public Class frmPLOTSY
         ' The timer is enabled last. Its Tick needs the message loop, so it cannot fire before
         ' Load returns.
         timStart.Enabled = True
+        ' Mono lays the menu and the toolbar out in two rows but sizes the panel for one.
+        ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, mnuMain.Height + mnuToolStrip.Height)
 
     End Sub
 

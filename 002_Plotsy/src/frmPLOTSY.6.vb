@@ -153,7 +153,7 @@ Partial Public Class frmPLOTSY
         Next
 
         For Each DataSource As clsDataSource In lstDataSource.Items
-            DataSource.cMonitor.tmpCount += 1
+            If DataSource.cMonitor IsNot Nothing Then DataSource.cMonitor.tmpCount += 1
         Next
 
         count = 0

@@ -319,7 +319,7 @@ Partial Public Class frmPLOTSY
         If cCurrentSource IsNot Nothing Then
             ' The path keeps its trailing backslash, e.g. "C:\data\run2.csv" gives Path "C:\data\"
             ' and Filename "run2.csv".
-            Dim idx As Integer = e.FullPath.LastIndexOf("\"c)
+            Dim idx As Integer = e.FullPath.LastIndexOfAny({"\"c, "/"c})
             cCurrentSource.Path = e.FullPath.Substring(0, idx + 1)
             cCurrentSource.Filename = e.FullPath.Substring(idx + 1)
 

@@ -390,7 +390,7 @@ Module modPLOTSY
     ''' same file name and path, compared without regard to case.
     ''' </summary>
     Friend Function GetDataSource(ByVal fullpath As String, ByVal lstDS As ListBox, ByVal cMonitor As clsMonitor) As clsDataSource
-        Dim i As Integer = fullpath.LastIndexOf("\"c)
+        Dim i As Integer = fullpath.LastIndexOfAny({"\"c, "/"c})
         Dim Filename As String = fullpath.Substring(i + 1)
         ' Path keeps its trailing backslash, so Path & Filename rebuilds fullpath. With no
         ' backslash, Path is "" and Filename is the whole string.
@@ -2185,7 +2185,7 @@ Module modPLOTSY
             ' "GraphType" line appears.
             .GraphType = eGraphType.RecordID
             ReDim .Axes(-1)
-            pos = fullPath.LastIndexOf("\"c)
+            pos = fullPath.LastIndexOfAny({"\"c, "/"c})
             Filename = fullPath.Substring(pos + 1)
             Path = fullPath.Substring(0, pos + 1)
 
@@ -2862,7 +2862,7 @@ Module modPLOTSY
     ''' sharing, so a file another program holds open can usually still be read.
     ''' </summary>
     Friend Function LoadTxtFile(ByVal filename As String, ByVal SkipIfOpen As Boolean) As Boolean
-        Dim i As Integer = filename.LastIndexOf("\"c)
+        Dim i As Integer = filename.LastIndexOfAny({"\"c, "/"c})
         Dim Name As String = filename.Substring(i + 1)
         Dim Path As String = filename.Substring(0, i + 1)
 
