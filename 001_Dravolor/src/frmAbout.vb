@@ -27,8 +27,12 @@ Public NotInheritable Class frmAbout
 
         Copyright.Text = My.Application.Info.Copyright
         ' The program year is padded to four digits.
+#If Not PLOTSY Then
         lblActivities.Text = "Activities File: " & sCurrentActivitiesFile & vbCrLf & _
                              "(All revenues and costs are in constant " & ProgramYear.ToString("0000") & " Canadian dollars.)"
+#Else
+        lblActivities.Visible = False
+#End If
 
 
     End Sub
