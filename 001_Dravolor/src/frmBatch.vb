@@ -324,7 +324,7 @@ Public Class frmBatch
             cgCD += 1
             Dim cCT As Integer = 0
             For i As Integer = 0 To Rgm.cEconDataPreOAF.GetUpperBound(0)
-                If Rgm.cEconDataPreOAF(i).eCT = eCTType.CD Then
+                If Rgm.cEconDataPreOAF(i).eCT = eCTType.none Then
                     cCT += 1
                 Else
                     cgCT += 1
@@ -343,7 +343,7 @@ Public Class frmBatch
 
             For i As Integer = 0 To Rgm.cEconDataPreOAF.GetUpperBound(0)
                 Dim Act As eCTType = Rgm.cEconDataPreOAF(i).eCT
-                If Act = eCTType.CD OrElse Act = eCTType.PT OrElse Act = eCTType.PrePCT Then
+                If Act = eCTType.none OrElse Act = eCTType.PostCT OrElse Act = eCTType.PrePCT Then
                     ' Ages are kept as hundredths so that two decimals survive as an array index.
                     ' For example, 45.5 becomes 4550 and is listed as "45.50". Out-of-range values
                     ' are clamped to 0..cAgeMax.

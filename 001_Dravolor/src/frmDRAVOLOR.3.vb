@@ -399,12 +399,12 @@ Partial Public Class frmDravolor
 
                 'Benefits
             Case ePage.Benefits
-                modDRAVOLOR.ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, _
+                ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, _
                                       picBenefits, cColor(GetColorID("ScreenColour")).C, ePage.Benefits, hlMain)
 
                 'Report
             Case ePage.Report
-                modDRAVOLOR.ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, _
+                ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, _
                                       picReport, cColor(GetColorID("ScreenColour")).C, ePage.Report, hlMain)
 
                 'Results
@@ -414,20 +414,20 @@ Partial Public Class frmDravolor
                     'updates results report and stats associated with checkbox
                     'also updates costs if required
                     '- Only calc cost if the age has changed (can't calc unless we know age after all as age is used as linking parameter)
-                    modDRAVOLOR.ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, picResults, _
+                    ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, picResults, _
                                           cColor(GetColorID("ScreenColour")).C, ePage.Results, hlMain)
 
                 End If
 
             Case ePage.Sensitivity
                 If Not AgeOnly Then
-                    modDRAVOLOR.ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, picSensitivity, _
+                    ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, picSensitivity, _
                                           cColor(GetColorID("ScreenColour")).C, ePage.Sensitivity, hlMain)
 
                 End If
 
             Case ePage.Compare
-                modDRAVOLOR.ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, picCompare, _
+                ReportToPic(modDRAVOLOR.reptB, modDRAVOLOR.reptG, picCompare, _
                                       cColor(GetColorID("ScreenColour")).C, ePage.Compare, hlMain)
         End Select
 

@@ -31,7 +31,7 @@ Partial Public Class frmDravolor
 		If OnExitDeleteTemp Then
 			' pathTemp here is the application subfolder set in SetPaths. Only the settings and
 			' .tcl files directly in it are removed.
-			Dim files() As String = IO.Directory.GetFiles(pathTemp, "*" & ExtFileName(eFile.Settings))
+			Dim files() As String = IO.Directory.GetFiles(pathTemp, "*" & ExtFileName(eFileType.Settings))
 			Dim i As Integer
 			For i = 0 To files.GetUpperBound(0)
 				IO.File.Delete(files(i))
@@ -173,7 +173,7 @@ Partial Public Class frmDravolor
 			pathProg = Application.StartupPath
 			' StartupPath has no trailing backslash, so this yields its parent folder. Example:
 			' "C:\A\B" gives "C:\A", which becomes "C:\A\" below.
-			pathRoot = pathProg.Substring(0, pathProg.LastIndexOf("\"c))
+			pathRoot = pathProg.Substring(0, pathProg.LastIndexOfAny({"\"c, "/"c}))
         pathPlotsyTemp = My.Computer.FileSystem.SpecialDirectories.Temp
 
         If Not pathPlotsyTemp.EndsWith("\") Then pathPlotsyTemp = pathPlotsyTemp & "\"
@@ -264,8 +264,8 @@ Partial Public Class frmDravolor
             sCurrentActivitiesFile = sDefaultActivitesFile
         Else
             'load the path, strip it from the filename
-            If sCurrentActivitiesFile.Contains("\") Then
-                Dim i As Integer = sCurrentActivitiesFile.LastIndexOf("\")
+            If sCurrentActivitiesFile.IndexOfAny({"\"c, "/"c}) <> -1 Then
+                Dim i As Integer = sCurrentActivitiesFile.LastIndexOfAny({"\"c, "/"c})
                 pathActivities = sCurrentActivitiesFile.Substring(0, i + 1)
                 sCurrentActivitiesFile = sCurrentActivitiesFile.Substring(i + 1)
             End If

@@ -264,7 +264,7 @@ Partial Public Class frmDravolor
         Dim DB As New OpenFileDialog
         Dim mR As String
         Dim e2 As Integer = 0
-        DB.Filter = "Regime File (*" & ExtFileName(eFileTypes.Regime) & ")|*" & ExtFileName(eFileTypes.Regime)
+        DB.Filter = "Regime File (*" & ExtFileName(eFileType.Regime) & ")|*" & ExtFileName(eFileType.Regime)
         DB.Multiselect = True
         DB.FilterIndex = 1
         DB.InitialDirectory = pathUser
@@ -290,7 +290,7 @@ Partial Public Class frmDravolor
         If Not NewProject() Then Exit Sub
 
         Dim Db As New OpenFileDialog
-        Db.Filter = "Dravolor Project (*" & ExtFileName(eFileTypes.Project) & ")|*" & ExtFileName(eFileTypes.Project)
+        Db.Filter = "Dravolor Project (*" & ExtFileName(eFileType.DravolorProject) & ")|*" & ExtFileName(eFileType.DravolorProject)
         Db.Multiselect = False
         Db.FilterIndex = 1
         Db.InitialDirectory = pathUser

@@ -562,10 +562,10 @@ Partial Public Class frmDravolor
 
     Dim bMenuState As Boolean = True
 
-    ' The Climate Change and Setup pages have no report, so print, preview, copy and select-all
+    ' The Project and Costs pages have no report, so print, preview, copy and select-all
     ' are turned off there.
     Select Case PageIndex
-      Case ePage.ClimateChange, ePage.Setup
+      Case ePage.Project, ePage.Costs
         bMenuState = False
     End Select
 

@@ -23,9 +23,4 @@ Partial Class frmDravolor
             Return Name
         End Function
     End Class
-
-    Public Class clsItmCount
-        Friend amt As Integer
-        Friend name As String
-    End Class
 End Class

@@ -545,7 +545,7 @@ Public Class frmHelp
         Dim pSectID As Integer = 0
         If curHelp IsNot Nothing Then
             Select Case curHelp.eHelpType
-                Case eHelpType.Book, eHelpType.Page, eHelpType.Bookmark
+                Case eHelpType.Book, eHelpType.Help, eHelpType.Activity
                     With cForm(curHelp.FormID).cSect(0)
                         pHeight = .PageHeight
                         PrinterPageCount = 0

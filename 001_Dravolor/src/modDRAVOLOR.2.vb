@@ -9,6 +9,7 @@ Partial Module modDRAVOLOR
     Friend repRows() As clsRepRow
     Friend cRGM() As clsRegime
     Friend cDIS() As clsDiscountAssumptions
+    Friend cECO() As clsEconomics = {}
 
     Friend GlobalVars() As clsVar
     Private Const sDateTimeString As String = "yyyyMMddHHmmss"
@@ -294,6 +295,41 @@ Partial Module modDRAVOLOR
         cDIS(cDIS.GetUpperBound(0)) = curSet
         Return cDIS.GetUpperBound(0)
     End Function
+
+    ''' <summary>
+    ''' The built-in sets a new project starts with. They are not editable, and SaveProject skips
+    ''' them.
+    ''' </summary>
+    Friend Sub setupDiscountAssumptions()
+        putDiscountAssumptions(New clsDiscountAssumptions With {.DiscountRate = 0.02, .Editable = False})
+        putDiscountAssumptions(New clsDiscountAssumptions With {.DiscountRate = 0.04, .Editable = False})
+    End Sub
+
+    Friend Sub SaveUserPath()
+        My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).SetValue("UserPathNew", pathUser)
+    End Sub
+
+    ''' <summary>
+    ''' Puts filename first in the registry's "Recent Files" values 1 to 9 and moves the others
+    ''' down one, dropping an earlier entry of the same file.
+    ''' </summary>
+    Friend Sub AddFileToRecent(ByVal filename As String)
+        Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey & "\Recent Files")
+        Dim OK As Integer = 1
+        Dim prv(9) As String
+        For i As Integer = 1 To 9
+            prv(i) = key.GetValue(i.ToString, "").ToString
+        Next i
+
+        key.SetValue("1", filename)
+        For i As Integer = 1 To 9
+            If filename = prv(i) Then
+                OK = 0
+            ElseIf i + OK < 10 AndAlso prv(i) <> "" Then
+                key.SetValue((i + OK).ToString, prv(i))
+            End If
+        Next i
+    End Sub
 
 
     Friend Sub AddDiscountAssumptions(ByRef sb As Text.StringBuilder,

@@ -5,8 +5,10 @@ Imports System.Drawing.Drawing2D
 
 Partial Module modDRAVOLOR
 
-    Friend VersionType As String
+    Friend VersionType As String = ""      ' NULL=normal    Beta=Beta, BetaTest=assigned people    Alpha=internal
+    Friend VersionDate As DateTime = #3/1/2022#
     Friend ShowCalendarYear As Boolean
+    Friend ShowIncIRR, ShowReinvestIRR, ShowEarlyStandReplacementIRR As Boolean
     Friend repCell() As clsRepCell
     Friend repTabs() As clsRepTabs
 
@@ -319,7 +321,7 @@ Partial Module modDRAVOLOR
                         '-------Begin User Text
                         Dim curValue As New modForm.clsValue("{{activity}_Title}", "")
                         Dim tmp As String = modUser.GetValue(Eco, Rgm, curValue, cCost(i).ActivityID, "", False)
-                        If curValue.eType = modForm.eValueType.CDBL Then
+                        If curValue.eType = modForm.eValueType.Constant Then
                             Debug.Print("")
                         Else
                             If tmp <> "" Then

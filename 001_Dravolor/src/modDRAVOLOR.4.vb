@@ -8,7 +8,10 @@ Partial Module modDRAVOLOR
 
 #Region "Global Variables and Set Objects"
   
-    Friend AppNameFile As String
+    Friend AppNameFile As String = "Dravolor"
+    Friend Const DravolorCurUserKey As String = "Software\VeldeDex\Dravolor"
+    Friend bBatchMode As Boolean = False
+    Friend bQuietBatchMode As Boolean = False
 
 #End Region
 
@@ -26,7 +29,7 @@ Partial Module modDRAVOLOR
     Private colProducts() As clsCol
     Private datProducts(,) As Double
     Friend curSensitivitymode As eSensitivityMode
-    Friend sSensitivityMode() As String
+    Friend sSensitivityMode() As String = {"Site Value (SV)", "Net Present Value (NPV)", "Internal Rate of Return (IRR)"}
 #End Region
 
 #End Region
@@ -34,7 +37,7 @@ Partial Module modDRAVOLOR
 #Region "Results"
    
 #End Region
-    Friend ExtFileName() As String
+    Friend ExtFileName() As String = {"", ".rgm", ".eco", ".txt", ".txt", ".txt", ".dis", ".dvp", ".set"}
 
 #Region "Plotsy"
     Private Function WriteTCL(ByVal ApIn As modTCL.typAppInfo, ByVal path As String) As String

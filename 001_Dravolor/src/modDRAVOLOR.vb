@@ -116,7 +116,7 @@ Partial Module modDRAVOLOR
                     For p = 1 To Period
                         SV -= Costs(j).AmountZero * DiscountFac ^ p
                     Next p
-                Case eCostType.unknown
+                Case eCostType.none
                     'do nothing
                 Case Else
                     SV -= Costs(j).AmountZero * DiscountFac ^ (Period - Costs(j).ActYear)
@@ -330,7 +330,7 @@ Partial Module modDRAVOLOR
                     For k = 1 To CInt(curYear)
                         dRate(.cActSect.ID) += .AmountBaseYear
                     Next
-                ElseIf .eCostType = eCostType.unknown Then
+                ElseIf .eCostType = eCostType.none Then
                     'do nothing
                 Else : dRate(.cActSect.ID) += .AmountBaseYear
                 End If

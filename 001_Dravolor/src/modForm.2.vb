@@ -328,7 +328,7 @@ Partial Module modForm
                                 ' reserves one row of curSpaceY + curHeight per fixed item. With 3
                                 ' items, height 200 and spacing 50, that is 2 * 250 + 250 = 750.
                                 Select Case .cSect(curSectionID).cControl(parentID(parentID.GetUpperBound(0))).typ
-                                    Case Is = eControlType.Repeat_Horz, eControlType.Repeat_Vert
+                                    Case Is = eObjectType.SecHorzRepeat, eObjectType.SecVertRepeat
                                         sCnt = CType(.cSect(curSectionID).cControl(parentID(parentID.GetUpperBound(0))).Details, clsDetailRepeat).FixedItems.GetUpperBound(0)
                                         cForm(curForm).cSect(curSectionID).PageHeight += CInt(sCnt * (curSpaceY + curHeight))
                                         cForm(curForm).cSect(curSectionID).PageHeight += CInt(curSpaceY + curHeight)

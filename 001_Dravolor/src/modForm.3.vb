@@ -513,7 +513,7 @@ Partial Module modForm
             Else
 
                 ' Align is read from the control just added.
-                If .cControl(.amtControl).Align = eAlignType.lef Then
+                If .cControl(.amtControl).Align = eAlign.Left Then
                     'for left-aligned text, add word-by-word
 
                     Dim iTxt() As String = txt.Split(" "c)

@@ -309,7 +309,7 @@ Partial Module modForm
             .cControl(.amtControl).FontBrushID = curFontBrushID
             .cControl(.amtControl).FontID = curFontID
             Select Case objTyp
-                Case eObjectType.Result, eObjectType.ResultParagraph
+                Case eObjectType.ResultCode, eObjectType.ResultDesc
                     ' Result controls always use the "ResultBorder" pen, whatever the current pen
                     ' is.
                     .cControl(.amtControl).PenID = GetPenID("ResultBorder")
@@ -532,12 +532,12 @@ Partial Module modForm
             End If
             ' Print fonts use the raw point size times PrintScale, 0.9 by default, independent of
             ' formScale.
-            .PrintF = New Font(.face, .size * PrintScale, .style)
+            .PrintF = New Font(.face, CSng(.size * PrintScale), .style)
 
             If .PrintFlink IsNot Nothing Then
                 .PrintFlink.Dispose()
             End If
-            .PrintFlink = New Font(.face, .size * PrintScale, FontStyle.Underline)
+            .PrintFlink = New Font(.face, CSng(.size * PrintScale), FontStyle.Underline)
             ' The line height is measured on sample text with both a capital and a descender, then
             ' scaled back up by formScale.
             .Ht = MeasureText("Xy", .F, gDefault).Height * formScale

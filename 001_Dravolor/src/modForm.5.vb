@@ -9,6 +9,9 @@ Partial Module modForm
     Friend Const MaxVersion As Integer = 2099123199 'Dec 31, 2099
 
     'Variables for Input controls
+    Friend colBorderTable As Color = Color.LightGray
+    Friend colBorderHeader As Color = Color.Gray
+    Friend LockedVariableMessage As String = "This value is set by {GYMODEL} and cannot be changed here. Change it in {GYMODEL}."
 
     ''' <summary>
     ''' Parses "PEN,name,color,width,dash" into a screen pen and a print pen ten times wider,
@@ -152,7 +155,7 @@ Partial Module modForm
             .time = Now()
         End With
         Select Case MsgTyp
-            Case Is = eMsgTyp.med
+            Case Is = eMsgTyp.warn
                 lblStat.Text = MsgText.Replace("&", "&&")
             Case Else
                 lblStat.Text = MsgText.Replace("&", "&&")

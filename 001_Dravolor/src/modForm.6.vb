@@ -233,7 +233,7 @@ Partial Module modForm
                     r4.Y += r3.Height
                     r3.Height = cyhd
                     r4.Height = cyhd
-                    For r = 0 To da.Data.GetUpperBound(1)
+                    For rw = 0 To da.Data.GetUpperBound(1)
                         ' Each row is tested on its own, so a table splits across pages row by
                         ' row. The header prints only on the page whose band holds the table's
                         ' top.
@@ -243,9 +243,9 @@ Partial Module modForm
                             For col = 0 To da.Data.GetUpperBound(0)
                                 fullHeader = ""
                                 If da.ColLookupID(col) = -1 Then
-                                    fullHeader = da.Data(col, r)
+                                    fullHeader = da.Data(col, rw)
                                 Else
-                                    fullHeader = da.LookupData(da.ColLookupID(col), r)
+                                    fullHeader = da.LookupData(da.ColLookupID(col), rw)
                                 End If
                                 r3.Width = da.ColWidth(col) \ PrintScale
                                 r4.Width = r3.Width
@@ -371,8 +371,8 @@ Partial Module modForm
                 For f = .PageSizeHeight To .PageHeight Step .PageSizeHeight
                     t.Y = f / formScale
                     ' Each half of the line stops 2 pixels short of the centred label.
-                    g.DrawLine(Pens.LightGray, 0, t.Y, ((.PageSizeWidth / 2) / formScale) - (r.Width / 2) - 2, t.Y)
-                    g.DrawLine(Pens.LightGray, ((.PageSizeWidth / 2) / formScale) + (r.Width / 2) + 2, t.Y, (.PageSizeWidth / formScale), t.Y)
+                    g.DrawLine(Pens.LightGray, 0, t.Y, CSng(((.PageSizeWidth / 2) / formScale) - (r.Width / 2) - 2), t.Y)
+                    g.DrawLine(Pens.LightGray, CSng(((.PageSizeWidth / 2) / formScale) + (r.Width / 2) + 2), t.Y, CSng(.PageSizeWidth / formScale), t.Y)
                     g.DrawString(pb, cFont(iFontID).F, Brushes.LightGray, t.X, t.Y - (r.Height / 2))
                 Next
 
@@ -439,14 +439,14 @@ Partial Module modForm
                         Next
                         r4.Y += r4.Height
                         r4.Height = cyhd
-                        For r = 0 To da.Data.GetUpperBound(1)
+                        For rw = 0 To da.Data.GetUpperBound(1)
                             r4.X = r3.X
                             For col = 0 To da.Data.GetUpperBound(0)
                                 fullHeader = ""
                                 If da.ColLookupID(col) = -1 Then
-                                    fullHeader = da.Data(col, r)
+                                    fullHeader = da.Data(col, rw)
                                 Else
-                                    fullHeader = da.LookupData(da.ColLookupID(col), r)
+                                    fullHeader = da.LookupData(da.ColLookupID(col), rw)
                                 End If
                                 r4.Width = da.ColWidth(col) \ formScale
                                 ' A ColNotes value of 1 gets a light yellow fill instead of the

@@ -3,7 +3,6 @@ Option Explicit On
 
 Partial Module modForm
     Friend Const Spacer As String = " - "
-    Friend Const MaxVersion As Int32 = 2099123199
 
     Friend lblStat As ToolStripLabel
 
@@ -69,6 +68,7 @@ Partial Module modForm
     Friend edtInputDetails As clsDetailInput = Nothing
 
     Friend cForm(-1) As clsForm
+    Friend cFormVars() As clsFormVar = {}
 
     Friend gPanel As Graphics = Nothing
     Friend gDefault As Graphics = Nothing
@@ -703,6 +703,7 @@ Partial Module modForm
     End Sub
 #Region "ASCII Parts"
     Friend fHelp As frmHelp = Nothing
+    Friend cHelp() As clsHelp = {}
     Friend fBatch As frmBatch = Nothing
     Friend fMsg As frmMsg = Nothing
 
