@@ -297,6 +297,8 @@ Partial Public Class frmDravolor
     Private Sub timStart_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timStart.Tick
         ' Disabled first so the startup work runs only once.
         timStart.Enabled = False
+        ' Disabled here, not in Load: Mono leaves a form disabled in Load deaf to the mouse for good.
+        Me.Enabled = False
 
         ' Start the application
         Start()

@@ -209,7 +209,8 @@ Public Class frmHelp
     End Sub
 
     Private Sub frmHelp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
+        ' Mono leaves the buttons after Print where a first layout put them, over the others.
+        tooHelp.PerformLayout()
     End Sub
 
 
