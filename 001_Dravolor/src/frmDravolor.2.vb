@@ -126,8 +126,10 @@ Partial Public Class frmDravolor
         mnuShowEarlyStandReplacement.Checked = ShowEarlyStandReplacementIRR
 		mnuShowCalendarYear.Checked = ShowCalendarYear
         timStart.Enabled = True
-        ' Mono lays the menu and the toolbar out in two rows but sizes the panel for one.
+        ' Mono lays the menu and the toolbar out in two rows but sizes the panel for one, and leaves
+        ' the buttons after Print where a first layout put them, over the others.
         ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, mnuMain.Height + tooMain.Height)
+        tooMain.PerformLayout()
 		
 	End Sub
 	
