@@ -315,10 +315,10 @@ Partial Public Class frmPLOTSY
         If Ext = ".gph" Then
             ds = GetDataSource(fullPath, lstDataSource, Nothing)
             LoadDataSource(ds)
-            lstDataSource.SelectedItem = ds
             ' For .gph files the template is read from the same file, but only when the data
-            ' source loaded.
+            ' source loaded, and before the source is selected so that the selection uses it.
             If ds IsNot Nothing Then gr = LoadGraphTemplate(fullPath)
+            lstDataSource.SelectedItem = ds
         ElseIf Ext = ".tdt" _
         OrElse Ext = ".rgm" Then
             ds = GetDataSource(fullPath, lstDataSource, Nothing)

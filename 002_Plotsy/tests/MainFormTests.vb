@@ -1,0 +1,81 @@
+Imports System.Reflection
+
+''' <summary>
+''' The main window's jobs, run through its own handlers on a shown form under Xvfb.
+''' </summary>
+Public Class MainFormTests
+
+    Private Shared Function DataFile(name As String) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "PlotsyTests")
+        Directory.CreateDirectory(folder)
+        For Each f As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data"))
+            File.Copy(f, Path.Combine(folder, Path.GetFileName(f)), True)
+        Next
+        Return Path.Combine(folder, name)
+    End Function
+
+    ''' <summary>Shows the main window (the default instance, as the program starts it) with its start-up timer
+    ''' (command line, monitors) stopped.</summary>
+    Private Shared Function ShowMain() As frmPLOTSY
+        ' Module state outlives a closed window in the test process; the program itself starts once.
+        glbGraphID = -1
+        ReDim Graph(-1)
+        ReDim pc(3)
+        Dim frm As frmPLOTSY = Plotsy.My.MyProject.Forms.frmPLOTSY
+        frm.Show()
+        frm.timStart.Enabled = False
+        Application.DoEvents()
+        Return frm
+    End Function
+
+    Private Shared Sub CallPrivate(frm As frmPLOTSY, name As String, ParamArray args() As Object)
+        GetType(frmPLOTSY).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
+    End Sub
+
+    <Fact>
+    Public Sub OpeningASavedGraphSelectsItsTemplateAndDrawsIt()
+        Dim frm As frmPLOTSY = ShowMain()
+        CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+        Assert.Equal(1, frm.lstDataSource.Items.Count)
+        Assert.Equal("demo1", CType(frm.lstGraphTemplate.SelectedItem, clsGraph).Name)
+        Assert.Equal(2, Graph(frm.lstGraphTemplate.SelectedIndex).SerThm.Length)
+        Dim bmp As Bitmap = CType(frm.picMain.Image, Bitmap)
+        Assert.NotNull(bmp)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DeletingADataSourceRemovesIt()
+        Dim frm As frmPLOTSY = ShowMain()
+        CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+        frm.tscDeleteDataSource.PerformClick()
+        Assert.Equal(0, frm.lstDataSource.Items.Count)
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ScreenLayoutDefaultsAreReadBackAtTheNextStart()
+        Dim frm As frmPLOTSY = ShowMain()
+        frm.optFour.Checked = True
+        frm.chkGraphOnly.Checked = True
+        frm.tsmSaveScreenLayoutDefaults.PerformClick()
+        frm.Close()
+        Dim again As frmPLOTSY = ShowMain()
+        Assert.True(again.optFour.Checked)
+        Assert.True(again.chkGraphOnly.Checked)
+        again.optSingle.Checked = True
+        again.chkGraphOnly.Checked = False
+        again.tsmSaveScreenLayoutDefaults.PerformClick()
+        again.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ExitRemovesTheTempDataFiles()
+        Dim frm As frmPLOTSY = ShowMain()
+        Dim tmp As String = Path.Combine(pathTemp, "left-over.tdt")
+        File.WriteAllText(tmp, "")
+        frm.Close()
+        Assert.False(File.Exists(tmp))
+    End Sub
+
+End Class
