@@ -1,15 +1,77 @@
-' declared for the build; written by the issue on Plotsy's dialogs
-Public Class frmColumns
+Option Compare Text
+
+''' <summary>
+''' Chooser of SelectSeries (SelMode column: lstSelected holds typCol items) and SelectThemeRow
+''' (SelMode theme: lstSelected holds theme words). The caller fills lstSelected, and for columns
+''' cmbGroup.DataSource, and reads lstSelected back in its order when ShowDialog returns OK.
+''' </summary>
+Partial Public Class frmColumns
     Inherits System.Windows.Forms.Form
+
     Friend colGraph As clsGraph
     Friend SelMode As eSelMode
-    Friend WithEvents chkSort As New CheckBox
-    Friend WithEvents cmbGroup As New ComboBox
-    Friend WithEvents lblGroup As New Label
-    Friend WithEvents lblSelected As New Label
-    Friend WithEvents lblUnSelected As New Label
-    Friend WithEvents lstSelected As New ListBox
 
-    Friend Sub showTheme()
+    Private Sub frmColumns_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ShowList()
     End Sub
+
+    Private Sub ShowList()
+        If SelMode = eSelMode.theme Then showTheme() Else showColumns()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the words of the graph's theme column that are not selected yet.
+    ''' </summary>
+    Friend Sub showTheme()
+        lstUnSelected.Items.Clear()
+        lstUnSelected.Sorted = chkSort.Checked
+        For Each w As String In AppInfo(colGraph.AppTypeID).Lookup(colGraph.defThemeColID).Words
+            If Not lstSelected.Items.Contains(w) Then lstUnSelected.Items.Add(w)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Lists the columns of the chosen group that are not selected yet. A group with range -1
+    ''' (TIPSY custom columns, Dravolor's "Current Table") lists the columns the first selected data
+    ''' source holds.
+    ''' </summary>
+    Private Sub showColumns()
+        lstUnSelected.Items.Clear()
+        If cmbGroup.SelectedIndex = -1 Then Exit Sub
+        Dim grp As typColGroup = DirectCast(cmbGroup.SelectedItem, typColGroup)
+        Dim ids() As Integer = grp.ColID
+        If grp.useTIPSYCustomColumns Then ids = Enumerable.Range(0, curDataSource(0).ColImported.Length).Where(Function(i) curDataSource(0).ColImported(i) > 0).ToArray
+        lstUnSelected.Sorted = chkSort.Checked
+        For Each id As Integer In ids
+            Dim col As typCol = AppInfo(colGraph.AppTypeID).Col(id)
+            If Not lstSelected.Items.Contains(col) Then lstUnSelected.Items.Add(col)
+        Next
+    End Sub
+
+    Private Sub cmbGroup_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbGroup.SelectedIndexChanged
+        If cmbGroup.SelectedIndex <> -1 Then chkSort.Checked = DirectCast(cmbGroup.SelectedItem, typColGroup).Sorted
+        ShowList()
+    End Sub
+
+    Private Sub chkSort_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkSort.CheckedChanged
+        ShowList()
+    End Sub
+
+    ''' <summary>
+    ''' Chosen items are appended to the selection, so the series keep the order they were added in.
+    ''' </summary>
+    Private Sub cmdAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAdd.Click, lstUnSelected.DoubleClick
+        For Each itm As Object In lstUnSelected.SelectedItems.Cast(Of Object).ToArray
+            lstSelected.Items.Add(itm)
+        Next
+        ShowList()
+    End Sub
+
+    Private Sub cmdRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRemove.Click, lstSelected.DoubleClick
+        For Each itm As Object In lstSelected.SelectedItems.Cast(Of Object).ToArray
+            lstSelected.Items.Remove(itm)
+        Next
+        ShowList()
+    End Sub
+
 End Class

@@ -1,8 +1,46 @@
-' declared for the build; written by the issue on Plotsy's dialogs
-Public Class frmData
+''' <summary>
+''' View Data Source, shown modeless: the header and run information above, and one grid column
+''' per column the data source holds.
+''' </summary>
+Partial Public Class frmData
     Inherits System.Windows.Forms.Form
+
     Friend curDataSource As clsDataSource
 
+    ''' <summary>
+    ''' Fills the form from curDataSource. Cells show "--" for no data and the word for lookup
+    ''' columns, as ExportASCII writes them.
+    ''' </summary>
     Friend Sub ShowRunData()
+        With curDataSource
+            Me.Text = "View Data Source - " & .ToString
+            txtHeader.Text = .Header
+            For Each s As String In .RunInfo
+                txtHeader.AppendText(s.Replace("|", ": ") & nl)
+            Next
+            Dim cols As New List(Of Integer)
+            For i As Integer = 0 To .Data.GetUpperBound(0)
+                If .ColImported(i) > 0 Then
+                    cols.Add(i)
+                    With AppInfo(.AppTypeID).Col(i)
+                        grdData.Columns.Add("col" & i.ToString, .name & If(.units = "", "", " (" & .units & ")"))
+                    End With
+                End If
+            Next i
+            For j As Integer = 0 To .Data.GetUpperBound(1)
+                Dim row As New List(Of String)
+                For Each i As Integer In cols
+                    If .Data(i, j) = BADVAL Then
+                        row.Add("--")
+                    ElseIf AppInfo(.AppTypeID).Lookup(i).FieldType = eFieldType.lookup Then
+                        row.Add(AppInfo(.AppTypeID).Lookup(i).Words(Convert.ToInt32(.Data(i, j))))
+                    Else
+                        row.Add(.Data(i, j).ToString)
+                    End If
+                Next
+                grdData.Rows.Add(row.ToArray)
+            Next j
+        End With
     End Sub
+
 End Class

@@ -1,12 +1,12 @@
-' declared for the build; written by the issue on Plotsy's dialogs
-Public Class frmExport
+''' <summary>
+''' Options of File > Export ASCII. ExportASCII reads the delimiter buttons and check boxes after
+''' ShowDialog returns OK.
+''' </summary>
+Partial Public Class frmExport
     Inherits System.Windows.Forms.Form
-    Friend WithEvents optDelTab As New RadioButton
-    Friend WithEvents optDelComma As New RadioButton
-    Friend WithEvents optDelSpace As New RadioButton
-    Friend WithEvents optDelOther As New RadioButton
-    Friend WithEvents txtDelOther As New TextBox
-    Friend WithEvents chkHeader As New CheckBox
-    Friend WithEvents chkRunInfo As New CheckBox
-    Friend WithEvents chkColumnHeaders As New CheckBox
+
+    Private Sub optDelOther_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optDelOther.CheckedChanged
+        txtDelOther.Enabled = optDelOther.Checked
+    End Sub
+
 End Class

@@ -1,6 +1,8 @@
-' declared for the build; written by the issue on Plotsy's dialogs
-Public Class frmInput
+''' <summary>
+''' Input box of gInputBox: the caller sets Text, lblTitle and txtText, and reads txtText back when
+''' ShowDialog returns OK. The buttons close the form through their DialogResult.
+''' </summary>
+Partial Public Class frmInput
     Inherits System.Windows.Forms.Form
-    Friend WithEvents txtText As New TextBox
-    Friend WithEvents lblTitle As New Label
+
 End Class
