@@ -49,7 +49,7 @@ Partial Public Class frmPLOTSY
             Dim filename As String = Path.GetFileName(sfdSaveDialog.FileName)
             Dim pathFull As String = Path.GetFullPath(sfdSaveDialog.FileName)
 
-            pathFull = pathFull.Substring(0, pathFull.Length - filename.Length - 4)
+            pathFull = pathFull.Substring(0, pathFull.Length - filename.Length)
 
             Graph(glbGraphID).FileName = filename
             Graph(glbGraphID).Path = pathFull

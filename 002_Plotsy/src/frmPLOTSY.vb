@@ -192,7 +192,7 @@ Partial Public Class frmPLOTSY
         End If
 
         tscDeleteGraphTemplate.Enabled = lstGraphTemplate.SelectedIndex > -1
-        tscDeleteGraphTemplate.Enabled = lstGraphTemplate.SelectedIndex > -1
+        tscSaveGraphTemplate.Enabled = lstGraphTemplate.SelectedIndex > -1
         tsmSaveGraphTemplate.Enabled = lstGraphTemplate.SelectedIndex > -1
 
         tscViewDataSource.Enabled = lstDataSource.SelectedIndex > -1

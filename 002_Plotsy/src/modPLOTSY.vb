@@ -2051,7 +2051,7 @@ Module modPLOTSY
                             txtGraphTemplate &= "Cluster" & tab
                     End Select
                     txtGraphTemplate &= .NameWithFields & tab
-                    txtGraphTemplate &= .SeriesType.ToString & tab
+                    txtGraphTemplate &= CInt(.SeriesType).ToString & tab
                     txtGraphTemplate &= .Units & tab
                     txtGraphTemplate &= .YColName & tab
                     txtGraphTemplate &= .YAxisID.ToString("0") & tab
@@ -2061,7 +2061,7 @@ Module modPLOTSY
                     txtGraphTemplate &= .LineType & tab
 
 
-                    txtGraphTemplate &= .ShapeType.ToString & tab
+                    txtGraphTemplate &= CInt(.ShapeType).ToString & tab
                     txtGraphTemplate &= .ShapeFillColor & tab
                     txtGraphTemplate &= .ShapeOutColor & tab
                     txtGraphTemplate &= .ShapeSize.ToString("0") & nl
@@ -2464,6 +2464,7 @@ Module modPLOTSY
         ' Names read from the file are turned into style and column IDs here. Unknown names fall
         ' back to index 0.
         LookupGraphIDs(Graph.GetUpperBound(0))
+        Return Graph.GetUpperBound(0)
     End Function
 
     ''' <summary>
