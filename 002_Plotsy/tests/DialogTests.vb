@@ -1,0 +1,182 @@
+' The tests share Plotsy's module globals (AppInfo, Graph, styles), so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Public Class DialogTests
+    Implements IDisposable
+
+    Private ReadOnly tmp As String = Path.Combine(Path.GetTempPath, "plotsy-dialogs-" & Guid.NewGuid.ToString("N")) & "/"
+
+    Public Sub New()
+        Directory.CreateDirectory(tmp)
+        If Colours.Length = 0 Then LoadStyles(AppDomain.CurrentDomain.BaseDirectory & "\", "style.txt")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(tmp, True)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next dialog of type T that the program opens with ShowDialog.
+    ''' </summary>
+    Private Shared Sub WhenOpen(Of T As Form)(ByVal act As Action(Of T), Optional ByVal skip As Type = Nothing)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso Not x.GetType Is skip)
+                                 If f IsNot Nothing Then
+                                     tmr.Stop()
+                                     act(f)
+                                 End If
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    ''' <summary>
+    ''' A run of the TEST app type: Age, Height, Volume, Species (words) and Stems.
+    ''' </summary>
+    Private Function LoadRun() As clsDataSource
+        File.WriteAllText(tmp & "TEST.tcl", "*COLUMNS" & vbLf & "0	Age	yrs" & vbLf & "1	Height	m" & vbLf & "2	Volume	m3/ha" & vbLf &
+                          "3	Species" & vbLf & "4	Stems	/ha" & vbLf & "*GROUPS" & vbLf & "All	0-4	1" & vbLf)
+        File.WriteAllText(tmp & "run.tdt", "*AppType" & vbLf & "TEST" & vbLf & "*Run" & vbLf & "Site : Creek" & vbLf & "*Header" & vbLf & "Test run" & vbLf &
+                          "*Data" & vbLf & "10	5	10	Pine	1850" & vbLf & "10	6	20	Fir	1800" & vbLf & "20	9	40	Pine	--" & vbLf)
+        Dim ds As clsDataSource = GetDataSource(tmp & "run.tdt", New ListBox, Nothing)
+        LoadDataSource(ds)
+        Return ds
+    End Function
+
+    Private Function NewTestGraph(ByVal ds As clsDataSource) As Integer
+        glbGraphID = NewGraph("", ds.AppTypeID)
+        SetGraphDefaults(glbGraphID, 0, 3)
+        Return glbGraphID
+    End Function
+
+    <Fact>
+    Public Sub InputBoxGivesTheTypedNameAndCancelKeepsTheOld()
+        Dim val As String = "old", cancelled As Boolean = False
+        WhenOpen(Of frmInput)(Sub(f)
+                                  f.txtText.Text = "Stand A"
+                                  f.cmdOk.PerformClick()
+                              End Sub)
+        gInputBox("Rename Data Source", "Enter a new name:", val, cancelled)
+        Assert.Equal("Stand A", val)
+        Assert.False(cancelled)
+        WhenOpen(Of frmInput)(Sub(f) f.cmdCancel.PerformClick())
+        gInputBox("Rename Data Source", "Enter a new name:", val, cancelled)
+        Assert.Equal("Stand A", val)
+        Assert.True(cancelled)
+    End Sub
+
+    <Fact>
+    Public Sub ExportAsciiWritesTabAndCommaFiles()
+        Dim ds As clsDataSource = LoadRun()
+        ds.Name = "Run A"
+        pathUser = tmp & "out/"
+        Directory.CreateDirectory(pathUser)
+        For Each comma As Boolean In {False, True}
+            WhenOpen(Of frmExport)(Sub(f)
+                                       f.optDelComma.Checked = comma
+                                       f.cmdOk.PerformClick()
+                                       WhenOpen(Of Form)(Sub(d) d.AcceptButton.PerformClick(), GetType(frmExport))
+                                   End Sub)
+            ExportASCII(ds)
+        Next
+        Dim lines() As String = File.ReadAllLines(Directory.GetFiles(pathUser, "*.txt")(0))
+        Assert.Equal("Age (yrs)	Height (m)	Volume (m³/ha)	Species	Stems (/ha)", lines(0))
+        Assert.Equal("20	9	40	Pine	--", lines(3))
+        Assert.Equal("10,6,20,Fir,1800", File.ReadAllLines(Directory.GetFiles(pathUser, "*.csv")(0))(2))
+    End Sub
+
+    <Fact>
+    Public Sub ColumnChooserSelectionGivesTheSeries()
+        Dim id As Integer = NewTestGraph(LoadRun())
+        WhenOpen(Of frmColumns)(Sub(f)
+                                    f.lstUnSelected.SelectedItem = AppInfo(Graph(id).AppTypeID).Col(2)
+                                    f.cmdAdd.PerformClick()
+                                    f.cmdOk.PerformClick()
+                                End Sub)
+        SelectSeries(Graph(id))
+        Assert.Equal(2, Graph(id).SerThm.Single.YColID)
+    End Sub
+
+    <Fact>
+    Public Sub ThemeChooserOffersTheWordsAndGivesOneThemeEach()
+        Dim id As Integer = NewTestGraph(LoadRun())
+        Dim offered As String = ""
+        WhenOpen(Of frmColumns)(Sub(f)
+                                    offered = String.Join(",", f.lstUnSelected.Items.Cast(Of String))
+                                    f.lstUnSelected.SelectedItem = "Fir"
+                                    f.cmdAdd.PerformClick()
+                                    f.cmdOk.PerformClick()
+                                End Sub)
+        SelectThemeRow(Graph(id))
+        Assert.Equal("Pine,Fir", offered)
+        Assert.Equal("Fir", Graph(id).SerThm.Single(Function(s) s.ThemeColID = 3).ThemeString)
+    End Sub
+
+    <Fact>
+    Public Sub SavedTemplateLoadsBackAsTheNewIndexWithItsSeriesAndShapeTypes()
+        Dim id As Integer = NewTestGraph(LoadRun())
+        ReDim Graph(id).SerThm(0)
+        Graph(id).SerThm(0) = New clsSerThm
+        AddTheme(Graph(id).SerThm(0), Graph(id).GraphType, Graph(id).AppTypeID, -1, 1, 0)
+        Graph(id).SerThm(0).SeriesType = eSeriesType.Visible Or eSeriesType.Point
+        Graph(id).SerThm(0).ShapeType = eShape.square Or eShape.filled
+        LookupGraphIDs(id)
+        File.WriteAllText(tmp & "t.grt", txtGraphTemplate(Graph(id)))
+        Dim loaded As Integer = LoadGraphTemplate(tmp & "t.grt")
+        Assert.Equal(Graph.GetUpperBound(0), loaded)
+        Assert.Equal(eSeriesType.Visible Or eSeriesType.Point, Graph(loaded).SerThm(0).SeriesType)
+        Assert.Equal(eShape.square Or eShape.filled, Graph(loaded).SerThm(0).ShapeType)
+    End Sub
+
+    <Fact>
+    Public Sub SaveGraphTemplateKeepsTheWholeFolderOnTheTemplate()
+        Dim id As Integer = NewTestGraph(LoadRun())
+        pathUser = tmp
+        Using f As New frmPLOTSY
+            WhenOpen(Of Form)(Sub(d) d.AcceptButton.PerformClick(), GetType(frmPLOTSY))
+            f.tsmSaveGraphTemplate.PerformClick()
+        End Using
+        Assert.Equal(tmp & "TEST/", Graph(id).Path)
+        Assert.True(File.Exists(Graph(id).Path & Graph(id).FileName))
+    End Sub
+
+    <Fact>
+    Public Sub DataViewShowsRunInfoAndTheColumnsWithWords()
+        Using f As New frmData
+            f.curDataSource = LoadRun()
+            f.ShowRunData()
+            Assert.Contains("Site: Creek", f.txtHeader.Text)
+            Assert.Equal("Species", f.grdData.Columns(3).HeaderText)
+            Assert.Equal("Fir", f.grdData.Rows(1).Cells(3).Value)
+            Assert.Equal("--", f.grdData.Rows(2).Cells(4).Value)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StyleEditorSavesAChangedLineTypeAndCancelRestores()
+        pathProg = tmp
+        Dim i As Integer = LookupLineStyleID("Line1")
+        For Each ok As Boolean In {True, False}
+            WhenOpen(Of frmStyle)(Sub(f)
+                                      f.lstLineStyles.SelectedIndex = i
+                                      f.cmbLineType.SelectedIndex = If(ok, 1, 2)
+                                      If ok Then f.cmdOk.PerformClick() Else f.cmdCancel.PerformClick()
+                                  End Sub)
+            Using f As New frmStyle
+                f.ShowDialog()
+            End Using
+        Next
+        Assert.Contains("Line1	Dash,", File.ReadAllText(tmp & "style.txt"))
+        Assert.Equal("Dash", LineStyle(i).LineTypename)
+    End Sub
+
+    <Fact>
+    Public Sub AboutShowsPlotsyVersionWithoutDravolorsActivitiesLine()
+        Using f As New frmAbout
+            f.Show()
+            Assert.StartsWith("Version 2.0", f.Version.Text)
+            Assert.False(f.lblActivities.Visible)
+        End Using
+    End Sub
+
+End Class
