@@ -501,8 +501,10 @@ Partial Public Class frmPLOTSY
         ' The timer is enabled last. Its Tick needs the message loop, so it cannot fire before
         ' Load returns.
         timStart.Enabled = True
-        ' Mono lays the menu and the toolbar out in two rows but sizes the panel for one.
+        ' Mono lays the menu and the toolbar out in two rows but sizes the panel for one, and moves
+        ' the toolbar's later buttons into an overflow that it never shows.
         ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, mnuMain.Height + mnuToolStrip.Height)
+        mnuToolStrip.Width = mnuToolStrip.Items.Cast(Of ToolStripItem).Sum(Function(i) i.Width + i.Margin.Horizontal) + mnuToolStrip.GripRectangle.Right + mnuToolStrip.Padding.Horizontal
 
     End Sub
 
