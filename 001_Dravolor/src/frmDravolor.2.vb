@@ -94,8 +94,6 @@ Partial Public Class frmDravolor
 	End Sub
 	
 	Private Sub frmDravolor_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-		' The form stays disabled for the rest of this handler. It is not re-enabled here.
-		Me.Enabled = False
 		sptMain.Panel1MinSize = cmdCompare.Top + cmdCompare.Height + cmbRegime.Top
 		
 		Call SetScale(10)

@@ -297,6 +297,9 @@ Partial Public Class frmDravolor
     Private Sub timStart_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timStart.Tick
         ' Disabled first so the startup work runs only once.
         timStart.Enabled = False
+        ' The form is disabled here rather than in Load: on Mono a form disabled before it is
+        ' shown takes no mouse input once enabled again.
+        Me.Enabled = False
 
         ' Start the application
         Start()

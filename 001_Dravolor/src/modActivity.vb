@@ -85,9 +85,13 @@ Module modActivity
             lines = New String() {}
             Exit Sub
         End If
+        Dim lst As New List(Of String)
         Using sr As New IO.StreamReader(New IO.MemoryStream(data), System.Text.Encoding.UTF8, True)
-            lines = sr.ReadToEnd.Replace(vbCr, "").Split(ControlChars.Lf)
+            Do While sr.Peek <> -1
+                lst.Add(sr.ReadLine)
+            Loop
         End Using
+        lines = lst.ToArray
     End Sub
 
     ''' <summary>
