@@ -99,6 +99,14 @@ Public Class HelpTests
     End Sub
 
     <Fact>
+    Public Sub SelectAllShowsTheWholePageSelected()
+        Show("Activity Costs & Product Prices")
+        fHelp.tsmSelectAll.PerformClick()
+        Assert.NotNull(fHelp.picHelp.Image)
+        Assert.NotSame(cForm(cHelp(0).FormID).cSect(0).bForm, fHelp.picHelp.Image)
+    End Sub
+
+    <Fact>
     Public Sub PrintOfAPageDrawsIt()
         Show("Activity Costs & Product Prices")
         fHelp.prnForm.PrintController = New Printing.PreviewPrintController
