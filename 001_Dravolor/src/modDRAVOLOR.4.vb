@@ -22,7 +22,7 @@ Partial Module modDRAVOLOR
     Private datSensitivitySV(,) As Double
     Private datSensitivityIRR(,) As Double
     Private rowSensitivity(,) As String
-    Private colSensitivity() As clsCol
+    Private colSensitivity() As clsCol = {}
     Private datResults(,) As Double
     Private rowResults(,) As String
     Private colResults() As clsCol
@@ -619,6 +619,8 @@ Partial Module modDRAVOLOR
             Dim hrvCosts() As clsCost = {} 'Used for Sensitivity Analysis, costFRM()
             Dim hrvCAct() As Double = {} 'Used for Sensitivity Analysis, costFRM() for activity section
             Dim beneReV() As Double = {}
+            ' SV is figured from the amounts at age zero, so the scenarios scale and restore those too.
+            Dim hrvCZero() As Double = {}, beneZero() As Double = {}
 
             rc = -1
             For idx As Integer = 0 To .cEconData.GetUpperBound(0)
@@ -670,14 +672,16 @@ Partial Module modDRAVOLOR
 
                     ' Snapshot the base-year costs and benefits before the scenarios modify them
                     ' in place.
-                    ReDim hrvCAct(hrvCosts.GetUpperBound(0))
+                    ReDim hrvCAct(hrvCosts.GetUpperBound(0)), hrvCZero(hrvCosts.GetUpperBound(0))
                     For hrvC As Integer = 0 To hrvCosts.GetUpperBound(0)
                         hrvCAct(hrvC) = hrvCosts(hrvC).AmountBaseYear
+                        hrvCZero(hrvC) = hrvCosts(hrvC).AmountZero
                     Next
 
-                    ReDim beneReV(hrv.GetUpperBound(0))
+                    ReDim beneReV(hrv.GetUpperBound(0)), beneZero(hrv.GetUpperBound(0))
                     For h As Integer = 0 To hrv.GetUpperBound(0)
                         beneReV(h) = hrv(h).BenefitBaseYear
+                        beneZero(h) = hrv(h).BenefitZero
                     Next
 
                     'The following reference steps through various ranges
@@ -698,9 +702,9 @@ Partial Module modDRAVOLOR
                                 For Cnt As Integer = 0 To hrvCosts.GetUpperBound(0)
                                     If hrvCosts(Cnt).cActSect.CostType = eCostType.PreRegen Then
                                         If k = 3 Then 'If case 3 then +10%, otherwise -10%
-                                            hrvCosts(Cnt).AmountBaseYear *= 1.1 'Plus 10%
+                                            hrvCosts(Cnt).AmountBaseYear *= 1.1 : hrvCosts(Cnt).AmountZero *= 1.1 'Plus 10%
                                         Else
-                                            hrvCosts(Cnt).AmountBaseYear *= 0.9 'Minus 10%
+                                            hrvCosts(Cnt).AmountBaseYear *= 0.9 : hrvCosts(Cnt).AmountZero *= 0.9 'Minus 10%
                                         End If
                                     End If
                                 Next
@@ -710,9 +714,9 @@ Partial Module modDRAVOLOR
                                 For Cnt As Integer = 0 To hrvCosts.GetUpperBound(0)
                                     If hrvCosts(Cnt).cActSect.CostType = eCostType.PostRegen Then
                                         If k = 5 Then 'If case 5 then +10%, otherwise -10%
-                                            hrvCosts(Cnt).AmountBaseYear *= 1.1 'Plus 10%
+                                            hrvCosts(Cnt).AmountBaseYear *= 1.1 : hrvCosts(Cnt).AmountZero *= 1.1 'Plus 10%
                                         Else
-                                            hrvCosts(Cnt).AmountBaseYear *= 0.9 'minus 10%
+                                            hrvCosts(Cnt).AmountBaseYear *= 0.9 : hrvCosts(Cnt).AmountZero *= 0.9 'minus 10%
                                         End If
                                     End If
                                 Next
@@ -723,9 +727,9 @@ Partial Module modDRAVOLOR
                                     If hrvCosts(Cnt).cActSect.CostType <> eCostType.PreRegen And _
                                             hrvCosts(Cnt).cActSect.CostType <> eCostType.PostRegen Then
                                         If k = 7 Then 'If case 7 then +10%, otherwise -10%
-                                            hrvCosts(Cnt).AmountBaseYear *= 1.1 'Plus 10%
+                                            hrvCosts(Cnt).AmountBaseYear *= 1.1 : hrvCosts(Cnt).AmountZero *= 1.1 'Plus 10%
                                         Else
-                                            hrvCosts(Cnt).AmountBaseYear *= 0.9 'minus 10%
+                                            hrvCosts(Cnt).AmountBaseYear *= 0.9 : hrvCosts(Cnt).AmountZero *= 0.9 'minus 10%
                                         End If
                                     End If
                                 Next
@@ -733,9 +737,9 @@ Partial Module modDRAVOLOR
                             Case 9, 10
                                 For Cnt As Integer = 0 To hrv.GetUpperBound(0)
                                     If k = 9 Then
-                                        hrv(Cnt).BenefitBaseYear *= 1.1 'Plus 10%
+                                        hrv(Cnt).BenefitBaseYear *= 1.1 : hrv(Cnt).BenefitZero *= 1.1 'Plus 10%
                                     Else
-                                        hrv(Cnt).BenefitBaseYear *= 0.9 'minus 10%
+                                        hrv(Cnt).BenefitBaseYear *= 0.9 : hrv(Cnt).BenefitZero *= 0.9 'minus 10%
                                     End If
                                 Next
                         End Select
@@ -756,9 +760,11 @@ Partial Module modDRAVOLOR
                         'Un-do kinky math for SV
                         For sensCnt As Integer = 0 To hrvCosts.GetUpperBound(0)
                             hrvCosts(sensCnt).AmountBaseYear = hrvCAct(sensCnt)
+                            hrvCosts(sensCnt).AmountZero = hrvCZero(sensCnt)
                         Next
                         For sensCnt As Integer = 0 To hrv.GetUpperBound(0)
                             hrv(sensCnt).BenefitBaseYear = beneReV(sensCnt)
+                            hrv(sensCnt).BenefitZero = beneZero(sensCnt)
                         Next
                     Next
 

@@ -1,0 +1,170 @@
+''' <summary>
+''' Issue 7: economics, the Benefits, Results, Report and Sensitivity pages, copy, save and print.
+''' The program's start-up steps load the shipped styles and activities, then a small regime:
+''' one stand, Douglas-fir and redcedar logs, harvest ages 40 to 70.
+''' </summary>
+<Collection("Program state")>
+Public Class EconomicsTests
+
+    Private Const Regime As String = "*AppType|TIPSY|*DravolorVars|OAF1	1|OAF2	1|*DravolorData|" &
+        "#ID	Age	Height	VolGross	VolMerch	StemsGross	StemsMerch	VptGross	VptMerch	LRF	FD	CW|" &
+        "1	40	20	300	250	800	600	0.4	0.4	1	200	50|2	50	25	400	350	700	550	0.6	0.6	1	280	70|" &
+        "3	60	28	500	450	600	500	0.8	0.9	1	360	90|4	70	30	560	510	560	480	1.0	1.1	1	400	110|" &
+        "*Product|Logs	FD|Type	Logs	Logs|Volume	Sawlog	Pulp|m3|40	160	40|50	220	60|60	290	70|70	320	80|" &
+        "*Product|Logs	CW|Type	Logs	Logs|Volume	Sawlog	Pulp|m3|40	40	10|50	55	15|60	70	20|70	90	20|*EOF"
+
+    Private Shared eco As clsEconomics
+    Private Shared rgm As clsRegime
+
+    Public Sub New()
+        If eco IsNot Nothing Then Return
+        Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..")) & Path.DirectorySeparatorChar
+        lblStat = New ToolStripLabel
+        bDefault = New Bitmap(1000, 1000)
+        gDefault = Graphics.FromImage(bDefault)
+        SetupError()
+        LoadProducts(root & "data-src\Activities\Products.txt")
+        LoadNonForm(root & "data\Style.txt", cTable)
+        SetupStyles()
+        LoadActivityTemplates("Activities.txt", root & "data-src\Activities\")
+        setupColHeaders3(Nothing)
+        cDIS = {} : cRGM = {} : cECO = {} : cCompare = {}
+        setupDiscountAssumptions()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dravolor-economics") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(dir & "stand.rgm", Regime.Replace("|", vbCrLf))
+        Dim id As Integer = LoadRgmEco(dir, "stand.rgm", 0)
+        eco = cECO(id) : rgm = cRGM(id)
+    End Sub
+
+    Private Shared Function Line(ByVal text As String, ByVal start As String) As String
+        Return text.Split({vbCrLf}, StringSplitOptions.None).First(Function(l) l.StartsWith(start))
+    End Function
+
+    ' Hand check at age 60, 2%: benefits 32,940 (FD 290 x 80 + 70 x 22, CW 70 x 110 + 20 x 25)
+    ' / 1.02^60 = 10,040; costs planting 1,800 at 0, road 800 and logging 25 x 450 at 60, so
+    ' 1,800 + 12,050 / 1.02^60 = 5,473; NPV 4,567; SV (32,940 - 12,050 - 1,800 x 1.02^60) /
+    ' (1.02^60 - 1) = 6,569.
+    <Fact>
+    Public Sub ReportPageGivesNpvAndSvOfTheHarvestAgeAsFiguredByHand()
+        eco.HarvRow = 2
+        CalcReport(eco, rgm, cDIS(0))
+        Dim txt As String = ReportToText(False)
+        Assert.Equal("Discounted Benefits ($/ha):" & vbTab & "10,040", Line(txt, "Discounted Benefits"))
+        Assert.Equal("Discounted Costs ($/ha):" & vbTab & "-5,473", Line(txt, "Discounted Costs"))
+        Assert.Equal("NPV ($/ha):" & vbTab & "4,567", Line(txt, "NPV"))
+        Assert.Equal("Site Value ($/ha):" & vbTab & "6,569", Line(txt, "Site Value"))
+        ' At the IRR the net present value is nil.
+        Dim irr As Double = CDbl(Line(txt, "IRR").Split(vbTab)(1)) / 100
+        Dim cHarv() As clsHarvest = {}, cCost() As clsCost = {}
+        AddHarvest(cHarv, eco, rgm, 2, cDIS(0))
+        SetupCost(cCost, cHarv, eco, rgm, cDIS(0))
+        Assert.InRange(CalcNPV(cHarv, cCost, cDIS(0), irr), -1.0, 1.0)
+    End Sub
+
+    <Fact>
+    Public Sub ResultsPageFollowsTheDiscountRateAndTheActivityCosts()
+        CalcResults(eco, rgm, cDIS(0), True)
+        Assert.EndsWith(vbTab & "10,040" & vbTab & "5,473" & vbTab & "4,567" & vbTab & "6,569" & vbTab & "4.17" & vbTab & "1.83", Line(ReportToText(False), "60" & vbTab))
+        CalcResults(eco, rgm, cDIS(1), True)
+        Assert.Contains(vbTab & "186" & vbTab, Line(ReportToText(False), "60" & vbTab))
+        ' Planting at 2 $ a seedling: 2,400 in place of 1,800, so NPV drops by 600.
+        AddUserValue(eco, GlobalVars.ToList.FindIndex(Function(v) v.Name = "PLANT_PRICE"), "2", "2")
+        CalcResults(eco, rgm, cDIS(0), True)
+        Assert.Contains(vbTab & "3,967" & vbTab, Line(ReportToText(False), "60" & vbTab))
+        ReDim eco.cUserField(-1)
+        For i As Integer = 0 To eco.iFieldIndex.GetUpperBound(0)
+            eco.iFieldIndex(i) = -1
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub BenefitsPageValuesProductsAndTakesOverridesAndAdjustments()
+        eco.HarvRow = 2
+        CalcProducts(eco, rgm, cDIS(0))
+        Assert.Equal("Total Undiscounted Benefits ($/ha):" & vbTab & "32,940", Line(ReportToText(False), "Total Undiscounted"))
+        ' One hot spot for the Logs adjustment factor, one a price.
+        Assert.Equal(5, cBenefitHotSpot.Length)
+        Assert.Equal(-1, cBenefitHotSpot(0).SpecID)
+        Dim fd As Integer = Array.FindIndex(cSpecies, Function(s) s.code = "FD")
+        Dim logs As Integer = cBenefitHotSpot(0).ProdID
+        eco.ProductOverrides(fd, logs, 0) = 100
+        eco.ProductAdjustments(logs) = 1.5
+        CalcProducts(eco, rgm, cDIS(0))
+        ' (32,940 + 290 x 20) x 1.5
+        Assert.Equal("Total Undiscounted Benefits ($/ha):" & vbTab & "58,110", Line(ReportToText(False), "Total Undiscounted"))
+        eco.ProductOverrides(fd, logs, 0) = 0
+        eco.ProductAdjustments(logs) = 1
+    End Sub
+
+    <Fact>
+    Public Sub SensitivityPageShowsEachMode()
+        CalcSensitivity(eco, rgm, cDIS(0))
+        For Each m As eSensitivityMode In {eSensitivityMode.SV, eSensitivityMode.NPV, eSensitivityMode.IRR}
+            curSensitivitymode = m
+            ShowSensitivity(m)
+            Dim txt As String = ReportToText(False)
+            Assert.StartsWith("Based On:  " & sSensitivityMode(m), Line(txt, "Based On"))
+            Dim row() As String = Line(txt, "60" & vbTab).Split(vbTab)
+            Select Case m
+                Case eSensitivityMode.SV
+                    ' Product values +10% raise the land value.
+                    Assert.Equal("6,569", row(2))
+                    Assert.True(CDbl(row(11)) > 6569)
+                Case eSensitivityMode.NPV : Assert.Equal("4,567", row(2))
+                Case eSensitivityMode.IRR : Assert.Equal("4.17", row(2))
+            End Select
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ShownReportIsCopiedSelectedAndSavedAsTheSameText()
+        CalcResults(eco, rgm, cDIS(0), True)
+        Dim hl As New clsHighlight, b As Bitmap = Nothing, g As Graphics = Nothing, pic As New PictureBox
+        ReportToPic(b, g, pic, Color.White, ePage.Results, hl)
+        Assert.Same(b, pic.Image)
+        Assert.Equal(ReportToText(False), hl.AllText)
+        HighlightReport(hl, b, eHighLight.SelectAll)
+        Assert.Equal(hl.AllText, hl.SelectedToText)
+        ' A drag over the 60 row selects that row only.
+        hl.FirstPoint = New Point(5, 10 + repRows(4).Top \ formScale) : hl.SecondPoint = hl.FirstPoint
+        HighlightReport(hl, b, eHighLight.SelectText)
+        Assert.Equal(Line(ReportToText(False), "60" & vbTab) & vbCrLf, hl.SelectedToText)
+        Assert.Contains("60,28.0,450.0,0,""32,940"",450.0", ReportToText(True))
+    End Sub
+
+    <Fact>
+    Public Sub ReportPrintsAndSavesAsPdf()
+        eco.HarvRow = 2
+        CalcReport(eco, rgm, cDIS(0))
+        Dim pdf As String = Path.Combine(Path.GetTempPath(), "dravolor-economics", "report.pdf")
+        Assert.Equal(0, ReportToPDF(pdf, False))
+        Assert.StartsWith("%PDF", File.ReadAllText(pdf))
+        Using b As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(b)
+            g.ScaleTransform(0.1F, 0.1F)
+            PrinterPage = 1 : PrinterPageCount = 2
+            Dim nextRow As Integer = PrintReport(g, 9500, 0, 0, 0, "Report")
+            Assert.InRange(nextRow, 1, repRows.GetUpperBound(0))
+            Assert.Equal(0, PrintReport(g, 9500, 0, 0, nextRow, "Report"))
+        End Using
+        ' A preview window not yet placed keeps its own size.
+        Using pp As New PrintPreviewDialog
+            Dim size As Size = pp.Size
+            cWindowPP.Load(pp)
+            Assert.Equal(size, pp.Size)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DiscountSetWithoutIrrIsShownAsSuch()
+        ' Regeneration costs at harvest put every cost at the final harvest, so the cash flow has
+        ' no negative year.
+        Dim atHarvest As New clsDiscountAssumptions With {.RegenCostAtHarvest = True}
+        eco.HarvRow = 2
+        CalcReport(eco, rgm, atHarvest)
+        Assert.Equal("IRR (%):" & vbTab & "No Treatment Costs", Line(ReportToText(False), "IRR"))
+        CalcResults(eco, rgm, atHarvest, True)
+        Assert.Contains(vbTab & "n/c" & vbTab, Line(ReportToText(False), "60" & vbTab))
+    End Sub
+
+End Class
