@@ -33,9 +33,15 @@ Partial Public Class frmDravolor
 
         ' Print report
         ev.Graphics.ResetTransform()
-        ' PageScale 0.1 divides the printer's hundredth-of-an-inch unit by ten, so drawing units
+        ' Scaling by 0.1 divides the printer's hundredth-of-an-inch unit by ten, so drawing units
         ' here are thousandths of an inch; every page size below is multiplied by 10 to match.
-        ev.Graphics.PageScale = 0.1
+        ' (A transform, as Mono ignores PageScale.) Mono also keeps a landscape page upright, so
+        ' the drawing is turned onto it.
+        If ev.PageSettings.Landscape AndAlso ev.PageBounds.Width < ev.PageBounds.Height Then
+            ev.Graphics.TranslateTransform(ev.PageBounds.Width, 0)
+            ev.Graphics.RotateTransform(90)
+        End If
+        ev.Graphics.ScaleTransform(0.1F, 0.1F)
 
         If Not prnTable.PrintController.IsPreview Then
             ' On a real printer the origin sits at the hard margin, while in preview it sits at
@@ -145,7 +151,12 @@ Partial Public Class frmDravolor
                                 PDFResult = ReportToPDF(.FileName, False)
                         End Select
                         If PDFResult >= 0 Then
-                            Diagnostics.Process.Start(.FileName)
+                            ' Opened by the desktop's PDF viewer where there is one.
+                            Try
+                                Diagnostics.Process.Start(.FileName)
+                            Catch ex As Exception
+                                AddMsg("Saved " & .FileName & "; no program opens it: " & ex.Message, eMsgTyp.info)
+                            End Try
                         End If
                     Case 2 ' Comma separated values
                         WriteAllText(.FileName, ReportToText(True))

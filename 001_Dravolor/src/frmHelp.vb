@@ -560,11 +560,12 @@ Public Class frmHelp
 
                         ' Adjust the page origin to the top left corner of the page.
                         ev.Graphics.ResetTransform()
-                        ' With PageScale 0.1 the page unit becomes thousandths of an inch. Hard
+                        ' Scaled by 0.1 the page unit becomes thousandths of an inch (a transform,
+                        ' as Mono ignores PageScale). Hard
                         ' margins are in hundredths, so they are multiplied by -10 to shift
                         ' drawing back to the paper's corner. Preview has no hard margin, so no
                         ' shift is made there.
-                        ev.Graphics.PageScale = 0.1
+                        ev.Graphics.ScaleTransform(0.1F, 0.1F)
                         If prnForm.PrintController.IsPreview = False Then
                             hMargin = CInt(ev.PageSettings.HardMarginX * -10)
                             vMargin = CInt(ev.PageSettings.HardMarginY * -10)
@@ -609,7 +610,7 @@ Public Class frmHelp
 
         ' Adjust the page origin to the top left corner of the page.
         ev.Graphics.ResetTransform()
-        ev.Graphics.PageScale = 0.1
+        ev.Graphics.ScaleTransform(0.1F, 0.1F)
         If prnReport.PrintController.IsPreview = False Then
             hMargin = CInt(ev.PageSettings.HardMarginX * -10)
             vMargin = CInt(ev.PageSettings.HardMarginY * -10)

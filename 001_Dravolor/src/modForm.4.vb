@@ -531,13 +531,14 @@ Partial Module modForm
                 .PrintF.Dispose()
             End If
             ' Print fonts use the raw point size times PrintScale, 0.9 by default, independent of
-            ' formScale.
-            .PrintF = New Font(.face, CSng(.size * PrintScale), .style)
+            ' formScale. They are sized in world units, the thousandths of an inch the print pages
+            ' are drawn in (1000 / 72 per point), so they keep their size under the page's scaling.
+            .PrintF = New Font(.face, CSng(.size * PrintScale * 1000 / 72), .style, GraphicsUnit.World)
 
             If .PrintFlink IsNot Nothing Then
                 .PrintFlink.Dispose()
             End If
-            .PrintFlink = New Font(.face, CSng(.size * PrintScale), FontStyle.Underline)
+            .PrintFlink = New Font(.face, CSng(.size * PrintScale * 1000 / 72), FontStyle.Underline, GraphicsUnit.World)
             ' The line height is measured on sample text with both a capital and a descender, then
             ' scaled back up by formScale.
             .Ht = MeasureText("Xy", .F, gDefault).Height * formScale
