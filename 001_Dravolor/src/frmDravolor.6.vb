@@ -321,7 +321,7 @@ Partial Public Class frmDravolor
         End If
 
         ' The form is enabled only after startup and the initial file loading finish.
-        Me.Enabled = True
+        ToolStripContainer1.Enabled = True
     End Sub
 
     Friend Sub PopulateControls()
