@@ -402,7 +402,7 @@ Partial Public Class frmDravolor
 			' Only the first argument that names an existing file is loaded; later arguments are
 			' ignored. Missing files are only logged.
 			If IO.File.Exists(str) Then
-				Dim j As Integer = str.LastIndexOf("\"c)
+				Dim j As Integer = str.LastIndexOfAny({"\"c, "/"c})
 				' The project's folder becomes the user folder. The last regime in the combo is
 				' selected, and an empty combo leaves no selection.
 				pathUser = str.Substring(0, j + 1)

@@ -270,7 +270,7 @@ Partial Public Class frmDravolor
         DB.InitialDirectory = pathUser
         If DB.ShowDialog() = Windows.Forms.DialogResult.OK Then
             For Each fs As String In DB.FileNames
-                Dim h As Integer = fs.LastIndexOf("\"c)
+                Dim h As Integer = fs.LastIndexOfAny({"\"c, "/"c})
                 pathUser = fs.Substring(0, h + 1)
                 ' Each file's regime ID returned by LoadRgmEco becomes the list item key, which
                 ' cmbRegime_SelectedIndexChanged parses back with CInt.
@@ -296,7 +296,7 @@ Partial Public Class frmDravolor
         Db.InitialDirectory = pathUser
         If Db.ShowDialog() = Windows.Forms.DialogResult.OK Then
             For Each fs As String In Db.FileNames
-                Dim h As Integer = fs.LastIndexOf("\"c)
+                Dim h As Integer = fs.LastIndexOfAny({"\"c, "/"c})
                 pathUser = fs.Substring(0, h + 1)
                 LoadProject(fs)
                 AddFileToRecent(fs)

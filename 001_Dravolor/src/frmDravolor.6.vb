@@ -196,9 +196,9 @@ Partial Public Class frmDravolor
 
         ' get the filename
         Dim strFile As String = sender.ToString.Substring(2).Trim
-        ' With no backslash, Pos is -1, so the path becomes empty and the whole string is the file
+        ' With no separator, Pos is -1, so the path becomes empty and the whole string is the file
         ' name.
-        Dim Pos As Integer = strFile.LastIndexOf("\"c)
+        Dim Pos As Integer = strFile.LastIndexOfAny({"\"c, "/"c})
         strFileName = strFile.Substring(Pos + 1)
         strPath = strFile.Substring(0, Pos + 1)
 
@@ -300,16 +300,16 @@ Partial Public Class frmDravolor
 
         ' Start the application
         Start()
-        watchTemp.Path = pathTemp
+        ' The watcher takes the path as it is, and "\" is no separator on Mono.
+        watchTemp.Path = pathTemp.Replace("\"c, IO.Path.DirectorySeparatorChar)
 
         If OnLoadOpenFiles Then
             ' Open the info.rgm files in the rgm path
             Dim files() As String = Directory.GetFiles(pathTemp, "*" & ExtFileName(1))
             ' this will return the full path, but we only need the filename.
             For intCount As Integer = 0 To files.GetUpperBound(0)
-                ' Removing pathTemp.Length characters leaves a bare name only when pathTemp ends
-                ' with a backslash.
-                files(intCount) = files(intCount).Substring(pathTemp.Length)
+                ' Everything up to the last separator goes (Mono may join "\" and "/").
+                files(intCount) = files(intCount).Substring(files(intCount).LastIndexOfAny({"\"c, "/"c}) + 1)
             Next intCount
 
             ' Open the files
@@ -416,7 +416,7 @@ Partial Public Class frmDravolor
             If .ShowDialog() = DialogResult.OK Then
                 For Each FileName As String In .FileNames
                     ' Get the directory
-                    Dim Pos As Integer = FileName.LastIndexOf("\"c)
+                    Dim Pos As Integer = FileName.LastIndexOfAny({"\"c, "/"c})
                     ' remember the directory for next time
                     pathUser = FileName.Substring(0, Pos + 1)
                     Dim newDis As New clsDiscountAssumptions
@@ -465,7 +465,7 @@ Partial Public Class frmDravolor
                 ' check if the filename has the extension
                 If Not .FileName.EndsWith(ExtFileName(6)) Then .FileName += ExtFileName(6)
 
-                Pos = .FileName.LastIndexOf("\"c)
+                Pos = .FileName.LastIndexOfAny({"\"c, "/"c})
                 curDis.Filename = .FileName.Substring(Pos + 1)
                 curDis.Path = .FileName.Substring(0, Pos + 1)
                 ' build the file contents
@@ -563,8 +563,8 @@ Partial Public Class frmDravolor
 
     Private Sub cmbBEC_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbBEC.SelectedIndexChanged
         If CInt(cmbBEC.Tag) <> 1 Then
-            If Me.cmbDistrict.SelectedIndex = 0 Then
-                ' Blank district
+            If Me.cmbBEC.SelectedIndex = 0 Then
+                ' Blank BEC
                 cECO(curEcoID).cLocation.BecCode = ""
             Else
                 Dim CmbItem As clsListItem = CType(cmbBEC.SelectedItem, clsListItem)

@@ -503,7 +503,7 @@ Module modRegime
                 dlgFile.FileName += ExtFileName(7)
             End If
             ' The path part keeps its trailing backslash, so path and name can be joined directly.
-            Dim idx As Integer = dlgFile.FileName.LastIndexOf("\"c)
+            Dim idx As Integer = dlgFile.FileName.LastIndexOfAny({"\"c, "/"c})
             ProjectFilename = dlgFile.FileName.Substring(idx + 1)
             ProjectPath = dlgFile.FileName.Substring(0, idx + 1)
 
@@ -549,7 +549,7 @@ Module modRegime
             If Not dlgFile.FileName.EndsWith(ExtFileName(1)) Then
                 dlgFile.FileName += ExtFileName(1)
             End If
-            Dim idx As Integer = dlgFile.FileName.LastIndexOf("\"c)
+            Dim idx As Integer = dlgFile.FileName.LastIndexOfAny({"\"c, "/"c})
             Rgm.filename = dlgFile.FileName.Substring(idx + 1)
             Rgm.path = dlgFile.FileName.Substring(0, idx + 1)
             pathUser = Rgm.path
@@ -649,8 +649,8 @@ Module modRegime
                     End Select
             End Select
         Next
-        ProjectFilename = Filename.Substring(Filename.LastIndexOf("\") + 1)
-        ProjectPath = Filename.Substring(0, Filename.LastIndexOf("\") + 1)
+        ProjectFilename = Filename.Substring(Filename.LastIndexOfAny({"\"c, "/"c}) + 1)
+        ProjectPath = Filename.Substring(0, Filename.LastIndexOfAny({"\"c, "/"c}) + 1)
         frmDravolor.UpdateTitle()
         ' Loading is not a change, so both counters start at zero.
         ProjectChanges = 0
