@@ -94,6 +94,9 @@ Partial Public Class frmDravolor
 	End Sub
 	
 	Private Sub frmDravolor_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+		' The form's content stays disabled for the rest of this handler. It is not re-enabled here.
+		' (Mono never enables a disabled main form again, so its content is disabled instead.)
+		ToolStripContainer1.Enabled = False
 		sptMain.Panel1MinSize = cmdCompare.Top + cmdCompare.Height + cmbRegime.Top
 		
 		Call SetScale(10)
@@ -399,7 +402,7 @@ Partial Public Class frmDravolor
 			' Only the first argument that names an existing file is loaded; later arguments are
 			' ignored. Missing files are only logged.
 			If IO.File.Exists(str) Then
-				Dim j As Integer = str.LastIndexOf("\"c)
+				Dim j As Integer = str.LastIndexOfAny({"\"c, "/"c})
 				' The project's folder becomes the user folder. The last regime in the combo is
 				' selected, and an empty combo leaves no selection.
 				pathUser = str.Substring(0, j + 1)
