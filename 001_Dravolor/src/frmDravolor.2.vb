@@ -94,9 +94,6 @@ Partial Public Class frmDravolor
 	End Sub
 	
 	Private Sub frmDravolor_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-		' The form's content stays disabled for the rest of this handler. It is not re-enabled here.
-		' (Mono never enables a disabled main form again, so its content is disabled instead.)
-		ToolStripContainer1.Enabled = False
 		sptMain.Panel1MinSize = cmdCompare.Top + cmdCompare.Height + cmbRegime.Top
 		
 		Call SetScale(10)

@@ -335,7 +335,7 @@ Partial Public Class frmDravolor
         End If
 
         ' The form is enabled only after startup and the initial file loading finish.
-        ToolStripContainer1.Enabled = True
+        Me.Enabled = True
     End Sub
 
     Friend Sub PopulateControls()
