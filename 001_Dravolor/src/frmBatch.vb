@@ -90,6 +90,8 @@ Public Class frmBatch
             ' and app type is used instead.
             LoadTCL(rgm.path, rgm.AppInfo.AppType, rgm.AppInfo)
         End If
+        ' The regime's default activity methods and on/off states, as LoadRgmEco sets them.
+        SetEcoFromRgm(EmptyECO, rgm)
 
         lstRegime.Items.Add(rgm)
 
@@ -112,7 +114,7 @@ Public Class frmBatch
             For Each File As String In sArray
                 ' Same split as for regimes: the folder keeps its trailing "\" for path &
                 ' Filename.
-                Dim i As Integer = File.LastIndexOf("\"c)
+                Dim i As Integer = File.LastIndexOfAny({"\"c, "/"c})
                 LoadBatchEco(File.Substring(0, i + 1), File.Substring(i + 1))
                 pathUser = File.Substring(0, i + 1)
                 SaveUserPath()
@@ -285,12 +287,158 @@ Public Class frmBatch
         frmDravolor.prnTable.DefaultPageSettings.Landscape = True
 
         prnPre.Document = frmDravolor.prnTable
+        BatchSummary()
 
         cWindowPP.Load(prnPre)
         prnPre.Text = "Print Preview"
         prnPre.ShowDialog()
         cWindowPP.Save(prnPre)
         prnPre.Dispose()
+    End Sub
+
+    Private Sub cmdBatch_Click(sender As Object, e As EventArgs) Handles cmdBatch.Click
+        '
+        'Calculate every checked choice for each regime and economics file as the Results page
+        'does, and write a long report of each run and one short summary report into the Report Path
+        '
+        If Not CheckPath() Then
+            lblStatus.Text = "Report Path not found: " & txtPath.Text
+            Exit Sub
+        End If
+        bQuietBatchMode = True
+        Dim ecos() As clsEconomics = If(optECOoff.Checked, {EmptyECO}, batchECO)
+        Dim prods As New List(Of clsBatchProd)
+        For Each p As clsProductType In cProductTypes
+            For Each st As clsSubTypeValue In p.SubType
+                prods.Add(New clsBatchProd With {.cP = p, .cST = st})
+            Next
+        Next
+        Dim cols As New List(Of clsCol)({New clsCol("Run"), New clsCol("Regime"), New clsCol("Economics"), New clsCol("Discount Assumptions", "", "", 2000), New clsCol("Products"), New clsCol("Harvest Age")})
+        Dim rows As New List(Of Double()), n As Integer = -1
+        ReDim rowBatch(5, -1)
+        prgPercent.Maximum = lstRegime.Items.Count
+        For r As Integer = 0 To lstRegime.Items.Count - 1
+            Dim rgm As clsRegime = lstRegime.Items(r)
+            lblStatus.Text = "Calculating " & rgm.filename
+            lblStatus.Refresh()
+            Dim groups As New List(Of Integer)
+            If chkProdFirst.Checked Then groups.Add(0)
+            For Each item As clsListItem In chkProduct.CheckedItems
+                groups.Add(Array.FindIndex(rgm.cProductGroups, Function(pg) pg.Name.Equals(item.Key)))
+            Next
+            For Each eco As clsEconomics In ecos
+                ' Defaults take the regime's base year and information, as LoadRgmEco gives them.
+                If eco Is EmptyECO Then eco.cInfo = rgm.cInfo.ShallowCopy
+                ' The location override holds for this batch only; the economics keep their own.
+                Dim own As clsLocation = eco.cLocation
+                eco.cLocation = New clsLocation With {
+                    .Slope = If(Integer.TryParse(txtSlope.Text, Nothing), CInt(txtSlope.Text), own.Slope),
+                    .OAF1 = If(Double.TryParse(txtOAF1.Text, Nothing), CDbl(txtOAF1.Text), own.OAF1),
+                    .OAF2 = If(Double.TryParse(txtOAF2.Text, Nothing), CDbl(txtOAF2.Text), own.OAF2),
+                    .BecCode = If(cmbBEC.SelectedIndex > 0, CType(cmbBEC.SelectedItem, clsListItem).Key, own.BecCode),
+                    .DistCode = If(cmbDistrict.SelectedIndex > 0, CType(cmbDistrict.SelectedItem, clsListItem).Key.Split("-"c)(0), own.DistCode),
+                    .RegCode = If(cmbDistrict.SelectedIndex > 0, CType(cmbDistrict.SelectedItem, clsListItem).Key.Split("-"c)(1), own.RegCode)}
+                For Each cSet As clsDiscountAssumptions In lstSettings.CheckedItems
+                    For Each g As Integer In groups
+                        If g = -1 Then Continue For
+                        eco.curProductID = g
+                        CalcResults(eco, rgm, cSet, False)
+                        For Each age As clsListItem In chkAge.CheckedItems
+                            eco.HarvRow = BatchHarvRow(eco, rgm, age.Key)
+                            If eco.HarvRow = -1 OrElse rgm.cEconData(eco.HarvRow).YearSinceDisturbance < eco.cInfo.AgeAtBaseYear Then Continue For
+                            n += 1
+                            ReDim Preserve rowBatch(5, n)
+                            rowBatch(0, n) = (n + 1).ToString("000")
+                            rowBatch(1, n) = rgm.filename
+                            rowBatch(2, n) = eco.Header.Name
+                            rowBatch(3, n) = cSet.ToString
+                            rowBatch(4, n) = rgm.cProductGroups(g).Name
+                            rowBatch(5, n) = age.Key
+                            ' The Results page row of the harvest age, with the columns chosen.
+                            Dim rc As Integer = -1
+                            For i As Integer = 0 To eco.HarvRow
+                                If rgm.cEconData(i).YearSinceDisturbance >= eco.cInfo.AgeAtBaseYear AndAlso rgm.cEconData(i).eCT <> eCTType.CT Then rc += 1
+                            Next
+                            Dim vals As New List(Of Double)({0, 0, 0, 0, 0, 0})
+                            For c As Integer = 0 To colResults.GetUpperBound(0)
+                                If chkActCols.Checked OrElse c < 9 OrElse c > 8 + cActSection.Length Then
+                                    vals.Add(datResults(c, rc))
+                                    If n = 0 Then cols.Add(colResults(c))
+                                End If
+                            Next
+                            For c As Integer = 0 To If(chkProdCols.Checked, colProducts.GetUpperBound(0), -1)
+                                vals.Add(datProducts(c, rc))
+                                If n = 0 Then cols.Add(colProducts(c))
+                            Next
+                            ' Product details: the final harvest volume of each product.
+                            For Each b As clsBatchProd In If(chkProdDetails.Checked, prods, New List(Of clsBatchProd))
+                                Dim v As Double = 0
+                                For Each ps As clsProdSpec In rgm.cProductGroups(g).cProdSpec
+                                    For Each st As clsSubType In ps.cSubType
+                                        If st.ProductTypeID <> -1 AndAlso st.SubTypeID <> -1 AndAlso cProductTypes(st.ProductTypeID).SubType(st.SubTypeID) Is b.cST Then v += st.dVolume(eco.HarvRow)
+                                    Next
+                                Next
+                                vals.Add(v)
+                                If n = 0 Then cols.Add(New clsCol(b.cP.Name & ": " & b.cST.Name, "(" & b.cP.cCategory.Units & "/ha)", b.cP.cCategory.fmtString))
+                            Next
+                            rows.Add(vals.ToArray)
+                            If chkReportLong.Checked Then
+                                CalcReport(eco, rgm, cSet)
+                                WriteBatchReport(txtRunID.Text & "_" & rowBatch(0, n), False)
+                            End If
+                        Next
+                    Next
+                Next
+                eco.cLocation = own
+            Next
+            prgPercent.Value = r + 1
+        Next
+        If Not chkFormatComma.Checked Then cols.ForEach(Sub(c) c.format = c.format.Replace(",", ""))
+        colBatch = cols.ToArray
+        ReDim datBatch(colBatch.GetUpperBound(0), n)
+        For r As Integer = 0 To n
+            For c As Integer = 0 To colBatch.GetUpperBound(0)
+                datBatch(c, r) = rows(r)(c)
+            Next
+        Next
+        BatchSummary()
+        If chkReportShort.Checked Then WriteBatchReport(txtRunID.Text & "_Summary", True)
+        cmdPreview.Enabled = chkReportShort.Checked
+        bQuietBatchMode = False
+        lblStatus.Text = (n + 1).ToString("#,0") & " runs written to " & txtPath.Text
+    End Sub
+
+    ''' <summary>
+    ''' The cEconDataPreOAF row of a harvest age choice: a harvest age mode, the current age (CUR),
+    ''' the first post CT age (CT) or an age listed in chkAge. -1 when the regime has no such age.
+    ''' </summary>
+    Private Function BatchHarvRow(eco As clsEconomics, rgm As clsRegime, key As String) As Integer
+        eco.HarvMode = HarvAgeStrToMode(key)
+        If eco.HarvMode <> eHarvAgeMode.Manual Then Return HarvAgeToRowID(eco, rgm)
+        For i As Integer = 0 To rgm.cEconDataPreOAF.GetUpperBound(0)
+            Dim ct As eCTType = rgm.cEconDataPreOAF(i).eCT
+            If (key = "CUR" And ct = eCTType.none) Or (key = "CT" And ct = eCTType.PostCT) Or
+                ((ct = eCTType.none Or ct = eCTType.PostCT Or ct = eCTType.PrePCT) And rgm.cEconDataPreOAF(i).YearSinceDisturbance.ToString("0.00") = key) Then Return i
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>
+    ''' Builds the short report of the last batch (what Print Preview Short Report shows).
+    ''' </summary>
+    Private Sub BatchSummary()
+        DataToReport(colBatch, datBatch, rowBatch, txtRunID.Text & " - Batch Summary", {"*n/c = No Convergence"}, {}, -1)
+        ' The main window's pages build their own report again.
+        repType = ePage.none
+    End Sub
+
+    Private Sub WriteBatchReport(name As String, landscape As Boolean)
+        Dim file As String = txtPath.Text & name & "." & cmbReportType.Text
+        If cmbReportType.Text = "pdf" Then
+            ReportToPDF(file, landscape)
+        Else
+            IO.File.WriteAllText(file, ReportToText(cmbReportType.Text = "csv"))
+        End If
     End Sub
 
     Private Sub cmdClearEco_Click(sender As Object, e As EventArgs) Handles cmdClearEco.Click
@@ -567,7 +715,7 @@ Public Class frmBatch
         dlgSet.Dispose()
     End Sub
 
-    Private Sub lstSettings_Validated(sender As Object, e As EventArgs) Handles lstSettings.Validated
+    Private Sub lstSettings_Validated(sender As Object, e As EventArgs) Handles lstSettings.Validated, chkProdFirst.CheckedChanged
         UpdateStatus(0)
     End Sub
 
@@ -644,9 +792,9 @@ Public Class frmBatch
             Dim sArray() As String = Dialog.FileNames
             For i As Integer = 0 To sArray.Length - 1
                 Dim File As String = sArray(i)
-                ' Splitting at the last backslash keeps the trailing "\" on the folder part,
+                ' Splitting at the last separator keeps the trailing "\" (or "/") on the folder part,
                 ' because the loaders join path and file name with no separator.
-                Dim ix As Integer = File.LastIndexOf("\"c)
+                Dim ix As Integer = File.LastIndexOfAny({"\"c, "/"c})
                 LoadBatchRgm(File.Substring(0, ix + 1), File.Substring(ix + 1), iFixRegimeCTrow)
                 pathUser = File.Substring(0, ix + 1)
                 SaveUserPath()

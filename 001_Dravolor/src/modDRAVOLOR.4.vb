@@ -23,11 +23,11 @@ Partial Module modDRAVOLOR
     Private datSensitivityIRR(,) As Double
     Private rowSensitivity(,) As String
     Private colSensitivity() As clsCol = {}
-    Private datResults(,) As Double
+    Friend datResults(,) As Double
     Private rowResults(,) As String
-    Private colResults() As clsCol
-    Private colProducts() As clsCol
-    Private datProducts(,) As Double
+    Friend colResults() As clsCol
+    Friend colProducts() As clsCol
+    Friend datProducts(,) As Double
     Friend curSensitivitymode As eSensitivityMode
     Friend sSensitivityMode() As String = {"Site Value (SV)", "Net Present Value (NPV)", "Internal Rate of Return (IRR)"}
 #End Region
