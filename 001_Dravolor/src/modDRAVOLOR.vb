@@ -36,7 +36,12 @@ Partial Module modDRAVOLOR
             If cHarv(j).PeriodToBaseYear > 0 Then fv(cHarv(j).PeriodToBaseYear) += +cHarv(j).BenefitBaseYear
         Next j
         For j = 0 To Costs.GetUpperBound(0)
-            If Costs(j).PeriodToBaseYear >= 0 Then fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
+            ' An annual cost falls in every year from 1 to the final harvest, as in CalcSV.
+            If Costs(j).eCostType = eCostType.Annual Then
+                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountBaseYear : Next
+            ElseIf Costs(j).PeriodToBaseYear >= 0 Then
+                fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
+            End If
         Next
         Dim pos As Boolean = False
         Dim neg As Boolean = False
@@ -70,7 +75,12 @@ Partial Module modDRAVOLOR
             If cHarv(j).PeriodToBaseYear > 0 Then fv(cHarv(j).PeriodToBaseYear) += +cHarv(j).BenefitBaseYear
         Next j
         For j = 0 To Costs.GetUpperBound(0)
-            If Costs(j).PeriodToBaseYear >= 0 Then fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
+            ' An annual cost falls in every year from 1 to the final harvest, as in CalcSV.
+            If Costs(j).eCostType = eCostType.Annual Then
+                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountBaseYear : Next
+            ElseIf Costs(j).PeriodToBaseYear >= 0 Then
+                fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
+            End If
         Next
         Try
             ' Financial.IRR starts from a guess of 1%. Any exception, including failure to

@@ -37,23 +37,38 @@ Public Class EconomicsTests
         eco = cECO(id) : rgm = cRGM(id)
     End Sub
 
+    ''' <summary>
+    ''' An entry on the Costs sheet, as typing it there stores it.
+    ''' </summary>
+    Private Shared Sub SetInput(ByVal name As String, ByVal value As String)
+        AddUserValue(eco, GlobalVars.ToList.FindIndex(Function(v) v.Name = name), value, value)
+    End Sub
+
+    Private Shared Sub ClearInputs()
+        ReDim eco.cUserField(-1)
+        For i As Integer = 0 To eco.iFieldIndex.GetUpperBound(0)
+            eco.iFieldIndex(i) = -1
+        Next
+    End Sub
+
     Private Shared Function Line(ByVal text As String, ByVal start As String) As String
         Return text.Split({vbCrLf}, StringSplitOptions.None).First(Function(l) l.StartsWith(start))
     End Function
 
     ' Hand check at age 60, 2%: benefits 32,940 (FD 290 x 80 + 70 x 22, CW 70 x 110 + 20 x 25)
-    ' / 1.02^60 = 10,040; costs planting 1,800 at 0, road 800 and logging 25 x 450 at 60, so
-    ' 1,800 + 12,050 / 1.02^60 = 5,473; NPV 4,567; SV (32,940 - 12,050 - 1,800 x 1.02^60) /
-    ' (1.02^60 - 1) = 6,569.
+    ' / 1.02^60 = 10,040; costs planting 1,800 at 0, road 800 and logging 25 x 450 at 60 and
+    ' administration 5 a year, so 1,800 + 12,050 / 1.02^60 + 5 x (1 - 1.02^-60) / 0.02 = 5,646;
+    ' NPV 4,393; SV (32,940 - 12,050 - 1,800 x 1.02^60 - 5 x 1.02 x (1.02^60 - 1) / 0.02) /
+    ' (1.02^60 - 1) = 6,314.
     <Fact>
     Public Sub ReportPageGivesNpvAndSvOfTheHarvestAgeAsFiguredByHand()
         eco.HarvRow = 2
         CalcReport(eco, rgm, cDIS(0))
         Dim txt As String = ReportToText(False)
         Assert.Equal("Discounted Benefits ($/ha):" & vbTab & "10,040", Line(txt, "Discounted Benefits"))
-        Assert.Equal("Discounted Costs ($/ha):" & vbTab & "-5,473", Line(txt, "Discounted Costs"))
-        Assert.Equal("NPV ($/ha):" & vbTab & "4,567", Line(txt, "NPV"))
-        Assert.Equal("Site Value ($/ha):" & vbTab & "6,569", Line(txt, "Site Value"))
+        Assert.Equal("Discounted Costs ($/ha):" & vbTab & "-5,646", Line(txt, "Discounted Costs"))
+        Assert.Equal("NPV ($/ha):" & vbTab & "4,393", Line(txt, "NPV"))
+        Assert.Equal("Site Value ($/ha):" & vbTab & "6,314", Line(txt, "Site Value"))
         ' At the IRR the net present value is nil.
         Dim irr As Double = CDbl(Line(txt, "IRR").Split(vbTab)(1)) / 100
         Dim cHarv() As clsHarvest = {}, cCost() As clsCost = {}
@@ -65,17 +80,14 @@ Public Class EconomicsTests
     <Fact>
     Public Sub ResultsPageFollowsTheDiscountRateAndTheActivityCosts()
         CalcResults(eco, rgm, cDIS(0), True)
-        Assert.EndsWith(vbTab & "10,040" & vbTab & "5,473" & vbTab & "4,567" & vbTab & "6,569" & vbTab & "4.17" & vbTab & "1.83", Line(ReportToText(False), "60" & vbTab))
+        Assert.EndsWith(vbTab & "10,040" & vbTab & "5,646" & vbTab & "4,393" & vbTab & "6,314" & vbTab & "4.07" & vbTab & "1.78", Line(ReportToText(False), "60" & vbTab))
         CalcResults(eco, rgm, cDIS(1), True)
-        Assert.Contains(vbTab & "186" & vbTab, Line(ReportToText(False), "60" & vbTab))
+        Assert.Contains(vbTab & "73" & vbTab, Line(ReportToText(False), "60" & vbTab))
         ' Planting at 2 $ a seedling: 2,400 in place of 1,800, so NPV drops by 600.
-        AddUserValue(eco, GlobalVars.ToList.FindIndex(Function(v) v.Name = "PLANT_PRICE"), "2", "2")
+        SetInput("PLANT_PRICE", "2")
         CalcResults(eco, rgm, cDIS(0), True)
-        Assert.Contains(vbTab & "3,967" & vbTab, Line(ReportToText(False), "60" & vbTab))
-        ReDim eco.cUserField(-1)
-        For i As Integer = 0 To eco.iFieldIndex.GetUpperBound(0)
-            eco.iFieldIndex(i) = -1
-        Next
+        Assert.Contains(vbTab & "3,793" & vbTab, Line(ReportToText(False), "60" & vbTab))
+        ClearInputs()
     End Sub
 
     <Fact>
@@ -109,10 +121,10 @@ Public Class EconomicsTests
             Select Case m
                 Case eSensitivityMode.SV
                     ' Product values +10% raise the land value.
-                    Assert.Equal("6,569", row(2))
-                    Assert.True(CDbl(row(11)) > 6569)
-                Case eSensitivityMode.NPV : Assert.Equal("4,567", row(2))
-                Case eSensitivityMode.IRR : Assert.Equal("4.17", row(2))
+                    Assert.Equal("6,314", row(2))
+                    Assert.True(CDbl(row(11)) > 6314)
+                Case eSensitivityMode.NPV : Assert.Equal("4,393", row(2))
+                Case eSensitivityMode.IRR : Assert.Equal("4.07", row(2))
             End Select
         Next
     End Sub
@@ -157,14 +169,16 @@ Public Class EconomicsTests
 
     <Fact>
     Public Sub DiscountSetWithoutIrrIsShownAsSuch()
-        ' Regeneration costs at harvest put every cost at the final harvest, so the cash flow has
-        ' no negative year.
+        ' With the yearly administration off, regeneration costs at harvest put every cost at the
+        ' final harvest, so the cash flow has no negative year.
         Dim atHarvest As New clsDiscountAssumptions With {.RegenCostAtHarvest = True}
+        SetInput("ADMIN_ON", "0")
         eco.HarvRow = 2
         CalcReport(eco, rgm, atHarvest)
         Assert.Equal("IRR (%):" & vbTab & "No Treatment Costs", Line(ReportToText(False), "IRR"))
         CalcResults(eco, rgm, atHarvest, True)
         Assert.Contains(vbTab & "n/c" & vbTab, Line(ReportToText(False), "60" & vbTab))
+        ClearInputs()
     End Sub
 
 End Class
