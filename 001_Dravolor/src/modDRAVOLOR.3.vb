@@ -271,6 +271,8 @@ Partial Module modDRAVOLOR
                         subTotal = subTotal + cCost(k).AmountBaseYear
                         ' The cost is discounted from its own ActYear.
                         Dim discVal As Double = DiscountRate(cCost(k).AmountBaseYear, cCost(k).ActYear, cSet, Eco.cInfo.AgeAtBaseYear)
+                        ' An annual cost falls in every year to the final harvest, as in the discounted costs above.
+                        If cCost(k).eCostType = eCostType.Annual Then discVal = -CalcCostsIR(cHarv, {cCost(k)}, cSet)
                         subTotal2 = subTotal2 + discVal
                         disp = disp & vbTab & discVal.ToString("#,0")
 

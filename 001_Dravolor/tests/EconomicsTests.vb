@@ -69,6 +69,7 @@ Public Class EconomicsTests
         Assert.Equal("Discounted Costs ($/ha):" & vbTab & "-5,646", Line(txt, "Discounted Costs"))
         Assert.Equal("NPV ($/ha):" & vbTab & "4,393", Line(txt, "NPV"))
         Assert.Equal("Site Value ($/ha):" & vbTab & "6,314", Line(txt, "Site Value"))
+        Assert.Equal("Administration" & vbTab & "Yearly" & vbTab & "Annually" & vbTab & "5" & vbTab & "174", Line(txt, "Administration"))
         ' At the IRR the net present value is nil.
         Dim irr As Double = CDbl(Line(txt, "IRR").Split(vbTab)(1)) / 100
         Dim cHarv() As clsHarvest = {}, cCost() As clsCost = {}
