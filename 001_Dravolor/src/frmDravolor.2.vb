@@ -126,6 +126,8 @@ Partial Public Class frmDravolor
         mnuShowEarlyStandReplacement.Checked = ShowEarlyStandReplacementIRR
 		mnuShowCalendarYear.Checked = ShowCalendarYear
         timStart.Enabled = True
+        ' Mono lays the menu and the toolbar out in two rows but sizes the panel for one.
+        ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, mnuMain.Height + tooMain.Height)
 		
 	End Sub
 	
