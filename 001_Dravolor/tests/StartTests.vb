@@ -75,7 +75,7 @@ Public Class StartTests
     Private Shared Sub WhenOpen(Of T As Form)(ByVal act As Action(Of T))
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
-                                 Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso Not TypeOf x Is frmDravolor)
+                                 Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not TypeOf x Is frmDravolor)
                                  If f IsNot Nothing Then
                                      tmr.Stop()
                                      act(f)

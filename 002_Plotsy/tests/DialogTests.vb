@@ -21,7 +21,7 @@ Public Class DialogTests
     Private Shared Sub WhenOpen(Of T As Form)(ByVal act As Action(Of T), Optional ByVal skip As Type = Nothing)
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
-                                 Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso Not x.GetType Is skip)
+                                 Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not x.GetType Is skip)
                                  If f IsNot Nothing Then
                                      tmr.Stop()
                                      act(f)

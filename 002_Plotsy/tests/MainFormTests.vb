@@ -6,7 +6,7 @@ Imports System.Reflection
 Public Class MainFormTests
 
     Private Shared Function DataFile(name As String) As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "PlotsyTests")
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "PlotsyTests" & Diagnostics.Process.GetCurrentProcess().Id)
         Directory.CreateDirectory(folder)
         For Each f As String In Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data"))
             File.Copy(f, Path.Combine(folder, Path.GetFileName(f)), True)
