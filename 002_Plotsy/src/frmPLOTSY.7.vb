@@ -173,6 +173,27 @@ Partial Public Class frmPLOTSY
 
         ofdOpenDialog.Dispose()
     End Sub
+    ''' <summary>
+    ''' Imports the clipboard text as ImportFiles imports a file: its lines are the rows, the
+    ''' first template is offered. Each paste is a new data source "Clipboard n".
+    ''' </summary>
+    Private Sub GraphFromClipboardToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GraphFromClipboardToolStripMenuItem.Click
+        Static PasteCount As Integer
+        If Clipboard.ContainsText = False Then Exit Sub
+
+        PasteCount += 1
+        cTextFile = New clsTextFile
+        cTextFile.FromClipboard = True
+        cTextFile.File = "Clipboard " & PasteCount.ToString
+        cTextFile.DataRows = Clipboard.GetText.Replace(vbCr, "").TrimEnd(CChar(vbLf)).Split(CChar(vbLf))
+        cTextFile.cTemplate = cTextTemplates(0)
+
+        Dim frm As New frmImport
+        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            lstDataSource.SelectedItem = ImportFile(Nothing, lstDataSource)
+        End If
+        frm.Dispose()
+    End Sub
 
     ''' <summary>
     ''' An active monitor is stopped and started again, so edited settings take effect. Stopping
@@ -199,6 +220,12 @@ Partial Public Class frmPLOTSY
 
     Private Sub WatchEnable(ByRef cMon As clsMonitor)
         With cMon
+            ' A folder that is not there can't be watched: told like a watch error. IsMonitoring
+            ' stays set, so the next UpdateMonitoring tries again.
+            If Directory.Exists(.Folder) = False Then
+                MessageBox.Show("Error Monitoring folder: " & .Name & vbNewLine & vbNewLine & .Folder & vbNewLine & vbNewLine & "The folder does not exist.", "Error Monitoring " & .Name, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                Exit Sub
+            End If
             'load existing file
             If .LoadExisting Then
                 Dim filenames() As String = Directory.GetFiles(cMon.Folder, cMon.Filter)
@@ -234,7 +261,7 @@ Partial Public Class frmPLOTSY
         End With
 
     End Sub
-    Private Sub WatchDisable(ByRef cMon As clsMonitor)
+    Friend Sub WatchDisable(ByRef cMon As clsMonitor)
         With cMon
             If .fsw IsNot Nothing Then
 
