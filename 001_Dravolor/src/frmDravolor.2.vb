@@ -200,7 +200,8 @@ Partial Public Class frmDravolor
             Next
         End If
         pathTIPSY = pathRoot & "TIPSY\"
-        pathPlotsyTemp &= "PLOTSY\"
+        ' Spelt as Plotsy spells its temp folder, so both meet where names keep their case.
+        pathPlotsyTemp &= "Plotsy\"
         ' The trailing backslash was already ensured above, so this gives Temp\AppNameFile\.
         ' FormClosed cleans only this folder.
         pathTemp &= AppNameFile & "\"

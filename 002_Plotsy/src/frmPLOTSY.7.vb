@@ -226,9 +226,13 @@ Partial Public Class frmPLOTSY
                 MessageBox.Show("Error Monitoring folder: " & .Name & vbNewLine & vbNewLine & .Folder & vbNewLine & vbNewLine & "The folder does not exist.", "Error Monitoring " & .Name, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                 Exit Sub
             End If
+            ' The watcher takes the folder as it is, without MONO_IOMAP, so "\" is made the
+            ' system's separator (no change on Windows). The existing files are listed from the
+            ' same folder name, so their paths match those of the watcher's events.
+            Dim folder As String = .Folder.Replace("\"c, Path.DirectorySeparatorChar)
             'load existing file
             If .LoadExisting Then
-                Dim filenames() As String = Directory.GetFiles(cMon.Folder, cMon.Filter)
+                Dim filenames() As String = Directory.GetFiles(folder, cMon.Filter)
                 For Each filename As String In filenames
                     ' Without an input template, the file is loaded directly. With one, it goes
                     ' through the template import.
@@ -241,7 +245,7 @@ Partial Public Class frmPLOTSY
             End If
 
             'setup watch object
-            .fsw = New FileSystemWatcher(cMon.Folder, cMon.Filter)
+            .fsw = New FileSystemWatcher(folder, cMon.Filter)
             ' Events are raised on the form's thread, so the handlers can touch lstDataSource and
             ' the form.
             .fsw.SynchronizingObject = Me
