@@ -61,6 +61,7 @@ Partial Class frmImport
         Me.txtRows.ScrollBars = System.Windows.Forms.ScrollBars.Both
         Me.txtRows.Size = New System.Drawing.Size(616, 250)
         Me.txtRows.TabIndex = 2
+        Me.txtRows.TabStop = False
         Me.txtRows.WordWrap = False
         '
         'lblTemplate

@@ -38,7 +38,9 @@ Partial Public Class frmImport
             End If
             lstColumns.Items.Clear()
             For Each cC As clsTextColumn In .cColumns
-                lstColumns.Items.Add(cC.Name & " (" & cC.Units & "): characters " & (cC.firstChar + 1).ToString & " to " & (cC.firstChar + cC.numbChar).ToString)
+                Dim units As String = ""
+                If cC.Units <> "" Then units = " (" & cC.Units & ")"
+                lstColumns.Items.Add(cC.Name & units & ": characters " & (cC.firstChar + 1).ToString & " to " & (cC.firstChar + cC.numbChar).ToString)
             Next
         End With
     End Sub
