@@ -126,6 +126,8 @@ Partial Public Class frmDravolor
         mnuShowEarlyStandReplacement.Checked = ShowEarlyStandReplacementIRR
 		mnuShowCalendarYear.Checked = ShowCalendarYear
         timStart.Enabled = True
+        ' Mono lays the menu and the toolbar out in two rows but sizes the panel for one.
+        ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, mnuMain.Height + tooMain.Height)
 		
 	End Sub
 	
@@ -400,7 +402,7 @@ Partial Public Class frmDravolor
 			' Only the first argument that names an existing file is loaded; later arguments are
 			' ignored. Missing files are only logged.
 			If IO.File.Exists(str) Then
-				Dim j As Integer = str.LastIndexOf("\"c)
+				Dim j As Integer = str.LastIndexOfAny({"\"c, "/"c})
 				' The project's folder becomes the user folder. The last regime in the combo is
 				' selected, and an empty combo leaves no selection.
 				pathUser = str.Substring(0, j + 1)
