@@ -173,6 +173,27 @@ Partial Public Class frmPLOTSY
 
         ofdOpenDialog.Dispose()
     End Sub
+    ''' <summary>
+    ''' Imports the clipboard text as ImportFiles imports a file: its lines are the rows, the
+    ''' first template is offered. Each paste is a new data source "Clipboard n".
+    ''' </summary>
+    Private Sub GraphFromClipboardToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles GraphFromClipboardToolStripMenuItem.Click
+        Static PasteCount As Integer
+        If Clipboard.ContainsText = False Then Exit Sub
+
+        PasteCount += 1
+        cTextFile = New clsTextFile
+        cTextFile.FromClipboard = True
+        cTextFile.File = "Clipboard " & PasteCount.ToString
+        cTextFile.DataRows = Clipboard.GetText.Replace(vbCr, "").TrimEnd(CChar(vbLf)).Split(CChar(vbLf))
+        cTextFile.cTemplate = cTextTemplates(0)
+
+        Dim frm As New frmImport
+        If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            lstDataSource.SelectedItem = ImportFile(Nothing, lstDataSource)
+        End If
+        frm.Dispose()
+    End Sub
 
     ''' <summary>
     ''' An active monitor is stopped and started again, so edited settings take effect. Stopping
@@ -199,9 +220,19 @@ Partial Public Class frmPLOTSY
 
     Private Sub WatchEnable(ByRef cMon As clsMonitor)
         With cMon
+            ' A folder that is not there can't be watched: told like a watch error. IsMonitoring
+            ' stays set, so the next UpdateMonitoring tries again.
+            If Directory.Exists(.Folder) = False Then
+                MessageBox.Show("Error Monitoring folder: " & .Name & vbNewLine & vbNewLine & .Folder & vbNewLine & vbNewLine & "The folder does not exist.", "Error Monitoring " & .Name, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                Exit Sub
+            End If
+            ' The watcher takes the folder as it is, without MONO_IOMAP, so "\" is made the
+            ' system's separator (no change on Windows). The existing files are listed from the
+            ' same folder name, so their paths match those of the watcher's events.
+            Dim folder As String = .Folder.Replace("\"c, Path.DirectorySeparatorChar)
             'load existing file
             If .LoadExisting Then
-                Dim filenames() As String = Directory.GetFiles(cMon.Folder, cMon.Filter)
+                Dim filenames() As String = Directory.GetFiles(folder, cMon.Filter)
                 For Each filename As String In filenames
                     ' Without an input template, the file is loaded directly. With one, it goes
                     ' through the template import.
@@ -214,7 +245,7 @@ Partial Public Class frmPLOTSY
             End If
 
             'setup watch object
-            .fsw = New FileSystemWatcher(cMon.Folder, cMon.Filter)
+            .fsw = New FileSystemWatcher(folder, cMon.Filter)
             ' Events are raised on the form's thread, so the handlers can touch lstDataSource and
             ' the form.
             .fsw.SynchronizingObject = Me
@@ -234,7 +265,7 @@ Partial Public Class frmPLOTSY
         End With
 
     End Sub
-    Private Sub WatchDisable(ByRef cMon As clsMonitor)
+    Friend Sub WatchDisable(ByRef cMon As clsMonitor)
         With cMon
             If .fsw IsNot Nothing Then
 
