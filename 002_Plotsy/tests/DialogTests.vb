@@ -9,6 +9,11 @@ Public Class DialogTests
     Public Sub New()
         Directory.CreateDirectory(tmp)
         If Colours.Length = 0 Then LoadStyles(AppDomain.CurrentDomain.BaseDirectory & "\", "style.txt")
+        ' The dialogs redraw the main window's default instance. One closed by another test is made
+        ' again here, from a state in which making it draws nothing.
+        glbGraphID = -1
+        ReDim pc(3)
+        Assert.NotNull(Plotsy.My.MyProject.Forms.frmPLOTSY)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
