@@ -215,6 +215,7 @@ Partial Public Class frmDravolor
         ElseIf strFileName.EndsWith(ExtFileName(7)) Then
             If File.Exists(strPath & strFileName) Then
                 LoadProject(strPath & strFileName)
+                RefreshDiscountAssumptionsList()
             Else
                 MessageBox.Show("File not found! " & strPath & strFileName)
             End If

@@ -366,8 +366,8 @@ Module modRegime
 
         sb.AppendLine("*DravolorVars")
         With rgm
-            sb.Append("GYMODEL") : sb.Append(vbTab) : sb.AppendLine(.GYModelTitle)
-            sb.Append(vbTab) : sb.AppendLine(.GYModelPath)
+            sb.Append("GYMODEL") : sb.Append(vbTab) : sb.Append(.GYModelTitle)
+            sb.Append(vbTab) : sb.Append(.GYModelPath)
             sb.Append(vbTab) : sb.AppendLine(.GYModelName)
 
             sb.Append("REGIONCODE") : sb.Append(vbTab) : sb.AppendLine(.cLocation.RegCode)
