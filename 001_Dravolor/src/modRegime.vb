@@ -152,7 +152,7 @@ Module modRegime
         If newRgm.cEconDataPreOAF.GetUpperBound(0) > -1 Then
             Dim bMultipleAge As Boolean = False
             Dim iCurAge As Integer = CInt(newRgm.cEconDataPreOAF(0).YearSinceDisturbance)
-            newEco.HarvRow = 0
+            If newEco.HarvRow = -1 Then newEco.HarvRow = 0
             For i As Integer = 1 To newRgm.cEconDataPreOAF.GetUpperBound(0)
                 If iCurAge <> CInt(newRgm.cEconDataPreOAF(i).YearSinceDisturbance) Then
                     bMultipleAge = True
@@ -460,10 +460,9 @@ Module modRegime
                     sb.Append(vbTab)
                 Next
                 sb.AppendLine()
-                ' The row count comes from cEconData, so each dVolumePreOAF needs at least as many
-                ' entries as cEconData has rows.
-                For YR As Integer = 0 To rgm.cEconData.GetUpperBound(0)
-                    sb.Append(rgm.cEconData(YR).ID)
+                ' One row per data row, as read (cEconData is empty until the regime is shown).
+                For YR As Integer = 0 To rgm.cEconDataPreOAF.GetUpperBound(0)
+                    sb.Append(rgm.cEconDataPreOAF(YR).ID)
 
                     For AT As Integer = 0 To rgm.cProductGroups(PG).cProdSpec(SP).cSubType.GetUpperBound(0)
                         sb.Append(vbTab)
