@@ -24,13 +24,13 @@ Partial Public Class frmDravolor
 #Region "Events"
 
     Private Sub ResizeForm()
-        If gPanel IsNot Nothing And bComp IsNot Nothing Then
+        If gPanel IsNot Nothing Then
             gPanel.Dispose()
-            ' The Graphics tied to the panel is recreated after a resize, and the scroll range is
-            ' recomputed from the height of the composed bitmap. Nothing happens before both
-            ' gPanel and bComp exist.
+            ' The Graphics tied to the panel is recreated after a resize (under Mono it keeps the
+            ' size it was made at), and the scroll range is recomputed from the height of the
+            ' composed bitmap once there is one.
             gPanel = System.Drawing.Graphics.FromHwnd(Me.pnlForm.Handle)
-            SetupScroll(vscAll, pnlForm, bComp.Height)
+            If bComp IsNot Nothing Then SetupScroll(vscAll, pnlForm, bComp.Height)
             Me.pnlForm.Invalidate()
         End If
     End Sub
@@ -185,8 +185,9 @@ Partial Public Class frmDravolor
         ' The input being edited before the click was saved above. After ClickForm, if
         ' edtInputDetails is still that same object, the click chose no new input, so it is
         ' cleared rather than reopening the editor FinishEdit just closed. curActivityID stays -1
-        ' when the click lands on no form.
+        ' when the click lands on no form, as below the last activity.
         curActivityID = -1
+        If y > YIndex.GetUpperBound(0) Then Exit Sub
 
         'clicked on a form
         If YIndex(y) > 0 Then
