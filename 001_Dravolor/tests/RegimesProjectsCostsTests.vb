@@ -4,6 +4,7 @@
 ''' build's bin/Dravolor, the user folder (holding the samples, as after a first run) and the temp
 ''' (drop) folder are new temp folders. Handlers are called as their menus and controls call them.
 ''' </summary>
+<Collection("Program state")>
 Public Class RegimesProjectsCostsTests
 
     Private Shared Main As frmDravolor
@@ -15,11 +16,12 @@ Public Class RegimesProjectsCostsTests
         "*Product" & vbCrLf & "Logs" & vbTab & "PL" & vbCrLf & "Link" & vbTab & "Logs" & vbCrLf & "Age" & vbTab & "Sawlog" & vbCrLf & "yrs" & vbCrLf & "40" & vbTab & "42" & vbCrLf & "80" & vbTab & "182" & vbCrLf & "*EOF"
 
     Public Sub New()
-        If Main IsNot Nothing Then
-            ProjectChanges = 0 : CompareChanges = 0
-            Main.NewProject()
-            Return
-        End If
+        If Main Is Nothing Then Start()
+        ProjectChanges = 0 : CompareChanges = 0
+        Main.NewProject()
+    End Sub
+
+    Private Shared Sub Start()
         Main = Global.Dravolor.My.MyProject.Forms.frmDravolor
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(dir, "bin", "Dravolor", "Activities.ez"))
@@ -44,7 +46,6 @@ Public Class RegimesProjectsCostsTests
         LoadActivityTemplates("Activities.txt", ActivityTemplatePath)
         ReDim cFilesZIP(-1)
         setupColHeaders3(Nothing)
-        Main.NewProject()
         Main.PopulateControls()
         DrawActivities()
     End Sub
