@@ -186,7 +186,7 @@ Partial Public Class frmPLOTSY
         tsbThemes.Enabled = ThemeButton
         ' Exactly one of the Series and Themes buttons is shown, chosen by whether a theme is
         ' defined. With no template selected, both keep their last visibility.
-        If lstGraphTemplate.SelectedIndex <> -1 Then
+        If lstGraphTemplate.SelectedIndex <> -1 AndAlso lstGraphTemplate.SelectedIndex <= Graph.GetUpperBound(0) Then
             butSeries.Visible = Graph(lstGraphTemplate.SelectedIndex).defThemeColID = -1
             butThemes.Visible = Not (Graph(lstGraphTemplate.SelectedIndex).defThemeColID = -1)
         End If
