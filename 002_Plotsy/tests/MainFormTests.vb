@@ -78,4 +78,24 @@ Public Class MainFormTests
         Assert.False(File.Exists(tmp))
     End Sub
 
+    <Fact>
+    Public Sub ScreenLayoutsShowTwoSourcesSideBySideOrOverlaid()
+        Dim frm As frmPLOTSY = ShowMain()
+        CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+        CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+        frm.lstDataSource.SetSelected(0, True)
+        frm.lstDataSource.SetSelected(1, True)
+        Try
+            frm.optVert.Checked = True
+            Assert.Equal(eDisplayMode.Vertical, curDisplayMode)
+            frm.optOverlay.Checked = True
+            Assert.Equal(eDisplayMode.Overlay, curDisplayMode)
+            Assert.True(frm.cmbOverlayMode.Enabled)
+            Assert.Equal("Line Types", frm.cmbOverlayMode.Text)
+        Finally
+            frm.optSingle.Checked = True
+            frm.Close()
+        End Try
+    End Sub
+
 End Class
