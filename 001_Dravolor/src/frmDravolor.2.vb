@@ -375,6 +375,7 @@ Partial Public Class frmDravolor
 			ReDim cECO(-1)
 			ReDim cRGM(-1)
 			ReDim cCompare(-1)
+			SelCompareID = -1
 			ReDim cDIS(-1)
 			
 			cmbRegime.Items.Clear()

@@ -325,7 +325,7 @@ Partial Public Class frmDravolor
         If ShowEarlyStandReplacementIRR Then
           Dim frmEarlyStandReplacement As New frmEarlyStandReplacement
 
-          frmEarlyStandReplacement.curComp = cCompare(existingID)
+          frmEarlyStandReplacement.curComp = cCompare(existingID).Copy
 
           frmEarlyStandReplacement.ShowCur()
           If frmEarlyStandReplacement.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -395,6 +395,7 @@ Partial Public Class frmDravolor
           Me.cmbHarvAge.SelectedIndex = selharvmode + selharvrow
         End If
       End If
+      Call CompareToReport(compareRows, compareCells, cCompare)
       Call ReportToPic(reptB, reptG, picCompare, cColor(GetColorID("ScreenColour")).C, ePage.Compare, hlMain)
     End If
 

@@ -777,6 +777,9 @@ Partial Public Class frmDravolor
                     cCompare(intCount).EcoID -= 1
                 End If
             End If
+            ' The regime an early stand replacement replaces is renumbered the same way.
+            If cCompare(intCount).eRegID = curRgmID Then cCompare(intCount).eRegID = -1 : cCompare(intCount).eEarlyStandReplacement = False
+            If cCompare(intCount).eRegID > curRgmID Then cCompare(intCount).eRegID -= 1
         Next
 
         ' Remove the null regimes
@@ -815,6 +818,8 @@ Partial Public Class frmDravolor
             curRgmID = cRGM.GetUpperBound(0)
         End If
 
+        ' Compare columns have moved, so none stays selected.
+        SelCompareID = -1
         SetCurRegime(curRgmID, True)
     End Sub
 

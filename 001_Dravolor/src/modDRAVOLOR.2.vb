@@ -471,7 +471,7 @@ Partial Module modDRAVOLOR
         End With
 
     End Function
-    Private Sub CalcRun(ByRef Eco As clsEconomics,
+    Friend Sub CalcRun(ByRef Eco As clsEconomics,
                              ByRef Rgm As clsRegime,
                              ByRef cCost() As clsCost,
                              ByRef cHarv() As clsHarvest,

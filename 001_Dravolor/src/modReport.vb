@@ -292,16 +292,4 @@ Module modReport
         End With
     End Sub
 
-    Friend Sub compareSetupRows()
-        ' declared for the build; written by the issue on the Compare page
-    End Sub
-
-    Friend Sub calcCompare()
-        ' declared for the build; written by the issue on the Compare page
-    End Sub
-
-    Friend Sub CompareToReport(ByRef rows() As clsRow, ByRef cells(,) As String, ByVal comp() As clsCompare)
-        ' declared for the build; written by the issue on the Compare page
-    End Sub
-
 End Module
