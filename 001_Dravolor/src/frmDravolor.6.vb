@@ -510,6 +510,10 @@ Partial Public Class frmDravolor
 
         ' redimension the array.
         ReDim Preserve cDIS(cDIS.GetUpperBound(0) - 1)
+        ' Compare columns on later sets move down with them; one on the removed last set takes the one before.
+        For Each c As clsCompare In cCompare
+            If c.DisID > tempID OrElse c.DisID > cDIS.GetUpperBound(0) Then c.DisID -= 1
+        Next
 
         ' Removing the last entry clamps the selection to the new last index.
         If curDisID > cDIS.GetUpperBound(0) Then
