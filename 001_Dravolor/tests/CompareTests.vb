@@ -5,6 +5,7 @@
 ''' </summary>
 <Collection("Program state")>
 Public Class CompareTests
+    Implements IDisposable
 
     Private Shared Main As frmDravolor
     Private Shared root As String
@@ -35,6 +36,11 @@ Public Class CompareTests
         Main.tabsMain.SelectedIndex = ePage.Compare
     End Sub
 
+    ' No unsaved changes are left for the next test's new project to ask about.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ProjectChanges = 0 : CompareChanges = 0
+    End Sub
+
     Private Shared Sub Handler(ByVal name As String, ByVal ParamArray args() As Object)
         Main.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, args)
     End Sub
@@ -63,7 +69,7 @@ Public Class CompareTests
     Private Shared Sub Answer(ByVal act As Action(Of Form))
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick, Sub()
-                               Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x IsNot Main AndAlso x.Visible)
+                               Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal AndAlso x.Visible)
                                If f Is Nothing Then Return
                                t.Stop()
                                act(f)

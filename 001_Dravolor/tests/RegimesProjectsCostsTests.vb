@@ -4,6 +4,7 @@
 ''' build's bin/Dravolor, the user folder (holding the samples, as after a first run) and the temp
 ''' (drop) folder are new temp folders. Handlers are called as their menus and controls call them.
 ''' </summary>
+<Collection("Program state")>
 Public Class RegimesProjectsCostsTests
 
     Private Shared Main As frmDravolor
@@ -15,8 +16,8 @@ Public Class RegimesProjectsCostsTests
         "*Product" & vbCrLf & "Logs" & vbTab & "PL" & vbCrLf & "Link" & vbTab & "Logs" & vbCrLf & "Age" & vbTab & "Sawlog" & vbCrLf & "yrs" & vbCrLf & "40" & vbTab & "42" & vbCrLf & "80" & vbTab & "182" & vbCrLf & "*EOF"
 
     Public Sub New()
+        ProjectChanges = 0 : CompareChanges = 0
         If Main IsNot Nothing Then
-            ProjectChanges = 0 : CompareChanges = 0
             Main.NewProject()
             Return
         End If
