@@ -510,6 +510,10 @@ Partial Public Class frmDravolor
 
         ' redimension the array.
         ReDim Preserve cDIS(cDIS.GetUpperBound(0) - 1)
+        ' Compare columns on later sets move down with them; one on the removed last set takes the one before.
+        For Each c As clsCompare In cCompare
+            If c.DisID > tempID OrElse c.DisID > cDIS.GetUpperBound(0) Then c.DisID -= 1
+        Next
 
         ' Removing the last entry clamps the selection to the new last index.
         If curDisID > cDIS.GetUpperBound(0) Then
@@ -777,6 +781,9 @@ Partial Public Class frmDravolor
                     cCompare(intCount).EcoID -= 1
                 End If
             End If
+            ' The regime an early stand replacement replaces is renumbered the same way.
+            If cCompare(intCount).eRegID = curRgmID Then cCompare(intCount).eRegID = -1 : cCompare(intCount).eEarlyStandReplacement = False
+            If cCompare(intCount).eRegID > curRgmID Then cCompare(intCount).eRegID -= 1
         Next
 
         ' Remove the null regimes
@@ -815,6 +822,8 @@ Partial Public Class frmDravolor
             curRgmID = cRGM.GetUpperBound(0)
         End If
 
+        ' Compare columns have moved, so none stays selected.
+        SelCompareID = -1
         SetCurRegime(curRgmID, True)
     End Sub
 
