@@ -38,7 +38,7 @@ Partial Module modDRAVOLOR
         For j = 0 To Costs.GetUpperBound(0)
             ' An annual cost falls in every year from 1 to the final harvest, as in CalcSV.
             If Costs(j).eCostType = eCostType.Annual Then
-                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountBaseYear : Next
+                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountZero : Next
             ElseIf Costs(j).PeriodToBaseYear >= 0 Then
                 fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
             End If
@@ -77,7 +77,7 @@ Partial Module modDRAVOLOR
         For j = 0 To Costs.GetUpperBound(0)
             ' An annual cost falls in every year from 1 to the final harvest, as in CalcSV.
             If Costs(j).eCostType = eCostType.Annual Then
-                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountBaseYear : Next
+                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountZero : Next
             ElseIf Costs(j).PeriodToBaseYear >= 0 Then
                 fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
             End If

@@ -55,8 +55,9 @@ Module modMath
 
     ''' <summary>
     ''' Costs are discounted from their ActYear. An annual cost falls in every year 1 to the final
-    ''' harvest, as in CalcSV and SummarizeCosts; years before the base age only count with sunk
-    ''' costs included.
+    ''' harvest, as in CalcSV and SummarizeCosts, at its undeflated amount (AddCost books it at year
+    ''' 0, sunk once the base age is past); years before the base age only count with sunk costs
+    ''' included.
     ''' </summary>
     Private Function PresentCosts(ByVal cHarv() As clsHarvest, ByVal Costs() As clsCost, ByVal cSet As clsDiscountAssumptions, ByVal rate As Double) As Double
         Dim sum As Double = 0
@@ -68,7 +69,7 @@ Module modMath
                 Case eCostType.Annual
                     Dim Period As Integer = cHarv(cHarv.GetUpperBound(0)).HarvYear
                     For p As Integer = 1 To Period
-                        If p >= baseAge Or cSet.IncludeSunkCostsBenefits Then sum += Discount(c.AmountBaseYear, p, cSet, baseAge, rate)
+                        If p >= baseAge Or cSet.IncludeSunkCostsBenefits Then sum += Discount(c.AmountZero, p, cSet, baseAge, rate)
                     Next
                 Case Else
                     sum += Discount(c.AmountBaseYear, c.ActYear, cSet, baseAge, rate)

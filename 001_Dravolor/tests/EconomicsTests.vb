@@ -169,6 +169,29 @@ Public Class EconomicsTests
     End Sub
 
     <Fact>
+    Public Sub AnnualCostCountsAfterALaterBaseAge()
+        ' Base age 20: the administration, 5 a year, still falls in years 20 to 60.
+        eco.cInfo.AgeAtBaseYear = 20
+        eco.HarvRow = 2
+        Dim npv As Func(Of Double) = Function()
+                                          CalcReport(eco, rgm, cDIS(0))
+                                          Dim cHarv() As clsHarvest = {}, cCost() As clsCost = {}
+                                          AddHarvest(cHarv, eco, rgm, 2, cDIS(0))
+                                          SetupCost(cCost, cHarv, eco, rgm, cDIS(0))
+                                          Return CalcNPV(cHarv, cCost, cDIS(0), -1)
+                                      End Function
+        Try
+            Dim withAdmin As Double = npv()
+            SetInput("ADMIN_ON", "0")
+            Dim admin As Double = Enumerable.Range(20, 41).Sum(Function(p) 5 / 1.02 ^ (p - 20))
+            Assert.Equal(admin, npv() - withAdmin, 6)
+        Finally
+            ClearInputs()
+            eco.cInfo.AgeAtBaseYear = 0
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub DiscountSetWithoutIrrIsShownAsSuch()
         ' With the yearly administration off, regeneration costs at harvest put every cost at the
         ' final harvest, so the cash flow has no negative year.
