@@ -98,4 +98,32 @@ Public Class MainFormTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub RecentFilesReopenASavedGraph()
+        Dim frm As frmPLOTSY = ShowMain()
+        Try
+            AddFileToRecent(DataFile("demo1.gph"))
+            CallPrivate(frm, "tsRecentFiles_DropDownOpening", frm.tsmRecentFiles, EventArgs.Empty)
+            frm.tsmRecentFiles.DropDownItems(0).PerformClick()
+            Dim ds As clsDataSource = CType(frm.lstDataSource.Items(0), clsDataSource)
+            Assert.Equal("demo1", Graph(ds.curGraphTemplateID).Name)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GraphOnlyDrawsTheGraphWithoutThePage()
+        Dim frm As frmPLOTSY = ShowMain()
+        Try
+            CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+            frm.chkGraphOnly.Checked = True
+            Assert.True(CL.GraphOnly)
+            frm.chkGraphOnly.Checked = False
+            Assert.False(CL.GraphOnly)
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
 End Class
