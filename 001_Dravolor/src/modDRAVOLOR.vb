@@ -35,14 +35,7 @@ Partial Module modDRAVOLOR
             ' Harvests in period 0 are skipped, but costs in period 0 are kept on the next loop.
             If cHarv(j).PeriodToBaseYear > 0 Then fv(cHarv(j).PeriodToBaseYear) += +cHarv(j).BenefitBaseYear
         Next j
-        For j = 0 To Costs.GetUpperBound(0)
-            ' An annual cost falls in every year from 1 to the final harvest, as in CalcSV.
-            If Costs(j).eCostType = eCostType.Annual Then
-                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountZero : Next
-            ElseIf Costs(j).PeriodToBaseYear >= 0 Then
-                fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
-            End If
-        Next
+        SubtractCosts(fv, cHarv, Costs)
         Dim pos As Boolean = False
         Dim neg As Boolean = False
         For k As Integer = 0 To nPeriods
@@ -61,6 +54,21 @@ Partial Module modDRAVOLOR
         End If
     End Function
 
+    ''' <summary>
+    ''' Takes the costs off the cash flow fv, indexed by the period from the base year, as CheckIRR
+    ''' and CalcIRRvb see it. An annual cost falls in every year from 1 to the final harvest, as in
+    ''' CalcSV; other costs before the base year are not placed.
+    ''' </summary>
+    Private Sub SubtractCosts(ByVal fv() As Double, ByVal cHarv() As clsHarvest, ByVal Costs() As clsCost)
+        For j = 0 To Costs.GetUpperBound(0)
+            If Costs(j).eCostType = eCostType.Annual Then
+                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountZero : Next
+            ElseIf Costs(j).PeriodToBaseYear >= 0 Then
+                fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
+            End If
+        Next
+    End Sub
+
     Friend Function CalcIRRvb(ByRef cHarv() As clsHarvest, ByRef Costs() As clsCost, cSet As clsDiscountAssumptions, Optional SiteValue As Double = 0) As Double
         Dim nPeriods As Integer = 0
         For j = 0 To cHarv.GetUpperBound(0)
@@ -74,14 +82,7 @@ Partial Module modDRAVOLOR
         For j = 0 To cHarv.GetUpperBound(0)
             If cHarv(j).PeriodToBaseYear > 0 Then fv(cHarv(j).PeriodToBaseYear) += +cHarv(j).BenefitBaseYear
         Next j
-        For j = 0 To Costs.GetUpperBound(0)
-            ' An annual cost falls in every year from 1 to the final harvest, as in CalcSV.
-            If Costs(j).eCostType = eCostType.Annual Then
-                For k As Integer = Max(0, Costs(j).PeriodToBaseYear + 1) To cHarv(cHarv.GetUpperBound(0)).PeriodToBaseYear : fv(k) -= Costs(j).AmountZero : Next
-            ElseIf Costs(j).PeriodToBaseYear >= 0 Then
-                fv(Costs(j).PeriodToBaseYear) -= Costs(j).AmountBaseYear
-            End If
-        Next
+        SubtractCosts(fv, cHarv, Costs)
         Try
             ' Financial.IRR starts from a guess of 1%. Any exception, including failure to
             ' converge, is returned as NaN.
