@@ -16,11 +16,15 @@ Public Class MainFormTests
 
     ''' <summary>Shows the main window (the default instance, as the program starts it) with its start-up timer
     ''' (command line, monitors) stopped.</summary>
-    Private Shared Function ShowMain() As frmPLOTSY
+    Friend Shared Function ShowMain() As frmPLOTSY
         ' Module state outlives a closed window in the test process; the program itself starts once.
         glbGraphID = -1
         ReDim Graph(-1)
         ReDim pc(3)
+        ' Under the test runner the program folder is the runner's, so the shipped styles and page
+        ' layout are read from the tests' own folder.
+        If Colours.Length = 0 Then LoadStyles(AppDomain.CurrentDomain.BaseDirectory & "\", "style.txt")
+        If Layouts.Length = 0 Then LoadLayout(AppDomain.CurrentDomain.BaseDirectory & "\", "Page.lay")
         Dim frm As frmPLOTSY = Plotsy.My.MyProject.Forms.frmPLOTSY
         frm.Show()
         frm.timStart.Enabled = False
@@ -28,9 +32,9 @@ Public Class MainFormTests
         Return frm
     End Function
 
-    Private Shared Sub CallPrivate(frm As frmPLOTSY, name As String, ParamArray args() As Object)
-        GetType(frmPLOTSY).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
-    End Sub
+    Friend Shared Function CallPrivate(frm As frmPLOTSY, name As String, ParamArray args() As Object) As Object
+        Return GetType(frmPLOTSY).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
+    End Function
 
     <Fact>
     Public Sub OpeningASavedGraphSelectsItsTemplateAndDrawsIt()
@@ -117,6 +121,7 @@ Public Class MainFormTests
         Dim frm As frmPLOTSY = ShowMain()
         Try
             CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+            frm.chkGraphOnly.Checked = False
             frm.chkGraphOnly.Checked = True
             Assert.True(CL.GraphOnly)
             frm.chkGraphOnly.Checked = False

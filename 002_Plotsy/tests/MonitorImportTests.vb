@@ -60,19 +60,9 @@ Public Class MonitorImportTests
     End Sub
 
     Private Shared Function ShowMain() As frmPLOTSY
-        glbGraphID = -1
-        ReDim Graph(-1)
-        ReDim pc(3)
-        Dim frm As frmPLOTSY = Plotsy.My.MyProject.Forms.frmPLOTSY
-        frm.Show()
-        frm.timStart.Enabled = False
-        Application.DoEvents()
+        Dim frm As frmPLOTSY = MainFormTests.ShowMain()
         LoadShippedTemplates()
         Return frm
-    End Function
-
-    Private Shared Function CallPrivate(frm As frmPLOTSY, name As String, ParamArray args() As Object) As Object
-        Return GetType(frmPLOTSY).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, args)
     End Function
 
     ''' <summary>
@@ -90,7 +80,7 @@ Public Class MonitorImportTests
     Public Sub ImportDataReadsAFixedWidthFileWithTheTemplateOfItsExtension()
         Dim frm As frmPLOTSY = ShowMain()
         File.WriteAllLines(tmp & "stand.txt", {"Age       Height    Volume", "        10       3.5         8", "        20       7.0        33"})
-        Dim ds() As clsDataSource = CType(CallPrivate(frm, "ImportFiles", New Object() {New String() {tmp & "stand.txt"}}), clsDataSource())
+        Dim ds() As clsDataSource = CType(MainFormTests.CallPrivate(frm, "ImportFiles", New Object() {New String() {tmp & "stand.txt"}}), clsDataSource())
         Assert.Single(ds)
         Assert.Equal("Columns", ds(0).AppType)
         Assert.Equal(1, ds(0).RowAmt)
@@ -103,7 +93,7 @@ Public Class MonitorImportTests
         Dim frm As frmPLOTSY = ShowMain()
         File.WriteAllLines(tmp & "tass1.sum", {"TASS stand summary", "Site index 30", "", "   Age   TopHt", "------------------",
                                                "    20     9.0    1700", "    30    13.5    1550"})
-        Dim ds As clsDataSource = CType(CallPrivate(frm, "ImportFiles", New Object() {New String() {tmp & "tass1.sum"}}), clsDataSource())(0)
+        Dim ds As clsDataSource = CType(MainFormTests.CallPrivate(frm, "ImportFiles", New Object() {New String() {tmp & "tass1.sum"}}), clsDataSource())(0)
         Assert.Equal("TASS", ds.AppType)
         Assert.Equal("TASS stand summary" & vbCrLf & "Site index 30" & vbCrLf, ds.Header)
         Assert.Equal(1, ds.RowAmt)
@@ -151,7 +141,7 @@ Public Class MonitorImportTests
         File.Copy(data & "DEMO-run1.tdt", pathTemp & "sent1.tdt", True)
         ReDim cMonitor(-1)
         AddTempMonitor()
-        CallPrivate(frm, "UpdateMonitoring")
+        MainFormTests.CallPrivate(frm, "UpdateMonitoring")
         Dim sources = Function() frm.lstDataSource.Items.Cast(Of clsDataSource)
         Assert.Contains(sources(), Function(d) d.Filename = "sent1.tdt" AndAlso d.cMonitor Is TempMonitor AndAlso d.RowAmt > 0)
 
@@ -164,7 +154,7 @@ Public Class MonitorImportTests
         File.Delete(pathTemp & "sent2.tdt")
         WaitFor(Function() Not sources().Contains(sent2))
         Assert.DoesNotContain(sent2, sources())
-        CallPrivate(frm, "WatchDisable", TempMonitor)
+        MainFormTests.CallPrivate(frm, "WatchDisable", TempMonitor)
         frm.Close()
     End Sub
 
@@ -173,7 +163,7 @@ Public Class MonitorImportTests
         Dim frm As frmPLOTSY = ShowMain()
         Dim cMon As New clsMonitor With {.Name = "Gone", .Folder = tmp & "missing", .IsMonitoring = True, .LoadExisting = True, .OnCreate = True}
         cMonitor = {cMon}
-        CallPrivate(frm, "UpdateMonitoring")
+        MainFormTests.CallPrivate(frm, "UpdateMonitoring")
         Assert.Null(cMon.fsw)
         Assert.True(cMon.IsMonitoring)
         frm.Close()
