@@ -390,6 +390,19 @@ Partial Module modDRAVOLOR
     End Sub
 
     ''' <summary>
+    ''' The price of a product subtype of a species: the economics' override (0 means "no
+    ''' override", so a price cannot be overridden to zero), else the catalogue value carried from
+    ''' its ValueYear to ProgramYear at the deflation rate. For example, a rate of 0.03 over 2
+    ''' years multiplies by 1.0609.
+    ''' </summary>
+    Friend Function ProductPrice(ByVal eco As clsEconomics, ByVal spec As Integer, ByVal prod As Integer, ByVal subType As Integer, ByVal cSet As clsDiscountAssumptions) As Double
+        If eco.ProductOverrides(spec, prod, subType) <> 0 Then Return eco.ProductOverrides(spec, prod, subType)
+        Dim price As Double = cProductTypes(prod).SubType(subType).Value(spec)
+        If cProductTypes(prod).ValueYear <> ProgramYear Then price *= (1.0 + cSet.DeflationRate) ^ (ProgramYear - cProductTypes(prod).ValueYear)
+        Return price
+    End Function
+
+    ''' <summary>
     ''' Row -1 adds nothing. When CTRow is given, volumes and prices come from CTRow, but timing
     ''' comes from Row.
     ''' </summary>
@@ -454,19 +467,7 @@ Partial Module modDRAVOLOR
                         If Not (rgm.cProductGroups(pgIdx).cProdSpec(j).cSubType(k).ProductTypeID = -1) And
                             Not (rgm.cProductGroups(pgIdx).cProdSpec(j).cSubType(k).SubTypeID = -1) Then
 
-                            Dim tempPrice As Double
-                            ' An override of 0 means "no override", so a price cannot be
-                            ' overridden to zero.
-                            If eco.ProductOverrides(spIndex, rgm.cProductGroups(pgIdx).cProdSpec(j).cSubType(k).ProductTypeID, rgm.cProductGroups(pgIdx).cProdSpec(j).cSubType(k).SubTypeID) = 0 Then
-                                tempPrice = cProductTypes(rgm.cProductGroups(pgIdx).cProdSpec(j).cSubType(k).ProductTypeID).SubType(rgm.cProductGroups(pgIdx).cProdSpec(j).cSubType(k).SubTypeID).Value(spIndex)
-                                ' Catalogue prices are carried from their ValueYear to
-                                ' ProgramYear. For example, a rate of 0.03 over 2 years multiplies
-                                ' by 1.0609.
-                                If Not (cProductTypes(rgm.cProductGroups(pgIdx).cProdSpec(j).cSubType(k).ProductTypeID).ValueYear = ProgramYear) Then
-                                    tempPrice *= ((1.0 + cSet.DeflationRate) ^ (ProgramYear - cProductTypes(rgm.cProductGroups(pgIdx).cProdSpec(j).cSubType(k).ProductTypeID).ValueYear))
-                                End If
-                            Else : tempPrice = eco.ProductOverrides(spIndex, .cProdSpec(j).cSubType(k).ProductTypeID, .cProdSpec(j).cSubType(k).SubTypeID)
-                            End If
+                            Dim tempPrice As Double = ProductPrice(eco, spIndex, .cProdSpec(j).cSubType(k).ProductTypeID, .cProdSpec(j).cSubType(k).SubTypeID, cSet)
                             tempPrice *= eco.ProductAdjustments(.cProdSpec(j).cSubType(k).ProductTypeID)
                             ' Harvests before the base year earn nothing in base-year terms.
                             ' BenefitZero still counts them.

@@ -212,7 +212,7 @@ Module modReport
     ''' <summary>
     ''' Writes the product values after row rw and returns the last row: the adjustment factor of
     ''' each product type, then for each harvest from the base age on its price, volume and value by
-    ''' species and product, priced as AddHarvest prices them (so each harvest's total is its
+    ''' species and product, priced by ProductPrice as AddHarvest prices them (so each harvest's total is its
     ''' undiscounted benefit). On screen the factors and prices are hot spots (cBenefitHotSpot).
     ''' </summary>
     Friend Function DrawProducts(ByRef Eco As clsEconomics, ByRef Rgm As clsRegime, ByRef cCost() As clsCost, ByRef cHarv() As clsHarvest, ByRef cSet As clsDiscountAssumptions, ByVal rw As Integer, ByVal screen As Boolean) As Integer
@@ -265,17 +265,6 @@ Module modReport
         End With
         SetRowTops()
         Return rw
-    End Function
-
-    ''' <summary>
-    ''' The price AddHarvest uses: the override, or the catalogue value carried to ProgramYear at the
-    ''' deflation rate.
-    ''' </summary>
-    Private Function ProductPrice(ByVal eco As clsEconomics, ByVal spec As Integer, ByVal prod As Integer, ByVal subType As Integer, ByVal cSet As clsDiscountAssumptions) As Double
-        If eco.ProductOverrides(spec, prod, subType) <> 0 Then Return eco.ProductOverrides(spec, prod, subType)
-        Dim price As Double = cProductTypes(prod).SubType(subType).Value(spec)
-        If cProductTypes(prod).ValueYear <> ProgramYear Then price *= (1.0 + cSet.DeflationRate) ^ (ProgramYear - cProductTypes(prod).ValueYear)
-        Return price
     End Function
 
     ''' <summary>
