@@ -88,16 +88,6 @@ Module modCompare
     End Sub
 
     ''' <summary>
-    ''' The IRR as the Report page shows it: the reason when there is none, n/c without convergence.
-    ''' </summary>
-    Private Function IRRText(ByVal cHarv() As clsHarvest, ByVal cCost() As clsCost, ByVal cSet As clsDiscountAssumptions) As String
-        Dim irr As String = CheckIRR(cHarv, cCost, cSet)
-        If irr <> "" Then Return irr
-        Dim v As Double = CalcIRRvb(cHarv, cCost, cSet, 0)
-        Return If(Double.IsNaN(v), "n/c", (v * 100).ToString("0.000"))
-    End Function
-
-    ''' <summary>
     ''' Modified IRR: benefits reinvested at the reinvestment rate to the final harvest, costs
     ''' financed at the discount rate, with a replaced stand's benefits and costs at the base year.
     ''' n/c when there are no costs or no years.

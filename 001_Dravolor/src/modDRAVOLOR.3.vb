@@ -41,7 +41,6 @@ Partial Module modDRAVOLOR
         Dim disp As String
         Dim h As Integer, BaseYr As Integer
         Dim tmpAdd As String, cnt As Integer
-        Dim irr As String, tirr As Double
 
         ' This is the calendar year at stand age zero. For example, with AgeAtBaseYear 20 it is 20
         ' years before the current year. Adding an age to it gives the calendar year shown in
@@ -70,20 +69,7 @@ Partial Module modDRAVOLOR
         repRows(rw + 10) = New clsRepRow("NPV ($/ha):" & vbTab & CalcNPV(cHarv, cCost, cSet, -1).ToString("#,0"), 200, 3, -1, tab2)
         repRows(rw + 11) = New clsRepRow("Site Value ($/ha):" & vbTab & CalcSV(cHarv, cCost, cSet, -1).ToString("#,0"), 200, 3, -1, tab2)
 
-        ' A non-empty result from CheckIRR is shown as the IRR text in place of a computed rate.
-        ' Only an empty result leads to CalcIRRvb, and a NaN from that is shown as "n/c".
-        irr = CheckIRR(cHarv, cCost, cSet)
-        If irr = "" Then
-            tirr = CalcIRRvb(cHarv, cCost, cSet, 0)
-            If Double.IsNaN(tirr) = True Then
-                repRows(rw + 12) = New clsRepRow("IRR (%):" & vbTab & "n/c", 200, 3, -1, tab2)
-            Else
-                ' The IRR is a fraction, so 0.0425 is shown as "4.250".
-                repRows(rw + 12) = New clsRepRow("IRR (%):" & vbTab & (tirr * 100).ToString("0.000"), 200, 3, -1, tab2)
-            End If
-        Else
-            repRows(rw + 12) = New clsRepRow("IRR (%):" & vbTab & irr, 200, 3, -1, tab2)
-        End If
+        repRows(rw + 12) = New clsRepRow("IRR (%):" & vbTab & IRRText(cHarv, cCost, cSet), 200, 3, -1, tab2)
 
         repRows(rw + 13) = New clsRepRow("", 200, eLine.None, -1, Nothing)
         repRows(rw + 14) = New clsRepRow("", 200, eLine.None, -1, Nothing)
@@ -155,6 +141,18 @@ Partial Module modDRAVOLOR
         rw = rw + 15
 
         Return rw
+    End Function
+
+    ''' <summary>
+    ''' The IRR as the reports show it. A non-empty result from CheckIRR is shown in place of a
+    ''' computed rate. Only an empty result leads to CalcIRRvb, and a NaN from that is shown as
+    ''' "n/c". The IRR is a fraction, so 0.0425 is shown as "4.250".
+    ''' </summary>
+    Friend Function IRRText(ByVal cHarv() As clsHarvest, ByVal cCost() As clsCost, ByVal cSet As clsDiscountAssumptions) As String
+        Dim irr As String = CheckIRR(cHarv, cCost, cSet)
+        If irr <> "" Then Return irr
+        Dim tirr As Double = CalcIRRvb(cHarv, cCost, cSet, 0)
+        Return If(Double.IsNaN(tirr), "n/c", (tirr * 100).ToString("0.000"))
     End Function
     ''' <summary>
     ''' Defines the cell styles (repCell) and column width sets (repTabs). The tab arrays built
