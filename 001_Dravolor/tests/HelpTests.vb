@@ -1,4 +1,4 @@
-Imports System.Reflection
+﻿Imports System.Reflection
 
 ''' <summary>
 ''' Issue 10: the built-in help (help.ez as the build ships it in bin/Dravolor), Send to Plotsy and
@@ -109,9 +109,14 @@ Public Class HelpTests
     <Fact>
     Public Sub PrintOfAPageDrawsIt()
         Show("Activity Costs & Product Prices")
+        ' The page goes to a bitmap through the print handler, as Mono's printing needs an installed printer.
         fHelp.prnForm.PrintController = New Printing.PreviewPrintController
-        fHelp.prnForm.Print()
-        Dim pg As Bitmap = CType(CType(fHelp.prnForm.PrintController, Printing.PreviewPrintController).GetPreviewPageInfo()(0).Image, Bitmap)
+        Dim pg As New Bitmap(850, 1100)
+        Using g As Graphics = Graphics.FromImage(pg)
+            g.Clear(Color.White)
+            Dim ev As New Printing.PrintPageEventArgs(g, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), New Printing.PageSettings)
+            GetType(frmHelp).GetMethod("prnForm_PrintPage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fHelp, {fHelp.prnForm, ev})
+        End Using
         Dim dark As Integer = 0
         For x As Integer = 0 To pg.Width \ 2 Step 2
             For y As Integer = 0 To pg.Height \ 5 Step 2
