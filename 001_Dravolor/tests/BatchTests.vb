@@ -7,7 +7,6 @@ Public Class BatchTests
 
     Private ReadOnly f As New frmBatch
     Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "dravolor-batch") & Path.DirectorySeparatorChar
-    Private ReadOnly root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..")) & Path.DirectorySeparatorChar
 
     Public Sub New()
         Dim start As New EconomicsTests()
@@ -17,8 +16,8 @@ Public Class BatchTests
         Next
         f.txtRunID.Text = "Report"
         f.LoadBatchRgm(Path.Combine(Path.GetTempPath(), "dravolor-economics") & Path.DirectorySeparatorChar, "stand.rgm", 0)
-        f.LoadBatchRgm(root & "data" & Path.DirectorySeparatorChar & "samples" & Path.DirectorySeparatorChar, "Sample.rgm", 0)
-        GetType(frmBatch).GetMethod("RefreshCheckboxes", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+        f.LoadBatchRgm(SourceRoot & "data" & Path.DirectorySeparatorChar & "samples" & Path.DirectorySeparatorChar, "Sample.rgm", 0)
+        CallPrivate(f, "RefreshCheckboxes")
         f.lstSettings.SetItemChecked(0, True)
         f.lstSettings.SetItemChecked(1, True)
         For Each key As String In {"NPV", (60).ToString("0.00")}
@@ -44,7 +43,7 @@ Public Class BatchTests
         Assert.StartsWith("001,stand.rgm,{defaults},", File.ReadAllLines(dir & "Report_Summary.csv")(2))
         Assert.Contains("Products:" & vbTab & "Lumber", File.ReadAllText(dir & "Report_012.txt"))
         ' Each summary line holds the Results page row of its choices (OAFs overridden to 1.00).
-        Dim id As Integer = LoadRgmEco(root & "data" & Path.DirectorySeparatorChar & "samples" & Path.DirectorySeparatorChar, "Sample.rgm", 0)
+        Dim id As Integer = LoadRgmEco(SourceRoot & "data" & Path.DirectorySeparatorChar & "samples" & Path.DirectorySeparatorChar, "Sample.rgm", 0)
         cECO(id).cLocation.OAF1 = 1 : cECO(id).cLocation.OAF2 = 1
         Dim lines() As String = File.ReadAllLines(dir & "Report_Summary.txt").Where(Function(l) l Like "0##" & vbTab & "*").ToArray
         Assert.Equal(12, lines.Length)

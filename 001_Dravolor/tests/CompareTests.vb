@@ -8,20 +8,11 @@ Public Class CompareTests
     Implements IDisposable
 
     Private Shared Main As frmDravolor
-    Private Shared root As String
 
     Public Sub New()
         If Main Is Nothing Then
-            root = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..")) & Path.DirectorySeparatorChar
             Main = Global.Dravolor.My.MyProject.Forms.frmDravolor
-            lblStat = Main.lblStatus
-            bDefault = New Bitmap(1000, 1000)
-            gDefault = Graphics.FromImage(bDefault)
-            SetupError()
-            LoadProducts(root & "data-src\Activities\Products.txt")
-            LoadNonForm(root & "data\Style.txt", cTable)
-            SetupStyles()
-            LoadActivityTemplates("Activities.txt", root & "data-src\Activities\")
+            LoadShipped(Main.lblStatus)
             compareSetupRows()
             setupColHeaders3(Nothing)
             Main.PopulateControls()
@@ -30,7 +21,7 @@ Public Class CompareTests
         ShowEarlyStandReplacementIRR = False
         Main.NewProject()
         Dim fix As Integer = 0
-        LoadRgmEco(root & "data\samples\", "Sample.rgm", fix)
+        LoadRgmEco(SourceRoot & "data\samples\", "Sample.rgm", fix)
         Main.UpdateDropDown()
         Main.cmbRegime.SelectedIndex = 0
         Main.tabsMain.SelectedIndex = ePage.Compare
@@ -41,18 +32,14 @@ Public Class CompareTests
         ProjectChanges = 0 : CompareChanges = 0
     End Sub
 
-    Private Shared Sub Handler(ByVal name As String, ByVal ParamArray args() As Object)
-        Main.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, args)
-    End Sub
-
     ''' <summary>Chooses a harvest age (list index: the four modes, then the ages 10 to 100) and sends it to Compare.</summary>
     Private Shared Sub Send(ByVal harvAgeIndex As Integer)
         Main.cmbHarvAge.SelectedIndex = harvAgeIndex
-        Handler("cmdCompare_Click", Main.cmdCompare, EventArgs.Empty)
+        CallPrivate(Main, "cmdCompare_Click", Main.cmdCompare, EventArgs.Empty)
     End Sub
 
     Private Shared Sub Click(ByVal x As Integer, ByVal y As Integer)
-        Handler("picCompare_MouseClick", Main.picCompare, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
+        CallPrivate(Main, "picCompare_MouseClick", Main.picCompare, New MouseEventArgs(MouseButtons.Left, 1, x, y, 0))
     End Sub
 
     ''' <summary>The Compare page as shown, one row's cells after its title.</summary>
@@ -62,19 +49,7 @@ Public Class CompareTests
     End Function
 
     Private Shared Sub Show()
-        Handler("UpdateTab", ePage.Compare, False)
-    End Sub
-
-    ''' <summary>Answers the next dialog shown (InputBox, frmEarlyStandReplacement) once it is up.</summary>
-    Private Shared Sub Answer(ByVal act As Action(Of Form))
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               Dim f As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Modal AndAlso x.Visible)
-                               If f Is Nothing Then Return
-                               t.Stop()
-                               act(f)
-                           End Sub
-        t.Start()
+        CallPrivate(Main, "UpdateTab", ePage.Compare, False)
     End Sub
 
     Private Shared Function All(ByVal c As Control) As IEnumerable(Of Control)
@@ -122,7 +97,7 @@ Public Class CompareTests
         Assert.Equal(lightorange, Main.sptMain.Panel1.BackColor)
         Dim vol() As String = Row("Merch. Volume")
         Main.txtOAF1.Text = "0.7"
-        Handler("txtOAF1_Leave", Main.txtOAF1, EventArgs.Empty)
+        CallPrivate(Main, "txtOAF1_Leave", Main.txtOAF1, EventArgs.Empty)
         Main.cmbHarvAge.SelectedIndex = 8
         Assert.Equal({"0.70", "[0.85]"}, Row("OAF 1"))
         Assert.Equal({"50.0", "60.0"}, Row("Final Harvest Age"))
@@ -135,7 +110,7 @@ Public Class CompareTests
     Public Sub BaseYearIsAskedForAndOneBeforeEstablishmentIsHarmless()
         Send(9)
         Dim npv As Double = CDbl(Row("NPV")(0))
-        Answer(Sub(f)
+        WhenOpen(Of Form)(Sub(f)
                    All(f).OfType(Of TextBox).First.Text = "-10"
                    All(f).OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
                End Sub)
@@ -153,7 +128,7 @@ Public Class CompareTests
         Dim npv As Double = CDbl(Row("NPV")(0))
         cECO(0).cInfo.AgeAtBaseYear = 60
         For Each ok As Boolean In {False, True}
-            Answer(Sub(f)
+            WhenOpen(Of Form)(Sub(f)
                        Dim d As frmEarlyStandReplacement = CType(f, frmEarlyStandReplacement)
                        d.chkESR.Checked = True
                        d.optHarvCalc.Checked = True

@@ -18,15 +18,7 @@ Public Class EconomicsTests
 
     Public Sub New()
         If eco IsNot Nothing Then Return
-        Dim root As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..")) & Path.DirectorySeparatorChar
-        lblStat = New ToolStripLabel
-        bDefault = New Bitmap(1000, 1000)
-        gDefault = Graphics.FromImage(bDefault)
-        SetupError()
-        LoadProducts(root & "data-src\Activities\Products.txt")
-        LoadNonForm(root & "data\Style.txt", cTable)
-        SetupStyles()
-        LoadActivityTemplates("Activities.txt", root & "data-src\Activities\")
+        LoadShipped(New ToolStripLabel)
         setupColHeaders3(Nothing)
         cDIS = {} : cRGM = {} : cECO = {} : cCompare = {}
         setupDiscountAssumptions()

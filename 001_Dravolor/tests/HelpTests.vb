@@ -1,6 +1,4 @@
-﻿Imports System.Reflection
-
-''' <summary>
+﻿''' <summary>
 ''' Issue 10: the built-in help (help.ez as the build ships it in bin/Dravolor), Send to Plotsy and
 ''' Return to TIPSY (the stand-in bin/TIPSY/wintipsy.exe).
 ''' </summary>
@@ -12,15 +10,7 @@ Public Class HelpTests
 
     Public Sub New()
         If main IsNot Nothing Then Return
-        Dim src As String = Path.GetFullPath(Path.Combine(bin, "..", "001_Dravolor")) & Path.DirectorySeparatorChar
-        lblStat = New ToolStripLabel
-        bDefault = New Bitmap(1000, 1000)
-        gDefault = Graphics.FromImage(bDefault)
-        SetupError()
-        LoadProducts(src & "data-src\Activities\Products.txt")
-        LoadNonForm(src & "data\Style.txt", cTable)
-        SetupStyles()
-        LoadActivityTemplates("Activities.txt", src & "data-src\Activities\")
+        LoadShipped(New ToolStripLabel)
         pathProg = bin & "Dravolor" & Path.DirectorySeparatorChar
         pathRoot = bin
         HelpPath = pathProg & "Help\"
@@ -79,7 +69,7 @@ Public Class HelpTests
         Dim spot As Rectangle = sect.cHotSpots.First(Function(s) s.DrawTextID <> -1 AndAlso sect.cDrawText(s.DrawTextID).Text = "Planting").Rect
         Dim at As New MouseEventArgs(MouseButtons.None, 0, spot.X + 2, spot.Y + 2, 0)
         For Each handler As String In {"picHelp_MouseMove", "picHelp_MouseClick"}
-            GetType(frmHelp).GetMethod(handler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fHelp, {fHelp.picHelp, at})
+            CallPrivate(fHelp, handler, fHelp.picHelp, at)
         Next
         Assert.Equal("Planting", Page)
     End Sub
@@ -115,7 +105,7 @@ Public Class HelpTests
         Using g As Graphics = Graphics.FromImage(pg)
             g.Clear(Color.White)
             Dim ev As New Printing.PrintPageEventArgs(g, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), New Printing.PageSettings)
-            GetType(frmHelp).GetMethod("prnForm_PrintPage", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(fHelp, {fHelp.prnForm, ev})
+            CallPrivate(fHelp, "prnForm_PrintPage", fHelp.prnForm, ev)
         End Using
         Dim dark As Integer = 0
         For x As Integer = 0 To pg.Width \ 2 Step 2

@@ -34,16 +34,9 @@ Public Class RegimesProjectsCostsTests
             File.Copy(f, pathUser & Path.GetFileName(f))
         Next
         File.WriteAllText(pathUser & "Second.rgm", Second)
-        lblStat = Main.lblStatus
-        bDefault = New Bitmap(1000, 1000)
-        gDefault = Graphics.FromImage(bDefault)
-        SetupError()
         LoadZIP(sDefaultActivitesFile, pathProg)
         ActivityTemplatePath = pathProg & "Activities\"
-        LoadProducts(ActivityTemplatePath & "Products.txt")
-        LoadNonForm(pathProg & "Style.txt", cTable)
-        SetupStyles()
-        LoadActivityTemplates("Activities.txt", ActivityTemplatePath)
+        LoadShipped(Main.lblStatus, pathProg & "Style.txt", ActivityTemplatePath)
         ReDim cFilesZIP(-1)
         setupColHeaders3(Nothing)
         Main.PopulateControls()
@@ -55,10 +48,6 @@ Public Class RegimesProjectsCostsTests
         Directory.CreateDirectory(d)
         Return d
     End Function
-
-    Private Shared Sub Handler(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object)
-        target.GetType.GetMethod(name, System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance).Invoke(target, args)
-    End Sub
 
     Private Shared Function Import(ByVal name As String) As Integer
         Dim fix As Integer = 0
@@ -110,7 +99,7 @@ Public Class RegimesProjectsCostsTests
     Public Sub RegimeDroppedWhileRunningIsLoaded()
         ' A growth model drops a regime with its economics (harvest at row 6 chosen by hand).
         File.WriteAllText(pathTemp & "Dropped.rgm", File.ReadAllText(pathUser & "Sample.rgm").Replace("*EOF", "*Regime" & vbCrLf & "HarvestMode=4" & vbCrLf & "HarvestRow=6" & vbCrLf & "*EOF"))
-        Handler(Main, "watchTemp_Created", Main.watchTemp, New FileSystemEventArgs(WatcherChangeTypes.Created, pathTemp, "Dropped.rgm"))
+        CallPrivate(Main, "watchTemp_Created", Main.watchTemp, New FileSystemEventArgs(WatcherChangeTypes.Created, pathTemp, "Dropped.rgm"))
 
         Assert.Equal("Dropped.rgm", Main.cmbRegime.SelectedItem.ToString)
         Assert.Equal(0, curRgmID)
@@ -150,7 +139,7 @@ Public Class RegimesProjectsCostsTests
         Dim dlg As New frmDiscountAssumptions
         dlg.ShowDiscountAssumptions(created)
         dlg.txtDiscountRate.Text = "6"
-        Handler(dlg, "txtDiscountRate_Leave", dlg, EventArgs.Empty)
+        CallPrivate(dlg, "txtDiscountRate_Leave", dlg, EventArgs.Empty)
         Assert.Equal(0.06, created.DiscountRate)
 
         Dim sb As New Text.StringBuilder
@@ -164,7 +153,7 @@ Public Class RegimesProjectsCostsTests
         Assert.Equal(2, putDiscountAssumptions(loaded))
 
         Main.RefreshDiscountAssumptionsList()
-        Handler(Main, "tsmDiscountAssumptionsRemove_Click", Nothing, EventArgs.Empty)
+        CallPrivate(Main, "tsmDiscountAssumptionsRemove_Click", Nothing, EventArgs.Empty)
         Assert.Equal(2, cDIS.Length)
         Assert.Equal(2, Main.cmbDiscountAssumptions.Items.Count)
     End Sub
@@ -179,7 +168,7 @@ Public Class RegimesProjectsCostsTests
 
         Main.cmbDistrict.SelectedIndex = Main.cmbDistrict.Items.Cast(Of clsListItem).ToList.FindIndex(Function(i) i.Key = "DNI-RWC")
         Main.txtSlope.Text = "40"
-        Handler(Main, "txtSlope_Leave", Nothing, EventArgs.Empty)
+        CallPrivate(Main, "txtSlope_Leave", Nothing, EventArgs.Empty)
         Assert.Equal("DNI", cECO(0).cLocation.DistCode)
         Assert.Equal("RWC", GetValueInfo(cECO(0), cRGM(0), "{INFO_REGCODE}"))
         Assert.Equal("40", GetValueInfo(cECO(0), cRGM(0), "{INFO_SLOPE}"))
@@ -202,7 +191,7 @@ Public Class RegimesProjectsCostsTests
         SaveProject(False)
 
         Main.NewProject()
-        Handler(Main, "RecentFile", New ToolStripMenuItem("1 " & pathUser & "Project.dvp"), EventArgs.Empty)
+        CallPrivate(Main, "RecentFile", New ToolStripMenuItem("1 " & pathUser & "Project.dvp"), EventArgs.Empty)
 
         Assert.Equal({"Sample.rgm", "Second.rgm"}, cRGM.Select(Function(r) r.filename))
         Assert.Equal("1", GetUserValue(cECO(0), cRGM(0), admin))
@@ -232,7 +221,7 @@ Public Class RegimesProjectsCostsTests
 
         Main.UpdateDropDown()
         curRgmID = 0
-        Handler(Main, "mnuRemoveRegime_Click", Nothing, EventArgs.Empty)
+        CallPrivate(Main, "mnuRemoveRegime_Click", Nothing, EventArgs.Empty)
         Assert.Single(cRGM)
         Assert.Equal(1, Main.cmbRegime.Items.Count)
     End Sub

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Microsoft.Win32
 
 ' The tests share Dravolor's module globals, its main window and its registry key, so they run one at a time.
@@ -64,25 +63,6 @@ Public Class StartTests
         End Try
         Return frm
     End Function
-
-    Private Shared Function CallPrivate(frm As frmDravolor, name As String, ParamArray args() As Object) As Object
-        Return GetType(frmDravolor).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
-    End Function
-
-    ''' <summary>
-    ''' Runs act on the next form of type T that the program shows (a dialog or message box).
-    ''' </summary>
-    Private Shared Sub WhenOpen(Of T As Form)(ByVal act As Action(Of T))
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not TypeOf x Is frmDravolor)
-                                 If f IsNot Nothing Then
-                                     tmr.Stop()
-                                     act(f)
-                                 End If
-                             End Sub
-        tmr.Start()
-    End Sub
 
     ''' <summary>
     ''' A copy of the shipped archive named Activities.ez (the official name, so no warning) in folder, with its
