@@ -179,6 +179,15 @@ Partial Public Class frmPLOTSY
         Dim ii As Integer = -1
         Dim gph As clsGraph
         Dim minVal, maxVal As Double
+        ' A data source without a graph template has no axes to share.
+        Dim withGraph() As clsDataSource = {}
+        For i = 0 To curDataSource.GetUpperBound(0)
+            If curDataSource(i).curGraphTemplateID <> -1 Then
+                ReDim Preserve withGraph(withGraph.GetUpperBound(0) + 1)
+                withGraph(withGraph.GetUpperBound(0)) = curDataSource(i)
+            End If
+        Next
+        curDataSource = withGraph
         ' Only the first data source's template decides which path is taken. Bar plots take the X
         ' range from the number of cluster series and the Y range from the cluster columns of
         ' matched records.

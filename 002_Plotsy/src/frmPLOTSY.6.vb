@@ -176,6 +176,7 @@ Partial Public Class frmPLOTSY
 
         If curDataSource.GetUpperBound(0) = -1 Then
             RefreshPagesVisible(0, eRedraw.screens)
+            EnableButtons()
             Exit Sub
         End If
 
@@ -469,6 +470,7 @@ Partial Public Class frmPLOTSY
             DataSource = GetDataSource(filename, lstDataSource, Nothing)
             LoadDataSource(DataSource)
             If DataSource IsNot Nothing Then DataSource.curGraphTemplateID = LoadGraphTemplate(filename)
+            If DataSource IsNot Nothing Then RefreshGraph(DataSource.curGraphTemplateID)
         End If
     End Sub
 

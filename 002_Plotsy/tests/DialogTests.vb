@@ -23,7 +23,7 @@ Public Class DialogTests
     ''' <summary>
     ''' Answers the next dialog of type T that the program opens with ShowDialog.
     ''' </summary>
-    Private Shared Sub WhenOpen(Of T As Form)(ByVal act As Action(Of T), Optional ByVal skip As Type = Nothing)
+    Friend Shared Sub WhenOpen(Of T As Form)(ByVal act As Action(Of T), Optional ByVal skip As Type = Nothing)
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
                                  Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso Not x.GetType Is skip)

@@ -49,12 +49,39 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub DeletingADataSourceRemovesIt()
+    Public Sub DeletingTheOnlyDataSourceRemovesItAndDisablesTheGraphCommands()
         Dim frm As frmPLOTSY = ShowMain()
         CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
         frm.tscDeleteDataSource.PerformClick()
         Assert.Equal(0, frm.lstDataSource.Items.Count)
+        Assert.False(frm.tsbNewGraphType.Enabled)
+        Assert.False(frm.tsbSaveGraph.Enabled)
         frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SameScaleSpansTheSourcesWithATemplateAndSkipsOneWithout()
+        Dim frm As frmPLOTSY = ShowMain()
+        Try
+            CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+            File.WriteAllText(DataFile("old.tdt"), "*AppType" & vbLf & "DEMO" & vbLf & "*Data" & vbLf & "0	0	0	Fd" & vbLf & "120	30	400	Fd" & vbLf)
+            CallPrivate(frm, "LoadFile", DataFile("old.tdt"))
+            ' A source of another AppType, opened as a data source, has no graph template yet.
+            File.WriteAllText(DataFile("OTHER.tcl"), "*COLUMNS" & vbLf & "0	Age	yrs" & vbLf & "1	Stems	/ha" & vbLf)
+            File.WriteAllText(DataFile("other.tdt"), "*AppType" & vbLf & "OTHER" & vbLf & "*Data" & vbLf & "10	900" & vbLf)
+            LoadDataSource(GetDataSource(DataFile("other.tdt"), frm.lstDataSource, Nothing))
+            frm.optFour.Checked = True
+            For i As Integer = 0 To 2
+                frm.lstDataSource.SetSelected(i, True)
+            Next
+            Assert.Equal(-1, CType(frm.lstDataSource.Items(2), clsDataSource).curGraphTemplateID)
+            frm.chkScale.Checked = True
+            Assert.Equal(120.0, Graph(0).Axes(0).calcMax)
+        Finally
+            frm.chkScale.Checked = False
+            frm.optSingle.Checked = True
+            frm.Close()
+        End Try
     End Sub
 
     <Fact>
@@ -103,14 +130,30 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub RecentFilesReopenASavedGraph()
+    Public Sub SavedGraphsReopenFromRecentFilesWithTheirOwnTemplates()
         Dim frm As frmPLOTSY = ShowMain()
         Try
-            AddFileToRecent(DataFile("demo1.gph"))
-            CallPrivate(frm, "tsRecentFiles_DropDownOpening", frm.tsmRecentFiles, EventArgs.Empty)
-            frm.tsmRecentFiles.DropDownItems(0).PerformClick()
-            Dim ds As clsDataSource = CType(frm.lstDataSource.Items(0), clsDataSource)
-            Assert.Equal("demo1", Graph(ds.curGraphTemplateID).Name)
+            File.Copy(DataFile("demo1.gph"), DataFile("demo2.gph"), True)
+            ' Save Graph suggests the source's name in the user folder: each graph gets a folder of its own.
+            For Each name As String In {"demo1", "demo2"}
+                pathUser = DataFile(name) & "/"
+                frm.lstDataSource.ClearSelected()
+                CallPrivate(frm, "LoadFile", DataFile(name & ".gph"))
+                DialogTests.WhenOpen(Of Form)(Sub(d) d.AcceptButton.PerformClick(), GetType(frmPLOTSY))
+                frm.tsbSaveGraph.PerformClick()
+            Next
+            For i As Integer = 0 To 1
+                CallPrivate(frm, "tsRecentFiles_DropDownOpening", frm.tsmRecentFiles, EventArgs.Empty)
+                frm.tsmRecentFiles.DropDownItems(i).PerformClick()
+            Next
+            ' The newest first: demo2's graph, then demo1's.
+            For Each i As Integer In {2, 3}
+                frm.lstDataSource.ClearSelected()
+                frm.lstDataSource.SelectedIndex = i
+                Dim ds As clsDataSource = CType(frm.lstDataSource.Items(i), clsDataSource)
+                Assert.Equal(ds.curGraphTemplateID, frm.lstGraphTemplate.SelectedIndex)
+                Assert.Equal({"demo2", "demo1"}(i - 2), Graph(ds.curGraphTemplateID).Name)
+            Next
         Finally
             frm.Close()
         End Try
