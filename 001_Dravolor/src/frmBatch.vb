@@ -306,38 +306,49 @@ Public Class frmBatch
             Exit Sub
         End If
         bQuietBatchMode = True
-        Dim ecos() As clsEconomics = If(optECOoff.Checked, {EmptyECO}, batchECO)
-        Dim prods As New List(Of clsBatchProd)
+        Dim ecos() As clsEconomics = batchECO
+        If optECOoff.Checked Then ecos = {EmptyECO}
+        Dim prods() As clsBatchProd = {}
         For Each p As clsProductType In cProductTypes
             For Each st As clsSubTypeValue In p.SubType
-                prods.Add(New clsBatchProd With {.cP = p, .cST = st})
+                ReDim Preserve prods(prods.GetUpperBound(0) + 1)
+                prods(prods.GetUpperBound(0)) = New clsBatchProd With {.cP = p, .cST = st}
             Next
         Next
-        Dim cols As New List(Of clsCol)({New clsCol("Run"), New clsCol("Regime"), New clsCol("Economics"), New clsCol("Discount Assumptions", "", "", 2000), New clsCol("Products"), New clsCol("Harvest Age")})
-        Dim rows As New List(Of Double()), n As Integer = -1
+        Dim cols() As clsCol = {New clsCol("Run"), New clsCol("Regime"), New clsCol("Economics"), New clsCol("Discount Assumptions", "", "", 2000), New clsCol("Products"), New clsCol("Harvest Age")}
+        Dim rows As Double()() = {}, n As Integer = -1
         ReDim rowBatch(5, -1)
         prgPercent.Maximum = lstRegime.Items.Count
         For r As Integer = 0 To lstRegime.Items.Count - 1
             Dim rgm As clsRegime = lstRegime.Items(r)
             lblStatus.Text = "Calculating " & rgm.filename
             lblStatus.Refresh()
-            Dim groups As New List(Of Integer)
-            If chkProdFirst.Checked Then groups.Add(0)
+            Dim groups() As Integer = {}
+            If chkProdFirst.Checked Then groups = {0}
             For Each item As clsListItem In chkProduct.CheckedItems
-                groups.Add(Array.FindIndex(rgm.cProductGroups, Function(pg) pg.Name.Equals(item.Key)))
+                ReDim Preserve groups(groups.GetUpperBound(0) + 1)
+                groups(groups.GetUpperBound(0)) = -1
+                For i As Integer = 0 To rgm.cProductGroups.GetUpperBound(0)
+                    If rgm.cProductGroups(i).Name.Equals(item.Key) Then
+                        groups(groups.GetUpperBound(0)) = i
+                        Exit For
+                    End If
+                Next
             Next
             For Each eco As clsEconomics In ecos
                 ' Defaults take the regime's base year and information, as LoadRgmEco gives them.
                 If eco Is EmptyECO Then eco.cInfo = rgm.cInfo.ShallowCopy
                 ' The location override holds for this batch only; the economics keep their own.
                 Dim own As clsLocation = eco.cLocation
-                eco.cLocation = New clsLocation With {
-                    .Slope = If(Integer.TryParse(txtSlope.Text, Nothing), CInt(txtSlope.Text), own.Slope),
-                    .OAF1 = If(Double.TryParse(txtOAF1.Text, Nothing), CDbl(txtOAF1.Text), own.OAF1),
-                    .OAF2 = If(Double.TryParse(txtOAF2.Text, Nothing), CDbl(txtOAF2.Text), own.OAF2),
-                    .BecCode = If(cmbBEC.SelectedIndex > 0, CType(cmbBEC.SelectedItem, clsListItem).Key, own.BecCode),
-                    .DistCode = If(cmbDistrict.SelectedIndex > 0, CType(cmbDistrict.SelectedItem, clsListItem).Key.Split("-"c)(0), own.DistCode),
-                    .RegCode = If(cmbDistrict.SelectedIndex > 0, CType(cmbDistrict.SelectedItem, clsListItem).Key.Split("-"c)(1), own.RegCode)}
+                eco.cLocation = New clsLocation With {.Slope = own.Slope, .OAF1 = own.OAF1, .OAF2 = own.OAF2, .BecCode = own.BecCode, .DistCode = own.DistCode, .RegCode = own.RegCode}
+                If Integer.TryParse(txtSlope.Text, Nothing) Then eco.cLocation.Slope = CInt(txtSlope.Text)
+                If Double.TryParse(txtOAF1.Text, Nothing) Then eco.cLocation.OAF1 = CDbl(txtOAF1.Text)
+                If Double.TryParse(txtOAF2.Text, Nothing) Then eco.cLocation.OAF2 = CDbl(txtOAF2.Text)
+                If cmbBEC.SelectedIndex > 0 Then eco.cLocation.BecCode = CType(cmbBEC.SelectedItem, clsListItem).Key
+                If cmbDistrict.SelectedIndex > 0 Then
+                    eco.cLocation.DistCode = CType(cmbDistrict.SelectedItem, clsListItem).Key.Split("-"c)(0)
+                    eco.cLocation.RegCode = CType(cmbDistrict.SelectedItem, clsListItem).Key.Split("-"c)(1)
+                End If
                 For Each cSet As clsDiscountAssumptions In lstSettings.CheckedItems
                     For Each g As Integer In groups
                         If g = -1 Then Continue For
@@ -359,29 +370,47 @@ Public Class frmBatch
                             For i As Integer = 0 To eco.HarvRow
                                 If rgm.cEconData(i).YearSinceDisturbance >= eco.cInfo.AgeAtBaseYear AndAlso rgm.cEconData(i).eCT <> eCTType.CT Then rc += 1
                             Next
-                            Dim vals As New List(Of Double)({0, 0, 0, 0, 0, 0})
+                            ' The six text columns come first; their places in vals stay 0.
+                            Dim vals() As Double = {0, 0, 0, 0, 0, 0}
                             For c As Integer = 0 To colResults.GetUpperBound(0)
                                 If chkActCols.Checked OrElse c < 9 OrElse c > 8 + cActSection.Length Then
-                                    vals.Add(datResults(c, rc))
-                                    If n = 0 Then cols.Add(colResults(c))
+                                    ReDim Preserve vals(vals.GetUpperBound(0) + 1)
+                                    vals(vals.GetUpperBound(0)) = datResults(c, rc)
+                                    If n = 0 Then
+                                        ReDim Preserve cols(cols.GetUpperBound(0) + 1)
+                                        cols(cols.GetUpperBound(0)) = colResults(c)
+                                    End If
                                 End If
                             Next
-                            For c As Integer = 0 To If(chkProdCols.Checked, colProducts.GetUpperBound(0), -1)
-                                vals.Add(datProducts(c, rc))
-                                If n = 0 Then cols.Add(colProducts(c))
-                            Next
-                            ' Product details: the final harvest volume of each product.
-                            For Each b As clsBatchProd In If(chkProdDetails.Checked, prods, New List(Of clsBatchProd))
-                                Dim v As Double = 0
-                                For Each ps As clsProdSpec In rgm.cProductGroups(g).cProdSpec
-                                    For Each st As clsSubType In ps.cSubType
-                                        If st.ProductTypeID <> -1 AndAlso st.SubTypeID <> -1 AndAlso cProductTypes(st.ProductTypeID).SubType(st.SubTypeID) Is b.cST Then v += st.dVolume(eco.HarvRow)
-                                    Next
+                            If chkProdCols.Checked Then
+                                For c As Integer = 0 To colProducts.GetUpperBound(0)
+                                    ReDim Preserve vals(vals.GetUpperBound(0) + 1)
+                                    vals(vals.GetUpperBound(0)) = datProducts(c, rc)
+                                    If n = 0 Then
+                                        ReDim Preserve cols(cols.GetUpperBound(0) + 1)
+                                        cols(cols.GetUpperBound(0)) = colProducts(c)
+                                    End If
                                 Next
-                                vals.Add(v)
-                                If n = 0 Then cols.Add(New clsCol(b.cP.Name & ": " & b.cST.Name, "(" & b.cP.cCategory.Units & "/ha)", b.cP.cCategory.fmtString))
-                            Next
-                            rows.Add(vals.ToArray)
+                            End If
+                            ' Product details: the final harvest volume of each product.
+                            If chkProdDetails.Checked Then
+                                For Each b As clsBatchProd In prods
+                                    Dim v As Double = 0
+                                    For Each ps As clsProdSpec In rgm.cProductGroups(g).cProdSpec
+                                        For Each st As clsSubType In ps.cSubType
+                                            If st.ProductTypeID <> -1 AndAlso st.SubTypeID <> -1 AndAlso cProductTypes(st.ProductTypeID).SubType(st.SubTypeID) Is b.cST Then v += st.dVolume(eco.HarvRow)
+                                        Next
+                                    Next
+                                    ReDim Preserve vals(vals.GetUpperBound(0) + 1)
+                                    vals(vals.GetUpperBound(0)) = v
+                                    If n = 0 Then
+                                        ReDim Preserve cols(cols.GetUpperBound(0) + 1)
+                                        cols(cols.GetUpperBound(0)) = New clsCol(b.cP.Name & ": " & b.cST.Name, "(" & b.cP.cCategory.Units & "/ha)", b.cP.cCategory.fmtString)
+                                    End If
+                                Next
+                            End If
+                            ReDim Preserve rows(n)
+                            rows(n) = vals
                             If chkReportLong.Checked Then
                                 CalcReport(eco, rgm, cSet)
                                 WriteBatchReport(txtRunID.Text & "_" & rowBatch(0, n), False)
@@ -393,8 +422,12 @@ Public Class frmBatch
             Next
             prgPercent.Value = r + 1
         Next
-        If Not chkFormatComma.Checked Then cols.ForEach(Sub(c) c.format = c.format.Replace(",", ""))
-        colBatch = cols.ToArray
+        If Not chkFormatComma.Checked Then
+            For Each c As clsCol In cols
+                c.format = c.format.Replace(",", "")
+            Next
+        End If
+        colBatch = cols
         ReDim datBatch(colBatch.GetUpperBound(0), n)
         For r As Integer = 0 To n
             For c As Integer = 0 To colBatch.GetUpperBound(0)
@@ -463,10 +496,10 @@ Public Class frmBatch
         Dim cProdGrp(-1) As String, cProdGrpi() As Integer = {}
         Dim bFill As Boolean = True
 
-        ' First pass. For each regime, count the CD entries that come before its first non-CD
-        ' entry. cgCD counts regimes, and cgCT counts regimes that have a non-CD entry after their
-        ' leading CDs. It runs before UpdateOAFs is called for regimes with an empty list, so
-        ' those regimes add nothing to cgCT.
+        ' First pass. For each regime, count the rows without a thinning (eCT none) that come
+        ' before its first thinning row (any other eCT). cgCD counts regimes, and cgCT counts
+        ' regimes that have a thinning row after those rows. It runs before UpdateOAFs is called
+        ' for regimes with an empty list, so those regimes add nothing to cgCT.
         For j As Integer = 0 To lstRegime.Items.Count - 1
             Dim Rgm As clsRegime = lstRegime.Items(j)
             cgCD += 1
@@ -479,7 +512,7 @@ Public Class frmBatch
                     Exit For
                 End If
             Next
-            ' If any regime has more than one leading CD entry, the simple Current/Post CT choice
+            ' If any regime has more than one such leading row, the simple Current/Post CT choice
             ' no longer fits, and the harvest age code list is offered instead.
             If cCT > 1 Then bFill = False
         Next

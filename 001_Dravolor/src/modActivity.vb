@@ -85,13 +85,15 @@ Module modActivity
             lines = New String() {}
             Exit Sub
         End If
-        Dim lst As New List(Of String)
+        Dim n As Integer = -1
+        lines = New String() {}
         Using sr As New IO.StreamReader(New IO.MemoryStream(data), System.Text.Encoding.UTF8, True)
             Do While sr.Peek <> -1
-                lst.Add(sr.ReadLine)
+                n += 1
+                ReDim Preserve lines(n)
+                lines(n) = sr.ReadLine
             Loop
         End Using
-        lines = lst.ToArray
     End Sub
 
     ''' <summary>

@@ -47,38 +47,54 @@ Module modCompare
                     Dim age As Integer = CInt(Math.Truncate(cRGM(.eRegID).cEconDataPreOAF(.eHarvRowID).YearSinceDisturbance + 0.00001))
                     RunWith(cECO(.eRegID), cRGM(.eRegID), cSet, .eProductID, cECO(.eRegID).cLocation.OAF1, cECO(.eRegID).cLocation.OAF2, age, eHarvAgeMode.Manual, .eHarvRowID, Double.NaN, h, k)
                     exB = h(h.GetUpperBound(0)).BenefitBaseYear
-                    exC = k.Where(Function(x) x.ActYear = h(h.GetUpperBound(0)).HarvYear AndAlso (x.eCostType = eCostType.HarvestFinal Or x.eCostType = eCostType.Manufacture)).Sum(Function(x) x.AmountBaseYear)
+                    For Each x As clsCost In k
+                        If x.ActYear = h(h.GetUpperBound(0)).HarvYear AndAlso (x.eCostType = eCostType.HarvestFinal Or x.eCostType = eCostType.Manufacture) Then exC += x.AmountBaseYear
+                    Next
                 End If
 
                 Dim cHarv() As clsHarvest = {}, cCost() As clsCost = {}
-                RunWith(eco, rgm, cSet, .ProductID, .dOAF1, .dOAF2, .iBaseYear, .HarvMode, .HarvRow, If(esr And .eOverrideSilv, .eSilvCosts, Double.NaN), cHarv, cCost)
+                Dim silv As Double = Double.NaN
+                If esr And .eOverrideSilv Then silv = .eSilvCosts
+                RunWith(eco, rgm, cSet, .ProductID, .dOAF1, .dOAF2, .iBaseYear, .HarvMode, .HarvRow, silv, cHarv, cCost)
                 Dim last As clsHarvest = cHarv(cHarv.GetUpperBound(0))
                 Dim ben As Double = CalcBenefits(cHarv, cCost, cSet) + exB, cst As Double = CalcCostsIR(cHarv, cCost, cSet) - exC
                 Dim sv As Double = CalcSV(cHarv, cCost, cSet, -1) + exB - exC, baseYear As Integer = .iBaseYear
                 Dim mirr As String = ReinvestIRRText(cHarv, cCost, cSet, exB, exC)
                 ' From here on the replaced stand's harvest counts as a cost, less its benefit, at the base year.
-                If esr Then cCost = cCost.Concat({New clsCost With {.eCostType = eCostType.HarvestFinal, .AmountBaseYear = exC - exB, .ActYear = baseYear, .PeriodToZero = baseYear}}).ToArray
+                If esr Then
+                    ReDim Preserve cCost(cCost.GetUpperBound(0) + 1)
+                    cCost(cCost.GetUpperBound(0)) = New clsCost With {.eCostType = eCostType.HarvestFinal, .AmountBaseYear = exC - exB, .ActYear = baseYear, .PeriodToZero = baseYear}
+                End If
 
-                Dim r() As String = {rgm.cProductGroups(.ProductID).Name, If(cSet.UserOverride, cSet.OverrideName, cSet.ToString), sHarvAgeDesc(.HarvMode),
-                    If(.dOAF1 = -1, "[" & rgm.cLocation.OAF1.ToString("0.00#") & "]", .dOAF1.ToString("0.00#")),
-                    If(.dOAF2 = -1, "[" & rgm.cLocation.OAF2.ToString("0.00#") & "]", .dOAF2.ToString("0.00#")),
-                    If(esr, "yes", "no"), If(esr, cRGM(.eRegID).filename, ""), If(esr, exB.ToString("#,0"), ""), If(esr, exC.ToString("#,0"), ""),
-                    If(esr And .eOverrideSilv, .eSilvCosts.ToString("#,0"), If(esr, "from regime", "")),
+                Dim r() As String = {rgm.cProductGroups(.ProductID).Name, cSet.OverrideName, sHarvAgeDesc(.HarvMode),
+                    .dOAF1.ToString("0.00#"), .dOAF2.ToString("0.00#"), "no", "", "", "", "",
                     .iBaseYear.ToString("0"), last.HarvYear.ToString("0.0"), last.MerchVolRemoved.ToString("0.0"),
                     ben.ToString("#,0"), cst.ToString("#,0"), CalcNPV(cHarv, cCost, cSet, -1).ToString("#,0"), sv.ToString("#,0"),
                     IRRText(cHarv, cCost, cSet), "", mirr}
+                If Not cSet.UserOverride Then r(1) = cSet.ToString
+                If .dOAF1 = -1 Then r(3) = "[" & rgm.cLocation.OAF1.ToString("0.00#") & "]"
+                If .dOAF2 = -1 Then r(4) = "[" & rgm.cLocation.OAF2.ToString("0.00#") & "]"
+                If esr Then
+                    r(5) = "yes" : r(6) = cRGM(.eRegID).filename : r(7) = exB.ToString("#,0") : r(8) = exC.ToString("#,0")
+                    If .eOverrideSilv Then r(9) = .eSilvCosts.ToString("#,0") Else r(9) = "from regime"
+                End If
                 ' The first column's harvests count as costs, and its costs as savings, in the others' incremental cash flow.
                 If c = 0 Then
                     harv0 = cHarv : cost0 = cCost
                 Else
-                    Dim inc As New List(Of clsCost)(cCost)
+                    ' ReDim Preserve gives inc a new array each time, so cCost itself is left as it is.
+                    Dim inc() As clsCost = cCost
                     For Each k As clsCost In cost0
-                        inc.Add(New clsCost With {.eCostType = k.eCostType, .AmountBaseYear = -k.AmountBaseYear, .PeriodToBaseYear = k.PeriodToBaseYear})
+                        ReDim Preserve inc(inc.GetUpperBound(0) + 1)
+                        inc(inc.GetUpperBound(0)) = New clsCost With {.eCostType = k.eCostType, .AmountBaseYear = -k.AmountBaseYear, .PeriodToBaseYear = k.PeriodToBaseYear}
                     Next
                     For Each h As clsHarvest In harv0
-                        If h.PeriodToBaseYear > 0 Then inc.Add(New clsCost With {.eCostType = eCostType.HarvestFinal, .AmountBaseYear = h.BenefitBaseYear, .PeriodToBaseYear = h.PeriodToBaseYear})
+                        If h.PeriodToBaseYear > 0 Then
+                            ReDim Preserve inc(inc.GetUpperBound(0) + 1)
+                            inc(inc.GetUpperBound(0)) = New clsCost With {.eCostType = eCostType.HarvestFinal, .AmountBaseYear = h.BenefitBaseYear, .PeriodToBaseYear = h.PeriodToBaseYear}
+                        End If
                     Next
-                    r(rowIncIRR) = IRRText(cHarv, inc.ToArray, cSet)
+                    r(rowIncIRR) = IRRText(cHarv, inc, cSet)
                 End If
                 For i As Integer = 0 To r.GetUpperBound(0)
                     compareCells(i, c) = r(i)
@@ -120,8 +136,22 @@ Module modCompare
         cHarv = {} : cCost = {}
         CalcRun(eco, rgm, cCost, cHarv, cSet)
         If Not Double.IsNaN(silvCosts) Then
-            cCost = cCost.Where(Function(k) k.eCostType <> eCostType.PreRegen And k.eCostType <> eCostType.PostRegen).ToArray
-            AddCost(cCost, eCostType.PreRegen, silvCosts, 0, cActSection.FirstOrDefault(Function(s) s.CostType = eCostType.PreRegen), -1, -1, cSet, eco)
+            Dim kept() As clsCost = {}
+            For Each k As clsCost In cCost
+                If k.eCostType <> eCostType.PreRegen And k.eCostType <> eCostType.PostRegen Then
+                    ReDim Preserve kept(kept.GetUpperBound(0) + 1)
+                    kept(kept.GetUpperBound(0)) = k
+                End If
+            Next
+            cCost = kept
+            Dim sect As clsActSection = Nothing
+            For Each s As clsActSection In cActSection
+                If s.CostType = eCostType.PreRegen Then
+                    sect = s
+                    Exit For
+                End If
+            Next
+            AddCost(cCost, eCostType.PreRegen, silvCosts, 0, sect, -1, -1, cSet, eco)
         End If
         eco.curProductID = sProd : eco.cLocation.OAF1 = sOAF1 : eco.cLocation.OAF2 = sOAF2 : eco.cInfo.AgeAtBaseYear = sBase
         eco.HarvMode = sMode : eco.HarvRow = sRow : eco.hrvAge = sAges
@@ -137,51 +167,69 @@ Module modCompare
     Friend Sub CompareToReport(ByRef rows() As clsRow, ByRef cells(,) As String, ByVal comp() As clsCompare)
         SetupReport()
         Dim n As Integer = comp.GetUpperBound(0)
-        Dim head As New List(Of Integer)({2500}), body As New List(Of Integer)({2500})
+        Dim head(3 * n + 3) As Integer, body(n + 1) As Integer
+        head(0) = 2500 : body(0) = 2500
         For c As Integer = 0 To n
-            head.AddRange({250, 1500, 250}) : body.Add(2000)
+            head(3 * c + 1) = 250 : head(3 * c + 2) = 1500 : head(3 * c + 3) = 250 : body(c + 1) = 2000
         Next
         ReDim Preserve repTabs(5)
-        repTabs(4) = New clsRepTabs(head.ToArray)
-        repTabs(5) = New clsRepTabs(body.ToArray)
+        repTabs(4) = New clsRepTabs(head)
+        repTabs(5) = New clsRepTabs(body)
 
-        Dim lst As New List(Of clsRepRow)
-        lst.Add(New clsRepRow("Compare", 400, 0, -1, {1}))
+        ReDim repRows(-1)
+        AddRow(New clsRepRow("Compare", 400, 0, -1, {1}))
         CompareHeaderTop = 400 : CompareHeaderHeight = 0
         CompareExistingTop = 0 : CompareBaseRowTop = 0 : CompareNonSenseTop = 0
         If n = -1 Then
-            lst.Add(New clsRepRow("Send regimes here with Send to Compare (up to five).", 200, 0, -1, {0}))
+            AddRow(New clsRepRow("Send regimes here with Send to Compare (up to five).", 200, 0, -1, {0}))
         Else
             CompareHeaderHeight = 400
-            Dim hd As New List(Of String)({"Regime"}), hc As New List(Of Integer)({4})
+            Dim hd(3 * n + 3) As String, hc(3 * n + 3) As Integer
+            hd(0) = "Regime" : hc(0) = 4
             For c As Integer = 0 To n
-                hd.AddRange({If(c > 0, "<", ""), cRGM(comp(c).RegID).filename, "x"})
-                hc.AddRange(If(c = SelCompareID, {10, 10, 10}, {5, 5, 5}))
+                hd(3 * c + 1) = "" : hd(3 * c + 2) = cRGM(comp(c).RegID).filename : hd(3 * c + 3) = "x"
+                For j As Integer = 1 To 3
+                    If c = SelCompareID Then hc(3 * c + j) = 10 Else hc(3 * c + j) = 5
+                Next
                 With comp(c)
                     .Left = (2500 + c * 2000) \ formScale
                     .Right = (2500 + (c + 1) * 2000) \ formScale
-                    .HotSpotSwitch = If(c > 0, New Rectangle(.Left, CompareHeaderTop \ formScale, 250 \ formScale, CompareHeaderHeight \ formScale), Rectangle.Empty)
+                    .HotSpotSwitch = Rectangle.Empty
+                    If c > 0 Then
+                        hd(3 * c + 1) = "<"
+                        .HotSpotSwitch = New Rectangle(.Left, CompareHeaderTop \ formScale, 250 \ formScale, CompareHeaderHeight \ formScale)
+                    End If
                     .HotSpotClose = New Rectangle(.Right - 250 \ formScale, CompareHeaderTop \ formScale, 250 \ formScale, CompareHeaderHeight \ formScale)
                 End With
             Next
-            lst.Add(New clsRepRow(hd.ToArray, CompareHeaderHeight, 4, -1, hc.ToArray))
+            AddRow(New clsRepRow(hd, CompareHeaderHeight, 4, -1, hc))
             Dim top As Integer = CompareHeaderTop + CompareHeaderHeight
             For i As Integer = 0 To rows.GetUpperBound(0)
                 If (i >= rowESR And i < rowBaseYear And Not ShowEarlyStandReplacementIRR) Or (i = rowIncIRR And Not ShowIncIRR) Or (i = rowReinvestIRR And Not ShowReinvestIRR) Then Continue For
                 If i = rowESR Or (i = rowBaseYear And Not ShowEarlyStandReplacementIRR) Then CompareExistingTop = top
                 If i = rowBaseYear Then CompareBaseRowTop = top : CompareNonSenseTop = top + 200
-                Dim t As New List(Of String)({rows(i).text}), ids As New List(Of Integer)({If(rows(i).bold = 1, 13, 6)})
+                Dim t(n + 1) As String, ids(n + 1) As Integer
+                t(0) = rows(i).text
+                If rows(i).bold = 1 Then ids(0) = 13 Else ids(0) = 6
                 For c As Integer = 0 To n
-                    t.Add(cells(i, c)) : ids.Add(If(c = SelCompareID, 10, If(rows(i).bold = 1, 12, 3)))
+                    t(c + 1) = cells(i, c)
+                    If c = SelCompareID Then
+                        ids(c + 1) = 10
+                    ElseIf rows(i).bold = 1 Then
+                        ids(c + 1) = 12
+                    Else
+                        ids(c + 1) = 3
+                    End If
                 Next
-                lst.Add(New clsRepRow(t.ToArray, 200, 5, -1, ids.ToArray))
+                AddRow(New clsRepRow(t, 200, 5, -1, ids))
                 top += 200
             Next
-            lst.Add(New clsRepRow("", 200, 0, -1, Nothing))
-            lst.Add(New clsRepRow("Click a column's heading to select it; < puts it first, x closes it. Click the base year" & If(ShowEarlyStandReplacementIRR, " or early stand replacement", "") & " to change it.", 200, 0, -1, {0}))
-            lst.Add(New clsRepRow("(All revenues and costs are in constant " & ProgramYear.ToString("0000") & " Canadian dollars)", 200, 0, -1, {0}))
+            AddRow(New clsRepRow("", 200, 0, -1, Nothing))
+            Dim hint As String = "Click a column's heading to select it; < puts it first, x closes it. Click the base year"
+            If ShowEarlyStandReplacementIRR Then hint &= " or early stand replacement"
+            AddRow(New clsRepRow(hint & " to change it.", 200, 0, -1, {0}))
+            AddRow(New clsRepRow("(All revenues and costs are in constant " & ProgramYear.ToString("0000") & " Canadian dollars)", 200, 0, -1, {0}))
         End If
-        repRows = lst.ToArray
     End Sub
 
 End Module

@@ -152,7 +152,8 @@ Partial Module modDRAVOLOR
         Dim irr As String = CheckIRR(cHarv, cCost, cSet)
         If irr <> "" Then Return irr
         Dim tirr As Double = CalcIRRvb(cHarv, cCost, cSet, 0)
-        Return If(Double.IsNaN(tirr), "n/c", (tirr * 100).ToString("0.000"))
+        If Double.IsNaN(tirr) Then Return "n/c"
+        Return (tirr * 100).ToString("0.000")
     End Function
     ''' <summary>
     ''' Defines the cell styles (repCell) and column width sets (repTabs). The tab arrays built

@@ -47,11 +47,19 @@ Module modReport
                 Dim rec As New Rectangle(tabs.Left(j) \ formScale, r.Top \ formScale, tabs.Width(j) \ formScale, r.Height \ formScale)
                 With repCell(r.RepCellID(j))
                     ' A Linear fill has no screen brush; its print colour is used.
-                    If .FillBrushID <> -1 Then g.FillRectangle(If(cBrush(.FillBrushID).B, cBrush(.FillBrushID).printB), rec)
+                    If .FillBrushID <> -1 Then
+                        Dim fill As Brush = cBrush(.FillBrushID).B
+                        If fill Is Nothing Then fill = cBrush(.FillBrushID).printB
+                        g.FillRectangle(fill, rec)
+                    End If
                     If r.Text(j) <> "" Then g.DrawString(r.Text(j), cFont(.FontID).F, cBrush(.FontBrushID).B, rec, .HAlign)
                     If .BorderPenID <> -1 Then g.DrawRectangle(cPen(.BorderPenID).P, rec)
                 End With
-                hl.AddHighlight(tabs.Left(j), r.Top, tabs.Width(j), r.Height, r.Text(j), If(j = last, eDelimiter.Row, eDelimiter.Column))
+                If j = last Then
+                    hl.AddHighlight(tabs.Left(j), r.Top, tabs.Width(j), r.Height, r.Text(j), eDelimiter.Row)
+                Else
+                    hl.AddHighlight(tabs.Left(j), r.Top, tabs.Width(j), r.Height, r.Text(j), eDelimiter.Column)
+                End If
             Next
         Next
         hl.redimHighlight()
@@ -66,13 +74,15 @@ Module modReport
     Friend Function ReportToText(ByVal csv As Boolean) As String
         SetRowTops()
         Dim sb As New System.Text.StringBuilder
+        Dim sep As String = vbTab
+        If csv Then sep = ","
         For Each r As clsRepRow In repRows
             Dim last As Integer = Math.Min(r.Text.GetUpperBound(0), repTabs(r.TabsID).Width.GetUpperBound(0))
             For j As Integer = 0 To last
                 Dim t As String = r.Text(j).Replace(vbNewLine, " ").Trim
                 If csv AndAlso (t.Contains(",") Or t.Contains("""")) Then t = """" & t.Replace("""", """""") & """"
                 sb.Append(t)
-                If j < last Then sb.Append(If(csv, ",", vbTab))
+                If j < last Then sb.Append(sep)
             Next
             sb.Append(vbNewLine)
         Next
@@ -91,9 +101,11 @@ Module modReport
         Dim header As String = "", lines As Integer = 1
         For c As Integer = 0 To cols.GetUpperBound(0)
             widths(c) = cols(c).Width
-            Dim h As String = cols(c).Name & If(cols(c).Units <> "", vbCrLf & cols(c).Units, "")
+            Dim h As String = cols(c).Name
+            If cols(c).Units <> "" Then h &= vbCrLf & cols(c).Units
             lines = Math.Max(lines, h.Split(vbLf).Length)
-            header &= If(c > 0, vbTab, "") & h
+            If c > 0 Then header &= vbTab
+            header &= h
         Next
         ReDim Preserve repTabs(repTabs.GetUpperBound(0) + 1)
         repTabs(repTabs.GetUpperBound(0)) = New clsRepTabs(widths)
@@ -117,7 +129,11 @@ Module modReport
                     cells(c) = dat(c, r).ToString(cols(c).format)
                 End If
             Next
-            AddRow(New clsRepRow(cells, 200, tabID, -1, If(r = highlightRow, {13, 12}, {6, 3})))
+            If r = highlightRow Then
+                AddRow(New clsRepRow(cells, 200, tabID, -1, {13, 12}))
+            Else
+                AddRow(New clsRepRow(cells, 200, tabID, -1, {6, 3}))
+            End If
         Next
         AddRow(New clsRepRow("", 200, 0, -1, Nothing))
         For Each n As String In notes
@@ -126,7 +142,7 @@ Module modReport
         SetRowTops()
     End Sub
 
-    Private Sub AddRow(ByVal r As clsRepRow)
+    Friend Sub AddRow(ByVal r As clsRepRow)
         ReDim Preserve repRows(repRows.GetUpperBound(0) + 1)
         repRows(repRows.GetUpperBound(0)) = r
     End Sub
@@ -185,13 +201,19 @@ Module modReport
             "CT Volume", "(m³/ha)", "0.0", "MAI", "(m³/ha/yr)", "0.00", "PAI", "(m³/ha/yr)", "0.00"})
         headers2 = ToHeaders({"Discounted Benefits", "($/ha)", "#,0", "Discounted Costs", "($/ha)", "#,0", "NPV", "($/ha)", "#,0",
             "SV", "($/ha)", "#,0", "IRR*", "(%)", "0.00", "Benefit/Cost Ratio", "", "0.00"})
-        Dim prod As New List(Of String)
-        For Each cat As clsProductCategory In cProductCategory
-            prod.AddRange({cat.Name & " Volume", "(" & cat.Units & "/ha)", cat.fmtString})
+        Dim tail() As String = {"Total Harvest Benefits", "($/ha)", "#,0", "Lumber Recovery", "(bf/m³)", "0.0",
+            "Average Full Costs", "($/m³)", "0.00", "Manufacturing Cost", "($/MBF)", "0.00"}
+        Dim n As Integer = 3 * cProductCategory.Length
+        Dim prod(n + tail.GetUpperBound(0)) As String
+        For i As Integer = 0 To cProductCategory.GetUpperBound(0)
+            prod(3 * i) = cProductCategory(i).Name & " Volume"
+            prod(3 * i + 1) = "(" & cProductCategory(i).Units & "/ha)"
+            prod(3 * i + 2) = cProductCategory(i).fmtString
         Next
-        prod.AddRange({"Total Harvest Benefits", "($/ha)", "#,0", "Lumber Recovery", "(bf/m³)", "0.0",
-            "Average Full Costs", "($/m³)", "0.00", "Manufacturing Cost", "($/MBF)", "0.00"})
-        headersProducts = ToHeaders(prod.ToArray)
+        For i As Integer = 0 To tail.GetUpperBound(0)
+            prod(n + i) = tail(i)
+        Next
+        headersProducts = ToHeaders(prod)
         headersBasic = ToHeaders({"Age", "(yrs)", "0", "Calendar Year", "", "0", "Height", "(m)", "0.0", "Gross Volume", "(m³/ha)", "0.0",
             "Merch. Volume", "(m³/ha)", "0.0", "Gross Volume/Tree", "(m³)", "0.000", "Merch. Volume/Tree", "(m³)", "0.000",
             "Gross Stems", "(/ha)", "0", "Merch. Stems", "(/ha)", "0", "LRF", "", "0.00"})
@@ -216,13 +238,22 @@ Module modReport
     ''' undiscounted benefit). On screen the factors and prices are hot spots (cBenefitHotSpot).
     ''' </summary>
     Friend Function DrawProducts(ByRef Eco As clsEconomics, ByRef Rgm As clsRegime, ByRef cCost() As clsCost, ByRef cHarv() As clsHarvest, ByRef cSet As clsDiscountAssumptions, ByVal rw As Integer, ByVal screen As Boolean) As Integer
-        Dim hot As Integer = If(screen, 11, 3)
+        Dim hot As Integer = 3
+        If screen Then hot = 11
         If screen Then ReDim cBenefitHotSpot(-1)
         With Rgm.cProductGroups(Eco.curProductID)
-            Dim types As New List(Of Integer)
+            Dim types() As Integer = {}
             For Each ps As clsProdSpec In .cProdSpec
                 For Each st As clsSubType In ps.cSubType
-                    If st.ProductTypeID <> -1 AndAlso Not types.Contains(st.ProductTypeID) Then types.Add(st.ProductTypeID)
+                    If st.ProductTypeID = -1 Then Continue For
+                    Dim listed As Boolean = False
+                    For Each t As Integer In types
+                        If t = st.ProductTypeID Then listed = True
+                    Next
+                    If Not listed Then
+                        ReDim Preserve types(types.GetUpperBound(0) + 1)
+                        types(types.GetUpperBound(0)) = st.ProductTypeID
+                    End If
                 Next
             Next
 
@@ -239,9 +270,12 @@ Module modReport
             Dim grand As Double = 0
             For h As Integer = 0 To cHarv.GetUpperBound(0)
                 If cHarv(h).PeriodToBaseYear < 0 Then Continue For
-                Dim hrvRow As Integer = If(cHarv(h).rowCTRemoval <> -1, cHarv(h).rowCTRemoval, cHarv(h).rowCur)
+                Dim hrvRow As Integer = cHarv(h).rowCur
+                If cHarv(h).rowCTRemoval <> -1 Then hrvRow = cHarv(h).rowCTRemoval
                 Dim inc As Double = (1.0 + cSet.RealPriceInc) ^ Math.Min(cSet.RealIncDuration, cHarv(h).PeriodToBaseYear)
-                Dim title As String = If(h = cHarv.GetUpperBound(0), "Final Harvest", "Commercial Thin") & " (" & cHarv(h).HarvYear.ToString("0.0") & " yrs)"
+                Dim title As String = "Commercial Thin"
+                If h = cHarv.GetUpperBound(0) Then title = "Final Harvest"
+                title &= " (" & cHarv(h).HarvYear.ToString("0.0") & " yrs)"
                 rw += 1 : repRows(rw) = New clsRepRow(title & vbTab & "Product" & vbTab & "Price" & vbCrLf & "($/unit)" & vbTab & "Volume" & vbCrLf & "(units/ha)" & vbTab & "Value" & vbCrLf & "($/ha)", 400, 1, -1, {4, 5})
                 Dim total As Double = 0
                 For Each ps As clsProdSpec In .cProdSpec
@@ -250,7 +284,8 @@ Module modReport
                         Dim price As Double = ProductPrice(Eco, ps.SpeciesID, st.ProductTypeID, st.SubTypeID, cSet)
                         Dim value As Double = price * Eco.ProductAdjustments(st.ProductTypeID) * inc * st.dVolume(hrvRow)
                         total += value
-                        Dim cell As Integer = If(screen And Eco.ProductOverrides(ps.SpeciesID, st.ProductTypeID, st.SubTypeID) <> 0, 10, hot)
+                        Dim cell As Integer = hot
+                        If screen And Eco.ProductOverrides(ps.SpeciesID, st.ProductTypeID, st.SubTypeID) <> 0 Then cell = 10
                         rw += 1 : repRows(rw) = New clsRepRow(cSpecies(ps.SpeciesID).name & vbTab & st.ProductType & ": " & st.SubType & " (" & st.ProductCategory.Units & ")" & vbTab &
                             price.ToString("0.00") & vbTab & st.dVolume(hrvRow).ToString(st.ProductCategory.fmtString) & vbTab & value.ToString("#,0"), 200, 1, -1, {6, 6, cell, 3})
                         If screen Then AddHotSpot(rw, 2, st.ProductTypeID, ps.SpeciesID, st.SubTypeID)

@@ -59,37 +59,49 @@ Module modTemplate
         Next
     End Sub
 
+    ' The input RightClickMenu was opened on, for the menu's Click handlers.
+    Private mnuEco As clsEconomics, mnuRgm As clsRegime, mnuGid As Integer, mnuActID As Integer, mnuPnl As Panel
+
     ''' <summary>
     ''' The menu of a Costs sheet input (right click, from ClickForm, which has set the edit state):
     ''' back to the value before the last change, or to the regime's value or the form's default.
     ''' Either is a new value of the economics, so it is saved with the project.
     ''' </summary>
     Friend Sub RightClickMenu(ByVal pnl As Panel, ByVal x As Integer, ByVal y As Integer)
-        Dim eco As clsEconomics = cECO(curEcoID)
-        Dim rgm As clsRegime = cRGM(curRgmID)
-        Dim gid As Integer = edtGlobalID
-        Dim ActID As Integer = curActivityID
-        Dim fld As Integer = eco.iFieldIndex(gid)
+        mnuEco = cECO(curEcoID)
+        mnuRgm = cRGM(curRgmID)
+        mnuGid = edtGlobalID
+        mnuActID = curActivityID
+        mnuPnl = pnl
+        Dim fld As Integer = mnuEco.iFieldIndex(mnuGid)
         Dim cms As New ContextMenuStrip
         Dim mnuUndo As ToolStripItem = cms.Items.Add("Undo")
         Dim mnuDefault As ToolStripItem = cms.Items.Add("Default value")
-        mnuUndo.Enabled = fld <> -1 AndAlso eco.cUserField(fld).prvFieldID <> -1
+        mnuUndo.Enabled = fld <> -1 AndAlso mnuEco.cUserField(fld).prvFieldID <> -1
         mnuDefault.Enabled = fld <> -1
         If mnuUndo.Enabled Then
-            Dim prv As clsUserField = eco.cUserField(eco.cUserField(fld).prvFieldID)
+            ' The value to go back to travels in the item's Tag.
+            Dim prv As clsUserField = mnuEco.cUserField(mnuEco.cUserField(fld).prvFieldID)
             mnuUndo.Text = "Undo (" & prv.Value & ")"
-            AddHandler mnuUndo.Click, Sub() SetMenuValue(eco, rgm, gid, ActID, prv.Value, prv.Desc, pnl)
+            mnuUndo.Tag = prv
+            AddHandler mnuUndo.Click, AddressOf mnuUndo_Click
         End If
-        AddHandler mnuDefault.Click,
-            Sub()
-                If rgm.iFieldIndex(gid) <> -1 Then
-                    SetMenuValue(eco, rgm, gid, ActID, rgm.cUserField(rgm.iFieldIndex(gid)).Value, rgm.cUserField(rgm.iFieldIndex(gid)).Desc, pnl)
-                Else
-                    Dim vid As clsVarID = GlobalVars(gid).VarID(0)
-                    SetMenuValue(eco, rgm, gid, ActID, cForm(vid.FormID).cSect(vid.SectID).cDrawInp(vid.DrawInpID).DefaultVal, "", pnl)
-                End If
-            End Sub
+        AddHandler mnuDefault.Click, AddressOf mnuDefault_Click
         cms.Show(pnl, New Point(x + formXoffset, y + formYoffset))
+    End Sub
+
+    Private Sub mnuUndo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim prv As clsUserField = CType(sender, ToolStripItem).Tag
+        SetMenuValue(mnuEco, mnuRgm, mnuGid, mnuActID, prv.Value, prv.Desc, mnuPnl)
+    End Sub
+
+    Private Sub mnuDefault_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        If mnuRgm.iFieldIndex(mnuGid) <> -1 Then
+            SetMenuValue(mnuEco, mnuRgm, mnuGid, mnuActID, mnuRgm.cUserField(mnuRgm.iFieldIndex(mnuGid)).Value, mnuRgm.cUserField(mnuRgm.iFieldIndex(mnuGid)).Desc, mnuPnl)
+        Else
+            Dim vid As clsVarID = GlobalVars(mnuGid).VarID(0)
+            SetMenuValue(mnuEco, mnuRgm, mnuGid, mnuActID, cForm(vid.FormID).cSect(vid.SectID).cDrawInp(vid.DrawInpID).DefaultVal, "", mnuPnl)
+        End If
     End Sub
 
     Private Sub SetMenuValue(ByVal eco As clsEconomics, ByVal rgm As clsRegime, ByVal gid As Integer, ByVal ActID As Integer, ByVal Value As String, ByVal Desc As String, ByVal pnl As Panel)
@@ -117,12 +129,24 @@ Module modTemplate
     ''' </summary>
     Friend Function GetValueInfo(ByVal eco As clsEconomics, ByVal rgm As clsRegime, ByVal Name As String) As String
         Select Case Name.Trim("{"c, "}"c).Substring(5)
-            Case "REGCODE" : Return If(eco.cLocation.RegCode <> "", eco.cLocation.RegCode, rgm.cLocation.RegCode)
-            Case "DISTCODE" : Return If(eco.cLocation.DistCode <> "", eco.cLocation.DistCode, rgm.cLocation.DistCode)
-            Case "BEC" : Return If(eco.cLocation.BecCode <> "", eco.cLocation.BecCode, rgm.cLocation.BecCode)
-            Case "SLOPE" : Return If(eco.cLocation.Slope <> -1, eco.cLocation.Slope, rgm.cLocation.Slope).ToString
-            Case "OAF1" : Return If(eco.cLocation.OAF1 <> -1, eco.cLocation.OAF1, rgm.cLocation.OAF1).ToString
-            Case "OAF2" : Return If(eco.cLocation.OAF2 <> -1, eco.cLocation.OAF2, rgm.cLocation.OAF2).ToString
+            Case "REGCODE"
+                If eco.cLocation.RegCode <> "" Then Return eco.cLocation.RegCode
+                Return rgm.cLocation.RegCode
+            Case "DISTCODE"
+                If eco.cLocation.DistCode <> "" Then Return eco.cLocation.DistCode
+                Return rgm.cLocation.DistCode
+            Case "BEC"
+                If eco.cLocation.BecCode <> "" Then Return eco.cLocation.BecCode
+                Return rgm.cLocation.BecCode
+            Case "SLOPE"
+                If eco.cLocation.Slope <> -1 Then Return eco.cLocation.Slope.ToString
+                Return rgm.cLocation.Slope.ToString
+            Case "OAF1"
+                If eco.cLocation.OAF1 <> -1 Then Return eco.cLocation.OAF1.ToString
+                Return rgm.cLocation.OAF1.ToString
+            Case "OAF2"
+                If eco.cLocation.OAF2 <> -1 Then Return eco.cLocation.OAF2.ToString
+                Return rgm.cLocation.OAF2.ToString
             Case "AGE" : Return eco.cInfo.AgeAtBaseYear.ToString
         End Select
         AddMsg("Variable not found: " & Name, eMsgTyp.warn)
