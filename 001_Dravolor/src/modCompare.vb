@@ -180,9 +180,7 @@ Module modCompare
         AddRow(New clsRepRow("Compare", 400, 0, -1, {1}))
         CompareHeaderTop = 400 : CompareHeaderHeight = 0
         CompareExistingTop = 0 : CompareBaseRowTop = 0 : CompareNonSenseTop = 0
-        If n = -1 Then
-            AddRow(New clsRepRow("Send regimes here with Send to Compare (up to five).", 200, 0, -1, {0}))
-        Else
+        If n > -1 Then
             CompareHeaderHeight = 400
             Dim hd(3 * n + 3) As String, hc(3 * n + 3) As Integer
             hd(0) = "Regime" : hc(0) = 4
@@ -225,9 +223,6 @@ Module modCompare
                 top += 200
             Next
             AddRow(New clsRepRow("", 200, 0, -1, Nothing))
-            Dim hint As String = "Click a column's heading to select it; < puts it first, x closes it. Click the base year"
-            If ShowEarlyStandReplacementIRR Then hint &= " or early stand replacement"
-            AddRow(New clsRepRow(hint & " to change it.", 200, 0, -1, {0}))
             AddRow(New clsRepRow("(All revenues and costs are in constant " & ProgramYear.ToString("0000") & " Canadian dollars)", 200, 0, -1, {0}))
         End If
     End Sub

@@ -552,7 +552,6 @@ Partial Module modDRAVOLOR
                 Case "ProductID" : .ProductID = CInt(parms(0))
                 Case "OAF1" : .dOAF1 = CDbl(parms(0))
                 Case "OAF2" : .dOAF2 = CDbl(parms(0))
-                Case "BaseYear" : .iBaseYear = CInt(parms(0))
                 Case "StandReplacement"
                     .eEarlyStandReplacement = False
                     ' Only "1", "2", "T" and "TRUE" turn this on. "2" also sets eOverrideHarv,

@@ -702,7 +702,6 @@ Module modRegime
                     sb.AppendLine("ProductID=" & .ProductID.ToString("0"))
                     sb.AppendLine("OAF1=" & .dOAF1.ToString)
                     sb.AppendLine("OAF2=" & .dOAF2.ToString)
-                    sb.AppendLine("BaseYear=" & .iBaseYear.ToString("0"))
                     sb.AppendLine("StandReplacement=" & .eEarlyStandReplacement.ToString)
                     sb.AppendLine("StandReplacementRegID=" & .eRegID.ToString("0"))
                     sb.AppendLine("StandReplacementProdID=" & .eProductID.ToString("0"))

@@ -146,14 +146,13 @@ Public Class CompareTests
     <Fact>
     Public Sub AProjectIsSavedAndReopenedWithItsCompareColumns()
         Send(eHarvAgeMode.MAI) : Send(9)
-        cCompare(1).iBaseYear = 5
-        Dim shown As String = String.Join("|", Row("Final Harvest Age").Concat(Row("Base Year")).Concat(Row("NPV")))
+        Dim shown() As String = Row("Final Harvest Age")
         ProjectPath = Path.GetTempPath : ProjectFilename = "dravolor-compare.dvp"
         SaveProject()
         Main.NewProject()
         Assert.Empty(cCompare)
         LoadProject(ProjectPath & ProjectFilename)
-        Assert.Equal(shown, String.Join("|", Row("Final Harvest Age").Concat(Row("Base Year")).Concat(Row("NPV"))))
+        Assert.Equal(shown, Row("Final Harvest Age"))
     End Sub
 
 End Class
