@@ -40,7 +40,15 @@ Partial Public Class frmColumns
         If cmbGroup.SelectedIndex = -1 Then Exit Sub
         Dim grp As typColGroup = DirectCast(cmbGroup.SelectedItem, typColGroup)
         Dim ids() As Integer = grp.ColID
-        If grp.useTIPSYCustomColumns Then ids = Enumerable.Range(0, curDataSource(0).ColImported.Length).Where(Function(i) curDataSource(0).ColImported(i) > 0).ToArray
+        If grp.useTIPSYCustomColumns Then
+            ReDim ids(-1)
+            For i As Integer = 0 To curDataSource(0).ColImported.GetUpperBound(0)
+                If curDataSource(0).ColImported(i) > 0 Then
+                    ReDim Preserve ids(ids.GetUpperBound(0) + 1)
+                    ids(ids.GetUpperBound(0)) = i
+                End If
+            Next
+        End If
         lstUnSelected.Sorted = chkSort.Checked
         For Each id As Integer In ids
             Dim col As typCol = AppInfo(colGraph.AppTypeID).Col(id)
@@ -61,14 +69,18 @@ Partial Public Class frmColumns
     ''' Chosen items are appended to the selection, so the series keep the order they were added in.
     ''' </summary>
     Private Sub cmdAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdAdd.Click, lstUnSelected.DoubleClick
-        For Each itm As Object In lstUnSelected.SelectedItems.Cast(Of Object).ToArray
+        Dim itms(lstUnSelected.SelectedItems.Count - 1) As Object
+        lstUnSelected.SelectedItems.CopyTo(itms, 0)
+        For Each itm As Object In itms
             lstSelected.Items.Add(itm)
         Next
         ShowList()
     End Sub
 
     Private Sub cmdRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRemove.Click, lstSelected.DoubleClick
-        For Each itm As Object In lstSelected.SelectedItems.Cast(Of Object).ToArray
+        Dim itms(lstSelected.SelectedItems.Count - 1) As Object
+        lstSelected.SelectedItems.CopyTo(itms, 0)
+        For Each itm As Object In itms
             lstSelected.Items.Remove(itm)
         Next
         ShowList()

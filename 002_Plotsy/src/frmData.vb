@@ -18,27 +18,33 @@ Partial Public Class frmData
             For Each s As String In .RunInfo
                 txtHeader.AppendText(s.Replace("|", ": ") & nl)
             Next
-            Dim cols As New List(Of Integer)
+            Dim cols() As Integer = {}
             For i As Integer = 0 To .Data.GetUpperBound(0)
                 If .ColImported(i) > 0 Then
-                    cols.Add(i)
+                    ReDim Preserve cols(cols.GetUpperBound(0) + 1)
+                    cols(cols.GetUpperBound(0)) = i
                     With AppInfo(.AppTypeID).Col(i)
-                        grdData.Columns.Add("col" & i.ToString, .name & If(.units = "", "", " (" & .units & ")"))
+                        If .units = "" Then
+                            grdData.Columns.Add("col" & i.ToString, .name)
+                        Else
+                            grdData.Columns.Add("col" & i.ToString, .name & " (" & .units & ")")
+                        End If
                     End With
                 End If
             Next i
             For j As Integer = 0 To .Data.GetUpperBound(1)
-                Dim row As New List(Of String)
-                For Each i As Integer In cols
+                Dim row(cols.GetUpperBound(0)) As String
+                For c As Integer = 0 To cols.GetUpperBound(0)
+                    Dim i As Integer = cols(c)
                     If .Data(i, j) = BADVAL Then
-                        row.Add("--")
+                        row(c) = "--"
                     ElseIf AppInfo(.AppTypeID).Lookup(i).FieldType = eFieldType.lookup Then
-                        row.Add(AppInfo(.AppTypeID).Lookup(i).Words(Convert.ToInt32(.Data(i, j))))
+                        row(c) = AppInfo(.AppTypeID).Lookup(i).Words(Convert.ToInt32(.Data(i, j)))
                     Else
-                        row.Add(.Data(i, j).ToString)
+                        row(c) = .Data(i, j).ToString
                     End If
                 Next
-                grdData.Rows.Add(row.ToArray)
+                grdData.Rows.Add(row)
             Next j
         End With
     End Sub

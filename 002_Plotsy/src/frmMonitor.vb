@@ -7,8 +7,8 @@ Partial Public Class frmMonitor
     ''' edtMonitor(i) is the copy shown as row i of lstMonitor, orgMonitor(i) the monitor it came
     ''' from, or Nothing for one added here.
     ''' </summary>
-    Dim edtMonitor As New List(Of clsMonitor)
-    Dim orgMonitor As New List(Of clsMonitor)
+    Dim edtMonitor() As clsMonitor = {}
+    Dim orgMonitor() As clsMonitor = {}
     ''' <summary>
     ''' True while the fields are filled from a monitor, so their change events write nothing back.
     ''' </summary>
@@ -27,12 +27,18 @@ Partial Public Class frmMonitor
             If cMon Is TempMonitor Then Continue For
             Dim cEdt As New clsMonitor
             CopyMonitor(cMon, cEdt)
-            edtMonitor.Add(cEdt)
-            orgMonitor.Add(cMon)
-            lstMonitor.Items.Add(cEdt.Name)
+            AddRow(cEdt, cMon)
         Next
         If lstMonitor.Items.Count > 0 Then lstMonitor.SelectedIndex = 0
         ShowMonitor()
+    End Sub
+
+    Private Sub AddRow(ByVal cEdt As clsMonitor, ByVal cOrg As clsMonitor)
+        ReDim Preserve edtMonitor(edtMonitor.GetUpperBound(0) + 1)
+        ReDim Preserve orgMonitor(orgMonitor.GetUpperBound(0) + 1)
+        edtMonitor(edtMonitor.GetUpperBound(0)) = cEdt
+        orgMonitor(orgMonitor.GetUpperBound(0)) = cOrg
+        lstMonitor.Items.Add(cEdt.Name)
     End Sub
 
     ''' <summary>
@@ -124,7 +130,7 @@ Partial Public Class frmMonitor
     Private Sub butAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butAdd.Click
         Dim cEdt As New clsMonitor
         With cEdt
-            .Name = "Monitor " & (edtMonitor.Count + 1).ToString
+            .Name = "Monitor " & (edtMonitor.Length + 1).ToString
             .Folder = pathUser
             .IsMonitoring = True
             .LoadExisting = True
@@ -134,9 +140,7 @@ Partial Public Class frmMonitor
             .OnDelete = True
             .eAutoSelected = eSelectionMode.addToSelection
         End With
-        edtMonitor.Add(cEdt)
-        orgMonitor.Add(Nothing)
-        lstMonitor.Items.Add(cEdt.Name)
+        AddRow(cEdt, Nothing)
         lstMonitor.SelectedIndex = lstMonitor.Items.Count - 1
         txtName.Focus()
     End Sub
@@ -144,8 +148,13 @@ Partial Public Class frmMonitor
     Private Sub butDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butDelete.Click
         Dim i As Integer = lstMonitor.SelectedIndex
         If i < 0 Then Exit Sub
-        edtMonitor.RemoveAt(i)
-        orgMonitor.RemoveAt(i)
+        ' The rows after i move up one.
+        For j As Integer = i To edtMonitor.GetUpperBound(0) - 1
+            edtMonitor(j) = edtMonitor(j + 1)
+            orgMonitor(j) = orgMonitor(j + 1)
+        Next
+        ReDim Preserve edtMonitor(edtMonitor.GetUpperBound(0) - 1)
+        ReDim Preserve orgMonitor(orgMonitor.GetUpperBound(0) - 1)
         Updating = True
         lstMonitor.Items.RemoveAt(i)
         If lstMonitor.Items.Count > 0 Then lstMonitor.SelectedIndex = Math.Min(i, lstMonitor.Items.Count - 1)
@@ -165,22 +174,24 @@ Partial Public Class frmMonitor
     ''' edited settings, and the caller restarts the watchers (UpdateMonitoring).
     ''' </summary>
     Private Sub cmdOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOk.Click
-        Dim newMonitor As New List(Of clsMonitor)
+        Dim newMonitor() As clsMonitor = {}
         For Each cMon As clsMonitor In cMonitor
             If cMon Is TempMonitor Then
-                newMonitor.Add(cMon)
-            ElseIf orgMonitor.Contains(cMon) = False Then
+                ReDim Preserve newMonitor(newMonitor.GetUpperBound(0) + 1)
+                newMonitor(newMonitor.GetUpperBound(0)) = cMon
+            ElseIf Array.IndexOf(orgMonitor, cMon) = -1 Then
                 frmPLOTSY.WatchDisable(cMon)
             End If
         Next
-        For i As Integer = 0 To edtMonitor.Count - 1
+        For i As Integer = 0 To edtMonitor.GetUpperBound(0)
+            ReDim Preserve newMonitor(newMonitor.GetUpperBound(0) + 1)
             If orgMonitor(i) Is Nothing Then
-                newMonitor.Add(edtMonitor(i))
+                newMonitor(newMonitor.GetUpperBound(0)) = edtMonitor(i)
             Else
                 CopyMonitor(edtMonitor(i), orgMonitor(i))
-                newMonitor.Add(orgMonitor(i))
+                newMonitor(newMonitor.GetUpperBound(0)) = orgMonitor(i)
             End If
         Next
-        cMonitor = newMonitor.ToArray
+        cMonitor = newMonitor
     End Sub
 End Class

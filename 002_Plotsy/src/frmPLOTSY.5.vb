@@ -504,7 +504,11 @@ Partial Public Class frmPLOTSY
         ' Mono lays the menu and the toolbar out in two rows but sizes the panel for one, and moves
         ' the toolbar's later buttons into an overflow that it never shows.
         ToolStripContainer1.TopToolStripPanel.MinimumSize = New Size(0, mnuMain.Height + mnuToolStrip.Height)
-        mnuToolStrip.Width = mnuToolStrip.Items.Cast(Of ToolStripItem).Sum(Function(i) i.Width + i.Margin.Horizontal) + mnuToolStrip.GripRectangle.Right + mnuToolStrip.Padding.Horizontal
+        Dim ToolStripWidth As Integer = mnuToolStrip.GripRectangle.Right + mnuToolStrip.Padding.Horizontal
+        For Each tsItem As ToolStripItem In mnuToolStrip.Items
+            ToolStripWidth += tsItem.Width + tsItem.Margin.Horizontal
+        Next
+        mnuToolStrip.Width = ToolStripWidth
 
     End Sub
 

@@ -18,9 +18,15 @@ Partial Public Class frmStyle
     ''' DrawItemLineStyle index the arrays by row.
     ''' </summary>
     Private Sub frmStyle_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        lstColours.Items.AddRange(Colours.Cast(Of Object).ToArray)
-        lstFonts.Items.AddRange(Fonts.Cast(Of Object).ToArray)
-        lstLineStyles.Items.AddRange(LineStyle.Cast(Of Object).ToArray)
+        For i As Integer = 0 To Colours.GetUpperBound(0)
+            lstColours.Items.Add(Colours(i))
+        Next
+        For i As Integer = 0 To Fonts.GetUpperBound(0)
+            lstFonts.Items.Add(Fonts(i))
+        Next
+        For i As Integer = 0 To LineStyle.GetUpperBound(0)
+            lstLineStyles.Items.Add(LineStyle(i))
+        Next
     End Sub
 
     Private Sub lstColours_DrawItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs) Handles lstColours.DrawItem

@@ -37,9 +37,9 @@ Module modMonitor
     End Class
 
     ''' <summary>
-    ''' Dravolor writes name.tdt and its .tcl into %TEMP%\PLOTSY\, then brings Plotsy to the front or
-    ''' starts it. Files already there are loaded at the start, new ones when they are written, and
-    ''' the new one is selected.
+    ''' Dravolor writes name.tdt and its .tcl into pathTemp, the temp folder's Appname folder
+    ''' (%TEMP%\Plotsy\), then brings Plotsy to the front or starts it. Files already there are loaded
+    ''' at the start, new ones when they are written, and the new one is selected.
     ''' </summary>
     Friend Sub AddTempMonitor()
         TempMonitor = New clsMonitor
