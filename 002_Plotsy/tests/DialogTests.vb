@@ -38,12 +38,16 @@ Public Class DialogTests
     ''' <summary>
     ''' A run of the TEST app type: Age, Height, Volume, Species (words) and Stems.
     ''' </summary>
-    Private Function LoadRun() As clsDataSource
+    Private Function WriteRun() As String
         File.WriteAllText(tmp & "TEST.tcl", "*COLUMNS" & vbLf & "0	Age	yrs" & vbLf & "1	Height	m" & vbLf & "2	Volume	m3/ha" & vbLf &
                           "3	Species" & vbLf & "4	Stems	/ha" & vbLf & "*GROUPS" & vbLf & "All	0-4	1" & vbLf)
         File.WriteAllText(tmp & "run.tdt", "*AppType" & vbLf & "TEST" & vbLf & "*Run" & vbLf & "Site : Creek" & vbLf & "*Header" & vbLf & "Test run" & vbLf &
                           "*Data" & vbLf & "10	5	10	Pine	1850" & vbLf & "10	6	20	Fir	1800" & vbLf & "20	9	40	Pine	--" & vbLf)
-        Dim ds As clsDataSource = GetDataSource(tmp & "run.tdt", New ListBox, Nothing)
+        Return tmp & "run.tdt"
+    End Function
+
+    Private Function LoadRun() As clsDataSource
+        Dim ds As clsDataSource = GetDataSource(WriteRun(), New ListBox, Nothing)
         LoadDataSource(ds)
         Return ds
     End Function
@@ -53,22 +57,6 @@ Public Class DialogTests
         SetGraphDefaults(glbGraphID, 0, 3)
         Return glbGraphID
     End Function
-
-    <Fact>
-    Public Sub InputBoxGivesTheTypedNameAndCancelKeepsTheOld()
-        Dim val As String = "old", cancelled As Boolean = False
-        WhenOpen(Of frmInput)(Sub(f)
-                                  f.txtText.Text = "Stand A"
-                                  f.cmdOk.PerformClick()
-                              End Sub)
-        gInputBox("Rename Data Source", "Enter a new name:", val, cancelled)
-        Assert.Equal("Stand A", val)
-        Assert.False(cancelled)
-        WhenOpen(Of frmInput)(Sub(f) f.cmdCancel.PerformClick())
-        gInputBox("Rename Data Source", "Enter a new name:", val, cancelled)
-        Assert.Equal("Stand A", val)
-        Assert.True(cancelled)
-    End Sub
 
     <Fact>
     Public Sub ExportAsciiWritesTabAndCommaFiles()
@@ -147,32 +135,57 @@ Public Class DialogTests
 
     <Fact>
     Public Sub DataViewShowsRunInfoAndTheColumnsWithWords()
-        Using f As New frmData
-            f.curDataSource = LoadRun()
-            f.ShowRunData()
-            Assert.Contains("Site: Creek", f.txtHeader.Text)
-            Assert.Equal("Species", f.grdData.Columns(3).HeaderText)
-            Assert.Equal("Fir", f.grdData.Rows(1).Cells(3).Value)
-            Assert.Equal("--", f.grdData.Rows(2).Cells(4).Value)
-        End Using
+        Dim frm As frmPLOTSY = MainFormTests.ShowMain()
+        Try
+            ' The run has no graph yet: its column chooser is cancelled.
+            WhenOpen(Of frmColumns)(Sub(f) f.cmdCancel.PerformClick())
+            MainFormTests.CallPrivate(frm, "LoadFile", WriteRun())
+            frm.tsmViewDataSource.PerformClick()
+            Using f As frmData = Application.OpenForms.OfType(Of frmData).Single
+                Assert.Contains("Site: Creek", f.txtHeader.Text)
+                Assert.Equal("Species", f.grdData.Columns(3).HeaderText)
+                Assert.Equal("Fir", f.grdData.Rows(1).Cells(3).Value)
+                Assert.Equal("--", f.grdData.Rows(2).Cells(4).Value)
+            End Using
+        Finally
+            frm.Close()
+        End Try
     End Sub
 
     <Fact>
-    Public Sub StyleEditorSavesAChangedLineTypeAndCancelRestores()
+    Public Sub EditStylesAppliesAChangedFontAndLineTypeSavesThemOnOkAndCancelRestores()
+        Dim frm As frmPLOTSY = MainFormTests.ShowMain()
+        Dim keep As String = pathProg, keepFonts() As typFont = DirectCast(Fonts.Clone, typFont()), keepLines() As typLineStyle = DirectCast(LineStyle.Clone, typLineStyle())
+        Dim fnt As Integer = LookupFontID("Title"), line As Integer = LookupLineStyleID("Line1")
         pathProg = tmp
-        Dim i As Integer = LookupLineStyleID("Line1")
-        For Each ok As Boolean In {True, False}
-            WhenOpen(Of frmStyle)(Sub(f)
-                                      f.lstLineStyles.SelectedIndex = i
-                                      f.cmbLineType.SelectedIndex = If(ok, 1, 2)
-                                      If ok Then f.cmdOk.PerformClick() Else f.cmdCancel.PerformClick()
-                                  End Sub)
-            Using f As New frmStyle
-                f.ShowDialog()
-            End Using
-        Next
-        Assert.Contains("Line1	Dash,", File.ReadAllText(tmp & "style.txt"))
-        Assert.Equal("Dash", LineStyle(i).LineTypename)
+        Try
+            For Each ok As Boolean In {False, True}
+                WhenOpen(Of frmStyle)(Sub(f)
+                                          f.lstLineStyles.SelectedIndex = line
+                                          f.cmbLineType.SelectedIndex = 1
+                                          ' The font dialog: size 20.
+                                          WhenOpen(Of Form)(Sub(d)
+                                                                d.Controls.OfType(Of ListBox).First(Function(l) l.Items.Contains("20")).SelectedItem = "20"
+                                                                d.AcceptButton.PerformClick()
+                                                            End Sub, GetType(frmStyle))
+                                          f.lstFonts.SelectedIndex = fnt
+                                          MainFormTests.CallPrivate(f, "lstFonts_DoubleClick", f.lstFonts, EventArgs.Empty)
+                                          If ok Then f.cmdOk.PerformClick() Else f.cmdCancel.PerformClick()
+                                      End Sub)
+                frm.tsmEditStyles.PerformClick()
+                Assert.Equal(If(ok, 20, keepFonts(fnt).fnt.Size), Fonts(fnt).fnt.Size)
+                Assert.Equal(If(ok, "Dash", keepLines(line).LineTypename), LineStyle(line).LineTypename)
+                Assert.Equal(ok, File.Exists(tmp & "style.txt"))
+            Next
+            Dim saved As String = File.ReadAllText(tmp & "style.txt")
+            Assert.Contains("Line1	Dash,", saved)
+            Assert.Matches("Title	[^,]+,20", saved)
+        Finally
+            pathProg = keep
+            Fonts = keepFonts
+            LineStyle = keepLines
+            frm.Close()
+        End Try
     End Sub
 
     <Fact>

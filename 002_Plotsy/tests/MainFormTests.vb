@@ -32,8 +32,8 @@ Public Class MainFormTests
         Return frm
     End Function
 
-    Friend Shared Function CallPrivate(frm As frmPLOTSY, name As String, ParamArray args() As Object) As Object
-        Return GetType(frmPLOTSY).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
+    Friend Shared Function CallPrivate(frm As Form, name As String, ParamArray args() As Object) As Object
+        Return frm.GetType.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, args)
     End Function
 
     <Fact>
@@ -154,6 +154,60 @@ Public Class MainFormTests
                 Assert.Equal(ds.curGraphTemplateID, frm.lstGraphTemplate.SelectedIndex)
                 Assert.Equal({"demo2", "demo1"}(i - 2), Graph(ds.curGraphTemplateID).Name)
             Next
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportGraphWritesThePngChosenInTheDialog()
+        Dim frm As frmPLOTSY = ShowMain()
+        Try
+            CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+            pathUser = DataFile("export") & "/"
+            Directory.CreateDirectory(pathUser)
+            DialogTests.WhenOpen(Of Form)(Sub(d)
+                                              d.Controls.OfType(Of ComboBox).First(Function(c) c.Items.Contains("W3C Portable Network Graphics (PNG)")).SelectedIndex = 2
+                                              d.AcceptButton.PerformClick()
+                                          End Sub, GetType(frmPLOTSY))
+            frm.tsmExportGraph.PerformClick()
+            Using png As Image = Image.FromFile(pathUser & "demo1.png")
+                Assert.Equal(Imaging.ImageFormat.Png, png.RawFormat)
+                Assert.Equal(pc(0).bt.Size, png.Size)
+            End Using
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CopyPutsTheGraphOnTheClipboardAsAnImage()
+        Dim frm As frmPLOTSY = ShowMain()
+        Try
+            CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+            Clipboard.SetText("before")
+            frm.tsmCopy.PerformClick()
+            ' Under Mono on X the clipboard offers an image but gives none back to the process that put it there.
+            Assert.True(Clipboard.ContainsImage())
+        Finally
+            frm.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RenameDataSourceFromTheMenuShowsTheTypedNameAndCancelKeepsIt()
+        Dim frm As frmPLOTSY = ShowMain()
+        Try
+            CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
+            For Each ok As Boolean In {True, False}
+                DialogTests.WhenOpen(Of frmInput)(Sub(f)
+                                                      f.txtText.Text = If(ok, "Stand A", "Stand B")
+                                                      If ok Then f.cmdOk.PerformClick() Else f.cmdCancel.PerformClick()
+                                                  End Sub)
+                frm.tscRenameDataSourceDescription.PerformClick()
+            Next
+            Assert.Equal("Stand A", frm.lstDataSource.GetItemText(frm.lstDataSource.Items(0)))
+            Assert.Equal("Stand A - Plotsy", frm.Text)
         Finally
             frm.Close()
         End Try

@@ -8,10 +8,12 @@ Public Class MonitorImportTests
     Private ReadOnly tmp As String = Path.Combine(Path.GetTempPath, "plotsy-monitor-" & Guid.NewGuid.ToString("N")) & "/"
     Private ReadOnly answer As New Timer With {.Interval = 50}
     Private finished As Boolean
+    ''' <summary>The template the import dialog is set to before OK; "" keeps the one it offers.</summary>
+    Private importAs As String = ""
 
     ''' <summary>
     ''' Answers the dialogs the jobs open from a timer that runs inside their modal loops: OK on the
-    ''' import dialog, the last column on the column chooser (a new data source without a graph
+    ''' import dialog (set to importAs first), the last column on the column chooser (a new data source without a graph
     ''' opens it), Cancel on message boxes.
     ''' </summary>
     Public Sub New()
@@ -28,6 +30,7 @@ Public Class MonitorImportTests
                                     End If
                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
                                         If TypeOf f Is frmImport Then
+                                            If importAs <> "" Then CType(f, frmImport).cmbTemplate.SelectedItem = importAs
                                             CType(f, frmImport).cmdOk.PerformClick()
                                         ElseIf TypeOf f Is frmColumns Then
                                             With CType(f, frmColumns)
@@ -116,21 +119,62 @@ Public Class MonitorImportTests
     End Sub
 
     <Fact>
-    Public Sub MonitorsAreSavedAndReadBackWithoutTheTempMonitor()
-        ReDim cMonitor(-1)
-        AddTempMonitor()
-        Dim cMon As New clsMonitor With {.Name = "Runs", .Folder = tmp, .Filter = "*.sum", .IsMonitoring = True, .OnRename = True,
-                                         .cInputTemplate = cTextTemplates.First(Function(t) t.TemplateName = "TASS"),
-                                         .eAutoSelected = eSelectionMode.addToSelection}
-        cMonitor = {cMonitor(0), cMon}
-        SaveMonitor(tmp, "monitor.dat")
-        ReDim cMonitor(-1)
-        LoadMonitor(tmp, "monitor.dat")
-        Dim back As clsMonitor = Assert.Single(cMonitor)
-        Assert.Equal({"Runs", tmp, "*.sum"}, {back.Name, back.Folder, back.Filter})
-        Assert.Equal({True, False, False, True, False}, {back.IsMonitoring, back.OnCreate, back.OnDelete, back.OnRename, back.BringToFront})
-        Assert.Same(cMon.cInputTemplate, back.cInputTemplate)
-        Assert.Equal(eSelectionMode.addToSelection, back.eAutoSelected)
+    Public Sub ImportDataReadsTheFileWithTheTemplateChosenInTheImportDialog()
+        Dim frm As frmPLOTSY = ShowMain()
+        ' A TASS table in a .txt file, whose extension offers the Columns template.
+        File.WriteAllLines(tmp & "tass.txt", {"TASS stand summary", "", "   Age   TopHt", "------------------", "    20     9.0    1700", "    30    13.5    1550"})
+        importAs = "TASS"
+        DialogTests.WhenOpen(Of Form)(Sub(d)
+                                          d.ActiveControl.Text = tmp & "tass.txt"
+                                          d.AcceptButton.PerformClick()
+                                      End Sub, GetType(frmPLOTSY))
+        frm.tsmImportData.PerformClick()
+        Dim ds As clsDataSource = Assert.Single(frm.lstDataSource.Items.Cast(Of clsDataSource))
+        Assert.Equal("TASS", ds.AppType)
+        Assert.Equal({30.0, 13.5, 1550.0}, {ds.Data(0, 1), ds.Data(1, 1), ds.Data(2, 1)})
+        frm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AMonitorAddedInTheDialogLoadsANewFileAndIsThereAgainAtTheNextStart()
+        Dim frm As frmPLOTSY = ShowMain()
+        Dim keep() As clsMonitor = cMonitor, dat As String = pathUser & "monitor.dat"
+        Dim keepDat As String = If(File.Exists(dat), File.ReadAllText(dat), Nothing)
+        Dim data As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data") & "/"
+        File.Copy(data & "DEMO.tcl", tmp & "DEMO.tcl")
+        Dim sources = Function(f As frmPLOTSY) f.lstDataSource.Items.Cast(Of clsDataSource)
+        Try
+            ReDim cMonitor(-1)
+            DialogTests.WhenOpen(Of frmMonitor)(Sub(f)
+                                                    f.butAdd.PerformClick()
+                                                    f.txtName.Text = "Runs"
+                                                    f.txtFolder.Text = tmp
+                                                    f.cmdOk.PerformClick()
+                                                End Sub)
+            frm.tsmMonitorFolder.PerformClick()
+            File.Copy(data & "DEMO-run1.tdt", tmp & "run1.tdt")
+            WaitFor(Function() sources(frm).Any(Function(d) d.Filename = "run1.tdt"))
+            Assert.Equal("Runs", Assert.Single(sources(frm)).cMonitor.Name)
+            ' The watcher would outlive the closed window in the test process.
+            frm.WatchDisable(cMonitor(0))
+            frm.Close()
+
+            ' The program starts again, without files on its command line.
+            ReDim cMonitor(-1)
+            frm = ShowMain()
+            GetType(ApplicationServices.ConsoleApplicationBase).GetProperty("InternalCommandLine", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Plotsy.My.MyProject.Application, New ObjectModel.ReadOnlyCollection(Of String)({}))
+            MainFormTests.CallPrivate(frm, "timStart_Tick", frm.timStart, EventArgs.Empty)
+            Dim back As clsMonitor = Assert.Single(cMonitor, Function(m) m IsNot TempMonitor)
+            Assert.Equal({"Runs", tmp}, {back.Name, back.Folder})
+            Assert.Contains(sources(frm), Function(d) d.Filename = "run1.tdt" AndAlso d.cMonitor Is back)
+        Finally
+            For Each m As clsMonitor In cMonitor
+                frm.WatchDisable(m)
+            Next
+            cMonitor = keep
+            If keepDat Is Nothing Then File.Delete(dat) Else File.WriteAllText(dat, keepDat)
+            frm.Close()
+        End Try
     End Sub
 
     <Fact>
