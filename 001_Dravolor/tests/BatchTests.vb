@@ -57,6 +57,27 @@ Public Class BatchTests
     End Sub
 
     <Fact>
+    Public Sub PrintPreviewShortReportShowsTheBatchSummary()
+        f.cmbReportType.SelectedItem = "txt"
+        f.cmdBatch.PerformClick()
+        ' The run is renamed before its preview.
+        f.txtRunID.Text = "Preview"
+        Dim doc As Printing.PrintDocument = Nothing
+        WhenOpen(Of PrintPreviewDialog)(Sub(d)
+                                            doc = d.Document
+                                            ' Without a printer the preview, once drawn, says "No printers are installed." in a box of its own.
+                                            For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x IsNot d).ToArray
+                                                box.Close()
+                                            Next
+                                            d.Close()
+                                        End Sub)
+        f.cmdPreview.PerformClick()
+        Assert.Same(Global.Dravolor.My.MyProject.Forms.frmDravolor.prnTable, doc)
+        Assert.Equal("Batch", doc.DocumentName)
+        Assert.Equal(File.ReadAllText(dir & "Report_Summary.txt").Replace("Report - Batch", "Preview - Batch"), ReportToText(False))
+    End Sub
+
+    <Fact>
     Public Sub FolderThatDoesNotExistWritesNothing()
         f.txtPath.Text = dir & "missing"
         f.cmdBatch.PerformClick()

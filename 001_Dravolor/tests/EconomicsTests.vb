@@ -1,5 +1,6 @@
 ''' <summary>
-''' Issue 7: economics, the Benefits, Results, Report and Sensitivity pages, copy, save and print.
+''' Issue 7: economics, the Benefits, Results, Report and Sensitivity pages, copy, save, print and
+''' Send to Plotsy.
 ''' The program's start-up steps load the shipped styles and activities, then a small regime:
 ''' one stand, Douglas-fir and redcedar logs, harvest ages 40 to 70.
 ''' </summary>
@@ -45,6 +46,17 @@ Public Class EconomicsTests
 
     Private Shared Function Line(ByVal text As String, ByVal start As String) As String
         Return text.Split({vbCrLf}, StringSplitOptions.None).First(Function(l) l.StartsWith(start))
+    End Function
+
+    ''' <summary>
+    ''' The main window showing a page of the stand, as a click on the page's tab shows it.
+    ''' </summary>
+    Private Shared Function ShowPage(ByVal page As ePage) As frmDravolor
+        cRGM = {rgm} : cECO = {eco}
+        curRgmID = 0 : curEcoID = 0 : curDisID = 0
+        Dim main As frmDravolor = Global.Dravolor.My.MyProject.Forms.frmDravolor
+        CallPrivate(main, "tabsMain_Selected", main.tabsMain, New TabControlEventArgs(Nothing, page, TabControlAction.Selected))
+        Return main
     End Function
 
     ' Hand check at age 60, 2%: benefits 32,940 (FD 290 x 80 + 70 x 22, CW 70 x 110 + 20 x 25)
@@ -103,6 +115,31 @@ Public Class EconomicsTests
     End Sub
 
     <Fact>
+    Public Sub BenefitsPriceClickedOnThePageIsOverriddenInItsDialog()
+        Dim main As frmDravolor = ShowPage(ePage.Benefits)
+        ' The Douglas-fir sawlog price on the page, 80 $/m³, is set to 100.
+        Dim spot As clsBenefitHotSpot = cBenefitHotSpot.First(Function(s) s.SpecID <> -1 AndAlso cSpecies(s.SpecID).code = "FD" AndAlso s.SubTypeID = 0)
+        Dim at As New MouseEventArgs(MouseButtons.Left, 1, spot.rect.X + spot.rect.Width \ 2, spot.rect.Y + spot.rect.Height \ 2, 0)
+        Dim listed As String = ""
+        WhenOpen(Of frmProductOverride)(Sub(f)
+                                            listed = f.lblMOFrate.Text
+                                            f.txtRate.Text = "100"
+                                            f.cmdOverride.PerformClick()
+                                        End Sub)
+        Try
+            For Each handler As String In {"picBenefits_MouseMove", "picBenefits_MouseClick"}
+                CallPrivate(main, handler, main.picBenefits, at)
+            Next
+            Assert.Equal("80.00", listed)
+            Dim txt As String = ReportToText(False)
+            Assert.Equal("Douglas-fir" & vbTab & "Logs: Sawlog (m³)" & vbTab & "100.00" & vbTab & "290.0" & vbTab & "29,000", Line(txt, "Douglas-fir" & vbTab & "Logs: Sawlog"))
+            Assert.Equal("Total Undiscounted Benefits ($/ha):" & vbTab & "38,740", Line(txt, "Total Undiscounted"))
+        Finally
+            eco.ProductOverrides(spot.SpecID, spot.ProdID, spot.SubTypeID) = 0
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SensitivityPageShowsEachMode()
         CalcSensitivity(eco, rgm, cDIS(0))
         For Each m As eSensitivityMode In {eSensitivityMode.SV, eSensitivityMode.NPV, eSensitivityMode.IRR}
@@ -119,6 +156,29 @@ Public Class EconomicsTests
                 Case eSensitivityMode.NPV : Assert.Equal("4,393", row(2))
                 Case eSensitivityMode.IRR : Assert.Equal("4.07", row(2))
             End Select
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SendToPlotsyWritesThePageShownForPlotsy()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "dravolor-economics") & Path.DirectorySeparatorChar
+        pathPlotsyTemp = dir & "Plotsy" & Path.DirectorySeparatorChar
+        ' No Plotsy2\Plotsy.exe under the root: the program notes that Plotsy is not found and starts nothing.
+        pathRoot = dir
+        For Each page As ePage In {ePage.Results, ePage.Sensitivity}
+            If Directory.Exists(pathPlotsyTemp) Then Directory.Delete(pathPlotsyTemp, True)
+            Directory.CreateDirectory(pathPlotsyTemp)
+            Dim main As frmDravolor = ShowPage(page)
+            Dim shown() As String = Line(ReportToText(False), "60" & vbTab).Split(vbTab)
+            main.tsbPlotsy.PerformClick()
+            Dim tdt() As String = File.ReadAllLines(pathPlotsyTemp & "stand.tdt")
+            Assert.True(File.Exists(pathPlotsyTemp & tdt(1) & ".tcl"))
+            ' Each figure of the page's 60-year row is among the 60-year values written, at the page's decimals.
+            Dim written() As String = tdt.First(Function(l) l.StartsWith("60" & vbTab)).Split(vbTab)
+            For Each cell As String In shown.Skip(1)
+                Dim decimals As Integer = If(cell.Contains("."), cell.Length - cell.IndexOf(".") - 1, 0)
+                Assert.Contains(cell, written.Select(Function(v) CDbl(v).ToString("N" & decimals)))
+            Next
         Next
     End Sub
 

@@ -1,6 +1,6 @@
 ﻿''' <summary>
-''' Issue 10: the built-in help (help.ez as the build ships it in bin/Dravolor), Send to Plotsy and
-''' Return to TIPSY (the stand-in bin/TIPSY/wintipsy.exe).
+''' Issue 10: the built-in help (help.ez as the build ships it in bin/Dravolor) and Return to TIPSY
+''' (the stand-in bin/TIPSY/wintipsy.exe).
 ''' </summary>
 <Collection("Program state")>
 Public Class HelpTests

@@ -23,6 +23,8 @@ Public Class RegimesProjectsCostsTests
 
     Private Shared Sub Start()
         Main = Global.Dravolor.My.MyProject.Forms.frmDravolor
+        ' As frmDravolor_Load, which draws the Costs sheet on the panel through gPanel.
+        gPanel = Graphics.FromHwnd(Main.pnlForm.Handle)
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(dir, "bin", "Dravolor", "Activities.ez"))
             dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
@@ -130,6 +132,35 @@ Public Class RegimesProjectsCostsTests
         Assert.Equal(30.5, Cost(logging))
         Edit(logging, False, "{ACTIVITY}_GROUND", "abc")
         Assert.Equal(0.0, Cost(logging))
+    End Sub
+
+    <Fact>
+    Public Sub CostsSheetRightClickMenuUndoesAnEntryAndGivesTheDefaultValue()
+        Import("Sample.rgm")
+        curRgmID = 0 : curEcoID = 0 : curDisID = 0
+        Dim logging As Integer = Activity("LOGGING")
+        cActTemp(logging).ExpandLevel = eExpandLevel.LevelCustomColumns
+        Main.DrawCosts(cECO(0), cRGM(0), cDIS(0))
+        Edit(logging, True, "{ACTIVITY}_METHOD", "0")
+        Edit(logging, False, "{ACTIVITY}_GROUND", "30.5")
+        Edit(logging, False, "{ACTIVITY}_GROUND", "31")
+        ' A right click on that input, then a click on the item of the menu shown. The program keeps no
+        ' hold of the menu; Mono's ToolStripManager lists every tool strip.
+        Dim formID As Integer = cActTemp(logging).FormID, sectID As Integer = cActTemp(logging).curMethodSection
+        Dim r As RectangleF = cForm(formID).cSect(sectID).cDrawInp(GetInputID(formID, sectID, "{ACTIVITY}_GROUND")).Region
+        Dim at As New MouseEventArgs(MouseButtons.Right, 1, CInt(r.X / formScale) + 2 + cActTemp(logging).curOffsetForm.X - HorzScrollPos,
+                                     CInt(r.Y / formScale) + 4 + cActTemp(logging).curOffsetForm.Y - VertScrollPos, 0)
+        Dim strips As List(Of WeakReference) = GetType(ToolStripManager).GetField("toolstrips", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Dim choose = Sub(text As String)
+                         CallPrivate(Main, "pnlForm_MouseClick", Main.pnlForm, at)
+                         Dim menu As ContextMenuStrip = strips.Select(Function(w) TryCast(w.Target, ContextMenuStrip)).Last(Function(m) m IsNot Nothing AndAlso m.Visible)
+                         menu.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = text).PerformClick()
+                     End Sub
+        choose("Undo (30.5)")
+        Assert.Equal(30.5, Cost(logging))
+        ' The method's own rate.
+        choose("Default value")
+        Assert.Equal(25.0, Cost(logging))
     End Sub
 
     <Fact>
