@@ -260,19 +260,18 @@ Public Class RegimesProjectsCostsTests
     <Fact>
     Public Sub HarvestAgeModesPickTheirRows()
         Import("Sample.rgm")
-        Dim eco As clsEconomics = cECO(0)
-        Assert.Equal(eHarvAgeMode.SV, HarvAgeStrToMode("SV"))
-        Assert.Equal(eHarvAgeMode.Manual, HarvAgeStrToMode("7"))
-        Assert.Equal(6, GetDefaultHarvAgeID(eco, cRGM(0)))
-        Assert.Equal(5, CalcRowID(cRGM(0), 65))
-
-        eco.HarvMode = eHarvAgeMode.NPV
-        Assert.Equal(6, HarvAgeToRowID(eco, cRGM(0)))
-        eco.hrvAge(1) = 3
-        Assert.Equal(3, HarvAgeToRowID(eco, cRGM(0)))
-        eco.HarvMode = eHarvAgeMode.Manual
-        eco.HarvRow = 8
-        Assert.Equal(8, HarvAgeToRowID(eco, cRGM(0)))
+        Main.UpdateDropDown()
+        Main.cmbRegime.SelectedIndex = 0
+        ' At 4% the sample's NPV peaks at 50 years and its SV at 60; its MAI culminates at 70.
+        Main.cmbDiscountAssumptions.SelectedIndex = 1
+        Dim picks(,) As Object = {{"Culmination of MAI", eHarvAgeMode.MAI, 6}, {"Maximum NPV", eHarvAgeMode.NPV, 4},
+                                  {"Maximum SV", eHarvAgeMode.SV, 5}, {"80.0", eHarvAgeMode.Manual, 7}}
+        For i As Integer = 0 To picks.GetUpperBound(0)
+            Main.cmbHarvAge.SelectedIndex = Main.cmbHarvAge.FindStringExact(picks(i, 0))
+            Assert.Equal(picks(i, 1), cECO(0).HarvMode)
+            Assert.Equal(picks(i, 2), cECO(0).HarvRow)
+            Assert.Equal(cRGM(0).cEconDataPreOAF(picks(i, 2)).YearSinceDisturbance, cECO(0).HarvAge)
+        Next
     End Sub
 
 End Class

@@ -173,15 +173,20 @@ Public Class StartTests
     <Fact>
     Public Sub RecentFilesAreListedNewestFirstWithoutRepeats()
         Dim frm As frmDravolor = StartMain()
-        Dim a As String = tmp & "a" & ExtFileName(7), b As String = tmp & "b" & ExtFileName(7)
-        File.WriteAllText(a, "")
-        File.WriteAllText(b, "")
-        AddFileToRecent(a)
-        AddFileToRecent(b)
-        AddFileToRecent(a)
+        LoadRgmEco(SourceRoot & "data\samples\", "Sample.rgm", 0)
+        frm.UpdateDropDown()
+        frm.cmbRegime.SelectedIndex = 0
+        ' The file dialog takes the name typed into its file name box.
+        Dim answer = Sub(name As String) WhenOpen(Of Form)(Sub(d)
+                                                               d.Controls.OfType(Of ComboBox).Single(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = tmp & name
+                                                               d.AcceptButton.PerformClick()
+                                                           End Sub)
+        answer("a") : frm.mnuSaveAs.PerformClick()
+        answer("b") : frm.mnuSaveAs.PerformClick()
+        answer("a" & ExtFileName(7)) : frm.mnuOpen.PerformClick()
         frm.tsmRecentFiles.ShowDropDown()
-        Assert.Equal("1 " & a, frm.tsmRecentFiles.DropDownItems(0).Text)
-        Assert.Equal("2 " & b, frm.tsmRecentFiles.DropDownItems(1).Text)
+        Assert.Equal({"1 " & tmp & "a" & ExtFileName(7), "2 " & tmp & "b" & ExtFileName(7)},
+                     frm.tsmRecentFiles.DropDownItems.Cast(Of ToolStripItem).Select(Function(i) i.Text).Where(Function(t) t.Contains(tmp)))
         frm.tsmRecentFiles.HideDropDown()
         frm.Close()
     End Sub
