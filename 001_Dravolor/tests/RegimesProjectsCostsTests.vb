@@ -36,6 +36,8 @@ Public Class RegimesProjectsCostsTests
             File.Copy(f, pathUser & Path.GetFileName(f))
         Next
         File.WriteAllText(pathUser & "Second.rgm", Second)
+        ' The status line that LoadZIP's messages go to, as the program has it before it loads.
+        lblStat = Main.lblStatus
         LoadZIP(sDefaultActivitesFile, pathProg)
         ActivityTemplatePath = pathProg & "Activities\"
         LoadShipped(Main.lblStatus, pathProg & "Style.txt", ActivityTemplatePath)
