@@ -55,10 +55,13 @@ Module modCompare
                 Dim cHarv() As clsHarvest = {}, cCost() As clsCost = {}
                 Dim silv As Double = Double.NaN
                 If esr And .eOverrideSilv Then silv = .eSilvCosts
-                RunWith(eco, rgm, cSet, .ProductID, .dOAF1, .dOAF2, .iBaseYear, .HarvMode, .HarvRow, silv, cHarv, cCost)
+                ' A base year of -1 (a column read from a project file) is the economics' own.
+                Dim baseYear As Integer = .iBaseYear
+                If baseYear = -1 Then baseYear = eco.cInfo.AgeAtBaseYear
+                RunWith(eco, rgm, cSet, .ProductID, .dOAF1, .dOAF2, baseYear, .HarvMode, .HarvRow, silv, cHarv, cCost)
                 Dim last As clsHarvest = cHarv(cHarv.GetUpperBound(0))
                 Dim ben As Double = CalcBenefits(cHarv, cCost, cSet) + exB, cst As Double = CalcCostsIR(cHarv, cCost, cSet) - exC
-                Dim sv As Double = CalcSV(cHarv, cCost, cSet, -1) + exB - exC, baseYear As Integer = .iBaseYear
+                Dim sv As Double = CalcSV(cHarv, cCost, cSet, -1) + exB - exC
                 Dim mirr As String = ReinvestIRRText(cHarv, cCost, cSet, exB, exC)
                 ' From here on the replaced stand's harvest counts as a cost, less its benefit, at the base year.
                 If esr Then
@@ -68,12 +71,13 @@ Module modCompare
 
                 Dim r() As String = {rgm.cProductGroups(.ProductID).Name, cSet.OverrideName, sHarvAgeDesc(.HarvMode),
                     .dOAF1.ToString("0.00#"), .dOAF2.ToString("0.00#"), "no", "", "", "", "",
-                    .iBaseYear.ToString("0"), last.HarvYear.ToString("0.0"), last.MerchVolRemoved.ToString("0.0"),
+                    baseYear.ToString("0"), last.HarvYear.ToString("0.0"), last.MerchVolRemoved.ToString("0.0"),
                     ben.ToString("#,0"), cst.ToString("#,0"), CalcNPV(cHarv, cCost, cSet, -1).ToString("#,0"), sv.ToString("#,0"),
                     IRRText(cHarv, cCost, cSet), "", mirr}
                 If Not cSet.UserOverride Then r(1) = cSet.ToString
                 If .dOAF1 = -1 Then r(3) = "[" & rgm.cLocation.OAF1.ToString("0.00#") & "]"
                 If .dOAF2 = -1 Then r(4) = "[" & rgm.cLocation.OAF2.ToString("0.00#") & "]"
+                If .iBaseYear = -1 Then r(rowBaseYear) = "[" & r(rowBaseYear) & "]"
                 If esr Then
                     r(5) = "yes" : r(6) = cRGM(.eRegID).filename : r(7) = exB.ToString("#,0") : r(8) = exC.ToString("#,0")
                     If .eOverrideSilv Then r(9) = .eSilvCosts.ToString("#,0") Else r(9) = "from regime"

@@ -146,13 +146,16 @@ Public Class CompareTests
     <Fact>
     Public Sub AProjectIsSavedAndReopenedWithItsCompareColumns()
         Send(eHarvAgeMode.MAI) : Send(9)
-        Dim shown() As String = Row("Final Harvest Age")
+        ' The file keeps no base year for a column; one not edited comes back as its economics' own.
+        Dim titles() As String = {"Final Harvest Age", "NPV", "Site Value", "IRR"}
+        Dim shown()() As String = titles.Select(Function(t) Row(t)).ToArray
         ProjectPath = Path.GetTempPath : ProjectFilename = "dravolor-compare.dvp"
         SaveProject()
         Main.NewProject()
         Assert.Empty(cCompare)
         LoadProject(ProjectPath & ProjectFilename)
-        Assert.Equal(shown, Row("Final Harvest Age"))
+        Assert.Equal(shown, titles.Select(Function(t) Row(t)).ToArray)
+        Assert.Equal({"[0]", "[0]"}, Row("Base Year"))
     End Sub
 
 End Class

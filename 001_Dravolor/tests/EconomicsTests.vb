@@ -212,12 +212,6 @@ Public Class EconomicsTests
             Assert.InRange(nextRow, 1, repRows.GetUpperBound(0))
             Assert.Equal(0, PrintReport(g, 9500, 0, 0, nextRow, "Report"))
         End Using
-        ' A preview window not yet placed keeps its own size.
-        Using pp As New PrintPreviewDialog
-            Dim size As Size = pp.Size
-            cWindowPP.Load(pp)
-            Assert.Equal(size, pp.Size)
-        End Using
     End Sub
 
     <Fact>

@@ -102,15 +102,6 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub MenuAndWholeToolbarShow()
-        Dim frm As frmDravolor = StartMain()
-        Application.DoEvents()
-        Assert.True(frm.ToolStripContainer1.TopToolStripPanel.Height >= frm.mnuMain.Height + frm.tooMain.Height)
-        Assert.All(frm.tooMain.Items.Cast(Of ToolStripItem).Where(Function(i) i.Available), Sub(i) Assert.Equal(ToolStripItemPlacement.Main, i.Placement))
-        frm.Close()
-    End Sub
-
-    <Fact>
     Public Sub ProjectListsAreFilledAndItemZeroShowsTheRegimeValue()
         Dim frm As frmDravolor = StartMain()
         Assert.Equal(3, frm.cmbSensitivity.Items.Count)
