@@ -27,7 +27,7 @@ Public Class frmDiscountAssumptions
                 chkAutoName.Enabled = .Editable
             End If
         End With
-        UpdateName()
+        If curDiscountAssumptions IsNot Nothing Then UpdateName()
     End Sub
 
 
@@ -107,7 +107,7 @@ Public Class frmDiscountAssumptions
     Private Sub txtRealIncDuration_Leave(sender As Object, e As EventArgs) Handles txtRealIncDuration.Leave
         Dim tmp As Int32
         ' Non-numeric text leaves tmp at 0 years.
-        If IsNumeric(txtRealIncDuration.Text) Then tmp = Convert.ToInt32(txtRealIncDuration.Text)
+        If IsNumeric(txtRealIncDuration.Text) Then tmp = CInt(Math.Min(101.0, Math.Max(-1.0, Convert.ToDouble(txtRealIncDuration.Text))))
         ' The allowed range is 0 to 100 years.
         If tmp > 100 Then AddMsg("Real Increase Duration was too Long, it has been set to 100 yrs", Dravolor.eMsgTyp.warn) : tmp = 100
         If tmp < 0 Then AddMsg("Real Increase Duration was too Short, it has been set to 0 yrs", Dravolor.eMsgTyp.warn) : tmp = 0
