@@ -49,10 +49,12 @@ Partial Public Class frmDravolor
 	Private Sub frmDravolor_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
 		' These value names must match the ones read in frmDravolor_Load. They are written before
 		' the save prompt, so they persist even if the close is then cancelled.
-		My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).SetValue("ShowFFTincIRR", ShowIncIRR)
-		My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).SetValue("ShowReinvestIRR", ShowReinvestIRR)
-		My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).SetValue("ShowEarlyStandReplacementIRR", ShowEarlyStandReplacementIRR)
-		My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).SetValue("ShowCalendarYearNew", ShowCalendarYear)
+		Using key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey)
+			key.SetValue("ShowFFTincIRR", ShowIncIRR)
+			key.SetValue("ShowReinvestIRR", ShowReinvestIRR)
+			key.SetValue("ShowEarlyStandReplacementIRR", ShowEarlyStandReplacementIRR)
+			key.SetValue("ShowCalendarYearNew", ShowCalendarYear)
+		End Using
 		
 		' NewProject doubles as the close guard. It asks whether to save and clears the project,
 		' and it returns False only when the user picks Cancel. That False cancels the close, so
@@ -114,13 +116,15 @@ Partial Public Class frmDravolor
 		bDefault = New Bitmap(1000, 1000)
 		gDefault = Graphics.FromImage(bDefault)
 		
-		ShowCalendarYear = CBool(My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).GetValue("ShowCalendarYearNew", "FALSE").ToString = "TRUE")
+		Using key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey)
+			ShowCalendarYear = CBool(key.GetValue("ShowCalendarYearNew", "FALSE").ToString = "TRUE")
 		
-		' SetValue with a Boolean stores the text "True", not "TRUE". The match works only because
-		' Option Compare Text makes this string = case-insensitive.
-		ShowIncIRR = My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).GetValue("ShowFFTincIRR", "FALSE").ToString = "TRUE"
-        ShowReinvestIRR = My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).GetValue("ShowReinvestIRR", "FALSE").ToString = "TRUE"
-        ShowEarlyStandReplacementIRR = My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey).GetValue("ShowEarlyStandReplacementIRR", "FALSE").ToString = "TRUE"
+			' SetValue with a Boolean stores the text "True", not "TRUE". The match works only because
+			' Option Compare Text makes this string = case-insensitive.
+			ShowIncIRR = key.GetValue("ShowFFTincIRR", "FALSE").ToString = "TRUE"
+			ShowReinvestIRR = key.GetValue("ShowReinvestIRR", "FALSE").ToString = "TRUE"
+			ShowEarlyStandReplacementIRR = key.GetValue("ShowEarlyStandReplacementIRR", "FALSE").ToString = "TRUE"
+		End Using
         mnuShowIncIRR.Checked = ShowIncIRR
         mnuShowReinvestmentIRR.Checked = ShowReinvestIRR
         mnuShowEarlyStandReplacement.Checked = ShowEarlyStandReplacementIRR
@@ -214,10 +218,11 @@ Partial Public Class frmDravolor
             My.Computer.FileSystem.CreateDirectory(pathTemp)
         End If
 
-        ' Close does not leave this Sub. The remaining steps still run against the missing folder.
+        ' Close does not leave this Sub, so it returns here instead of running the remaining steps.
         If Not IO.Directory.Exists(pathTemp) Then
             MessageBox.Show("Temp path wasn't created: " & pathTemp)
             Me.Close()
+            Exit Sub
         End If
 
         If OnLoadDeleteTemp Then
@@ -405,6 +410,7 @@ Partial Public Class frmDravolor
 			' Only the first argument that names an existing file is loaded; later arguments are
 			' ignored. Missing files are only logged.
 			If IO.File.Exists(str) Then
+				str = IO.Path.GetFullPath(str)
 				Dim j As Integer = str.LastIndexOf("\"c)
 				' The project's folder becomes the user folder. The last regime in the combo is
 				' selected, and an empty combo leaves no selection.
@@ -451,7 +457,7 @@ Partial Public Class frmDravolor
 		ShowPercent()
 		Dim i As Integer
 		For i = 0 To strIndex.GetUpperBound(0)
-			SetPercent((i * 100) \ (strIndex.GetUpperBound(0)))
+			SetPercent((i * 100) \ Math.Max(1, strIndex.GetUpperBound(0)))
 			Dim strArr() As String = strIndex(i).Trim.Split(vbTab)
 			If strArr.GetUpperBound(0) <> -1 Then
 				If strArr(0).Trim <> "" Then
