@@ -56,7 +56,11 @@ Partial Public Class frmDravolor
 
             ' ShowMore is the count of MorePosition entries, so 0 means the section has no cut
             ' point.
-            cActTemp(l).ShowMore = cForm(cActTemp(l).FormID).cSect(cActTemp(l).curMethodSection).MorePosition.GetUpperBound(0) + 1
+            If cActTemp(l).FormID <> -1 AndAlso cActTemp(l).curMethodSection <> -1 Then
+                cActTemp(l).ShowMore = cForm(cActTemp(l).FormID).cSect(cActTemp(l).curMethodSection).MorePosition.GetUpperBound(0) + 1
+            Else
+                cActTemp(l).ShowMore = 0
+            End If
             cActTemp(l).curOffsetHeader.X = 0
             cActTemp(l).curOffsetForm.X = 750 \ formScale
             cActTemp(l).curOffsetHeader.Y = lahead
@@ -106,6 +110,7 @@ Partial Public Class frmDravolor
 
 
         'draw in the bitmap
+        If gComp IsNot Nothing Then gComp.Dispose()
         If bComp IsNot Nothing Then bComp.Dispose()
 
         ' The bitmap height is the total from the layout pass, and the width is fixed at 7500 \
@@ -171,9 +176,9 @@ Partial Public Class frmDravolor
                 If cActTemp(l).curMethodSection <> -1 Then
                     Dim GID As Integer = cActTemp(l).cMethods(cActTemp(l).curMethodSection - 1).GlobalCalcID
                     If GID <> -1 Then
-                        ' Units is appended to the custom numeric format pattern, so placeholder
-                        ' characters in it are treated as formatting rather than printed.
-                        Dim res As String = "$" & eco.cCalcResults(GID).dValue.ToString(cActTemp(l).Format & " " & cActTemp(l).Units)
+                        ' Units is appended after the formatted value, so its characters are
+                        ' printed as they are.
+                        Dim res As String = "$" & eco.cCalcResults(GID).dValue.ToString(cActTemp(l).Format) & " " & cActTemp(l).Units
                         gComp.DrawString(res, cFont(idText).F, cBrush(idTextBrush).B, New Rectangle(6000 \ formScale, lahead + (50 \ formScale), 1500 \ formScale, 150 \ formScale), sfRight)
                     End If
                 End If
@@ -226,7 +231,7 @@ Partial Public Class frmDravolor
                         ptrForm = 0
                     Case eExpandLevel.LevelCustomColumns
                         If cForm(cActTemp(l).FormID).cSect(cActTemp(l).curMethodSection).MorePosition.GetUpperBound(0) < 0 Then
-                            ptrForm = 0
+                            ptrForm = CType(cForm(cActTemp(l).FormID).cSect(cActTemp(l).curMethodSection).PageHeight / formScale, Integer)
                         Else
                             ptrForm = CType(cForm(cActTemp(l).FormID).cSect(cActTemp(l).curMethodSection).MorePosition(0) / formScale, Integer)
                         End If
@@ -252,6 +257,9 @@ Partial Public Class frmDravolor
         For l = 0 To GlobalVars.GetUpperBound(0)
             DrawUserVar(eco, rgm, l)
         Next l
+
+        sfRight.Dispose()
+        sfCenter.Dispose()
 
         ' The scroll range comes from the final drawn height.
         SetupScroll(vscAll, pnlForm, lahead)
@@ -340,7 +348,7 @@ Partial Public Class frmDravolor
             .HarvMode = HarvAgeStrToMode(CType(cmbHarvAge.SelectedItem, clsListItem).Key)
             If .HarvMode = eHarvAgeMode.Manual Then
                 'get the correct post-oaf harvage row
-                .HarvRow = cmbHarvAge.SelectedIndex - 5 + 1 'minus 1, my tagging is based on 0
+                .HarvRow = CInt(CType(cmbHarvAge.SelectedItem, clsListItem).Key) 'the item key holds the row index
 
             Else 'get the row for the largest pre-oaf value with eEconRowType = PreOaf and which is less than oafAge
                 .HarvRow = HarvAgeToRowID(cECO(curEcoID), cRGM(curRgmID))
@@ -506,6 +514,7 @@ Partial Public Class frmDravolor
             lblHarv.Text = "Harvest " & .cProductGroups(0).LinkName & ":"
             lblHarvUnit.Text = .cProductGroups(0).LinkUnit
 
+            Dim skipCT As Integer = 0
             For t As Integer = 0 To .cEconDataPreOAF.GetUpperBound(0)
                 Dim addStr As String
                 Select Case .cEconDataPreOAF(t).eCT
@@ -519,6 +528,8 @@ Partial Public Class frmDravolor
                 ' CT rows are not offered. The item key keeps the original row index t.
                 If .cEconDataPreOAF(t).eCT <> eCTType.CT Then
                     cmbHarvAge.Items.Add(New clsListItem(.cEconDataPreOAF(t).ID.ToString("0.0") & addStr, t.ToString))
+                ElseIf t < eco.HarvRow Then
+                    skipCT += 1
                 End If
             Next
 
@@ -526,8 +537,8 @@ Partial Public Class frmDravolor
 
             If eco.HarvMode = eHarvAgeMode.Manual Then
                 ' The mode value doubles as the item index of the fixed entries. Manual adds
-                ' HarvRow to reach the row's item.
-                cmbHarvAge.SelectedIndex = CType(eco.HarvMode, Integer) + eco.HarvRow
+                ' HarvRow, less the CT rows not listed before it, to reach the row's item.
+                cmbHarvAge.SelectedIndex = CType(eco.HarvMode, Integer) + eco.HarvRow - skipCT
             Else
                 cmbHarvAge.SelectedIndex = CType(eco.HarvMode, Integer)
             End If
