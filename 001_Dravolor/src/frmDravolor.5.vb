@@ -260,7 +260,7 @@ Partial Public Class frmDravolor
     ' Header band: a click left of the first column clears the selection, and a click in a column
     ' hits its close or switch spot or toggles its selection.
     If e.Y > CompareHeaderTop \ formScale And e.Y < (CompareHeaderHeight + CompareHeaderTop) \ formScale Then
-      If e.X < cCompare(0).Left Then
+      If cCompare.GetUpperBound(0) < 0 OrElse e.X < cCompare(0).Left Then
         If SelCompareID <> -1 Then
           SelCompareID = -1
           Repaint = 1
