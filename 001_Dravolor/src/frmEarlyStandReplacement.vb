@@ -78,8 +78,8 @@ Public Class frmEarlyStandReplacement
             Next
 
             ' -1 means no product has been chosen yet. eProductID is kept when the regime changes,
-            ' so it must also be a valid index into the new regime's product groups.
-            If curComp.eProductID = -1 Then curComp.eProductID = cECO(curComp.eRegID).curProductID
+            ' and is reset when it is not a valid index into the new regime's product groups.
+            If curComp.eProductID = -1 OrElse curComp.eProductID > .cProductGroups.GetUpperBound(0) Then curComp.eProductID = cECO(curComp.eRegID).curProductID
 
             cmbProductsE.SelectedIndex = curComp.eProductID
             ' The label and unit come from the first product group, not the selected one.
