@@ -477,7 +477,7 @@ Public Class frmHelp
             End If
             sptHelp.Panel2.Invalidate()
         End If
-        If curHelp IsNot Nothing AndAlso curHelp.FormID <> -1 Then
+        If curHelp IsNot Nothing AndAlso curHelp.FormID <> -1 AndAlso curHelp.eHelpType <> eHelpType.Product AndAlso curHelp.eHelpType <> eHelpType.Species Then
             With cForm(curHelp.FormID).cSect(0)
                 For i As Integer = 0 To .cHotSpots.GetUpperBound(0)
                     If .cHotSpots(i).DrawTextID <> -1 Then
@@ -644,7 +644,7 @@ Public Class frmHelp
                 prnReport.DefaultPageSettings.Landscape = True
                 PW.Document = prnReport
             Case eHelpType.Product
-                If repType <> ePage.helpProduct Then CreateProductReport(curHelp.FormID)
+                CreateProductReport(curHelp.FormID)
                 prnReport.DocumentName = CStr(curHelp.Title)
                 prnReport.DefaultPageSettings.Landscape = True
                 PW.Document = prnReport
@@ -668,7 +668,7 @@ Public Class frmHelp
                 ' The report is built before the dialog so PrintPage finds its rows.
                 If repType <> ePage.helpSpecies Then CreateSpeciesReport()
             Case eHelpType.Product
-                If repType <> ePage.helpProduct Then CreateProductReport(curHelp.FormID)
+                CreateProductReport(curHelp.FormID)
         End Select
 
         If diaPrint.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
