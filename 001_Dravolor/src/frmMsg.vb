@@ -24,6 +24,7 @@ Public Class frmMsg
     Dim Msg As clsMsg
     Dim Br As Brush
     ' Rows are drawn from cMessages by index, so it must stay in the same order as the list items.
+    If e.Index < 0 Then Exit Sub
     Msg = cMessages(e.Index)
     If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
       Br = Brushes.White
