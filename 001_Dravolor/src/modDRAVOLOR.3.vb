@@ -461,6 +461,7 @@ Partial Module modDRAVOLOR
             sb.AppendLine((ApIn.ColHeader.GetUpperBound(0) + 3).ToString & ControlChars.Tab & "Product Categories")
             sb.AppendLine((ApIn.ColHeader.GetUpperBound(0) + 4).ToString & ControlChars.Tab & "Sensitivity SV")
             sb.AppendLine((ApIn.ColHeader.GetUpperBound(0) + 5).ToString & ControlChars.Tab & "Sensitivity NPV")
+            sb.AppendLine((ApIn.ColHeader.GetUpperBound(0) + 6).ToString & ControlChars.Tab & "Sensitivity IRR")
         End If
         sb.AppendLine()
 
