@@ -495,7 +495,9 @@ Partial Module modDRAVOLOR
 
                     'Average Full Costs
                     'get full costs (final harvest + development + commercial thin)
-                    datProducts(3 + cProductCategory.GetUpperBound(0), rc) = CalcSectionCost(hrv, hrvCosts, cSet, "HAR|DEV|CT") / (.cEconData(eco.HarvRow).VolMerch + CThinVolExtracted)
+                    If .cEconData(eco.HarvRow).VolMerch + CThinVolExtracted > 0 Then
+                        datProducts(3 + cProductCategory.GetUpperBound(0), rc) = CalcSectionCost(hrv, hrvCosts, cSet, "HAR|DEV|CT") / (.cEconData(eco.HarvRow).VolMerch + CThinVolExtracted)
+                    End If
                     'Full Cost Per MBF
                     If totalMBF = 0 Then
                         datProducts(4 + cProductCategory.GetUpperBound(0), rc) = 0
@@ -563,13 +565,13 @@ Partial Module modDRAVOLOR
 
         Select Case curSensitivitymode
             Case eSensitivityMode.SV
+                ReDim Preserve notes(notes.GetUpperBound(0) + 1)
+                notes(notes.GetUpperBound(0)) = "Note: All values are in discounted dollars."
                 DataToReport(colSensitivity, datSensitivitySV, rowSensitivity, "Sensitivity Analysis", notes, footers, -1)
-                ReDim Preserve notes(notes.GetUpperBound(0) + 1)
-                notes(notes.GetUpperBound(0)) = "Note: All values are in discounted dollars."
             Case eSensitivityMode.NPV
-                DataToReport(colSensitivity, datSensitivityNPV, rowSensitivity, "Sensitivity Analysis", notes, footers, -1)
                 ReDim Preserve notes(notes.GetUpperBound(0) + 1)
                 notes(notes.GetUpperBound(0)) = "Note: All values are in discounted dollars."
+                DataToReport(colSensitivity, datSensitivityNPV, rowSensitivity, "Sensitivity Analysis", notes, footers, -1)
             Case eSensitivityMode.IRR
                 DataToReport(colSensitivity, datSensitivityIRR, rowSensitivity, "Sensitivity Analysis", notes, footers, -1)
             Case Else
