@@ -42,6 +42,13 @@ Module modEval
                 Parms = New CompilerParameters
                 Parms.GenerateInMemory = True
                 results = CodeDomProvider.CreateProvider(CodeDomProvider.GetLanguageFromExtension("vb")).CompileAssemblyFromSource(Parms, {Code})
+                If results.Errors.HasErrors Then
+                    Dim msg As String = ""
+                    For Each ce As CompilerError In results.Errors
+                        If Not ce.IsWarning Then msg &= ce.Line & ": " & ce.ErrorText & vbNewLine
+                    Next
+                    MsgBox(msg) : Exit Sub
+                End If
                 ' The generated class sits outside any namespace, so ClassName alone names it.
                 .cClass.inst = results.CompiledAssembly.CreateInstance(ClassName)
                 For i As Integer = 0 To .cClass.cFuncMPS.GetUpperBound(0)
