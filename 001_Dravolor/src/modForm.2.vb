@@ -206,9 +206,9 @@ Partial Module modForm
                         ' Consecutive Text objects are merged into one string. Runs of tabs, line
                         ' breaks and spaces collapse to one space, leading whitespace is dropped,
                         ' and one space joins two objects. For example "Total  area" followed by a
-                        ' tab and "m" gives "Total area m". The merge stops before the last
+                        ' tab and "m" gives "Total area m". The merge can include the last
                         ' object.
-                        Do While X < oType.GetUpperBound(0) AndAlso oType(X) = eObjectType.Text
+                        Do While X <= oType.GetUpperBound(0) AndAlso oType(X) = eObjectType.Text
                             If addSpc = False Then
                                 S &= " "
                                 addSpc = True
