@@ -606,6 +606,9 @@ Partial Module modForm
             Fmt.SetMeasurableCharacterRanges(rgCharRanges)
 
             ' One character range spans the whole string, so region 0 bounds the full text.
+            For Each rgOld As Region In rgDisplayRegions
+                If rgOld IsNot Nothing Then rgOld.Dispose()
+            Next
             rgDisplayRegions = g.MeasureCharacterRanges(txt, fnt, rfLayout, Fmt)
 
             MeasureText = rgDisplayRegions(0).GetBounds(g)
@@ -634,6 +637,9 @@ Partial Module modForm
             ' the call.
             f.SetMeasurableCharacterRanges(rgCharRanges)
 
+            For Each rgOld As Region In rgDisplayRegions
+                If rgOld IsNot Nothing Then rgOld.Dispose()
+            Next
             rgDisplayRegions = g.MeasureCharacterRanges(txt, fnt, r, f)
 
             MeasureText = rgDisplayRegions(0).GetBounds(g)
