@@ -346,9 +346,10 @@ Partial Module modForm
             With cForm(FormID).cSect(SectID)
                 CreateFormBitmap(FormID, SectID, .bForm)
                 Dim g As Graphics = Graphics.FromImage(.bForm)
-                ' BrushControl is module-wide. A grid section with its own cell colour leaves this
-                ' brush in place for every section drawn or printed afterwards, until something
-                ' replaces it.
+                Dim prevBrushControl = BrushControl
+                Try
+                ' BrushControl is module-wide. A grid section with its own cell colour uses its own
+                ' brush for this draw only; the previous brush is put back when the draw ends.
                 If .GridSectID <> -1 AndAlso cForm(FormID).cSect(SectID).CellBackCol > 0 Then BrushControl = New SolidBrush(cColor(cForm(FormID).cSect(SectID).CellBackCol).C)
                 g.Clear(cColor(cForm(FormID).cSect(SectID).PageBackCol).C)
                 ' Grid sections get a line along the top and bottom pixel rows, drawn with control
@@ -579,7 +580,11 @@ Partial Module modForm
                 Next
                 ' Only the Graphics is disposed; the bitmap stays in bForm for reuse as a nested
                 ' insert.
-                g.Dispose()
+                Finally
+                    If BrushControl IsNot prevBrushControl Then BrushControl.Dispose()
+                    BrushControl = prevBrushControl
+                    g.Dispose()
+                End Try
             End With
         End If
     End Sub
@@ -604,8 +609,8 @@ Partial Module modForm
         For i = 0 To lsv.Items.Count - 1
             ' An empty GroupName takes every item. Under Option Compare Text the name match
             ' ignores case. When a name is given, an item with no group has Group Nothing and
-            ' throws NullReferenceException.
-            If GroupName = "" OrElse lsv.Items(i).Group.Name = GroupName Then
+            ' is skipped.
+            If GroupName = "" OrElse (lsv.Items(i).Group IsNot Nothing AndAlso lsv.Items(i).Group.Name = GroupName) Then
                 strLine = lsv.Items(i).Text
                 ' Each row carries as many fields as the item has subitems; rows are not padded to
                 ' the column count.
