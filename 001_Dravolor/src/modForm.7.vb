@@ -272,7 +272,7 @@ Partial Module modForm
 
             If m_SortOrder = SortOrder.Ascending Then
                 If IsNumeric(item_txt_x) And IsNumeric(item_txt_y) Then
-                    Return Val(item_txt_x).CompareTo(Val(item_txt_y))
+                    Return CDbl(item_txt_x).CompareTo(CDbl(item_txt_y))
                 ElseIf IsDate(item_txt_x) And IsDate(item_txt_y) Then
                     Return Date.Parse(item_txt_x).CompareTo(Date.Parse(item_txt_y))
                 Else
@@ -282,7 +282,7 @@ Partial Module modForm
                 ' Descending swaps the arguments instead of negating the result, so it keeps the
                 ' same numeric, date and text rules.
                 If IsNumeric(item_txt_x) And IsNumeric(item_txt_y) Then
-                    Return Val(item_txt_y).CompareTo(Val(item_txt_x))
+                    Return CDbl(item_txt_y).CompareTo(CDbl(item_txt_x))
                 ElseIf IsDate(item_txt_x) And IsDate(item_txt_y) Then
                     Return Date.Parse(item_txt_y).CompareTo(Date.Parse(item_txt_x))
                 Else
