@@ -16,7 +16,7 @@ Module modPDF
             ReDim Preserve ret(ret.GetUpperBound(0) + 1)
             ret(ret.GetUpperBound(0)) = wds(0)
             For w = 1 To wds.GetUpperBound(0)
-                If ret(ret.GetUpperBound(0)).EndsWith("-") Then
+                If wds(w - 1).EndsWith("-") Then
                     szw = MeasureText(ret(ret.GetUpperBound(0)) & wds(w), fnt, g)
                 Else
                     szw = MeasureText(ret(ret.GetUpperBound(0)) & " " & wds(w), fnt, g)
@@ -25,7 +25,7 @@ Module modPDF
                     ReDim Preserve ret(ret.GetUpperBound(0) + 1)
                     ret(ret.GetUpperBound(0)) = wds(w)
                 Else
-                    If ret(ret.GetUpperBound(0)).EndsWith("-") Then
+                    If wds(w - 1).EndsWith("-") Then
                         ret(ret.GetUpperBound(0)) &= wds(w)
                     Else
                         ret(ret.GetUpperBound(0)) &= " " & wds(w)
@@ -93,6 +93,10 @@ Module modPDF
 
         pdf.CreatePage()
         For lpRow = 0 To repRows.GetUpperBound(0)
+            If repRows(lpRow) Is Nothing Then
+                Exit For
+            End If
+
             ' Row tops are measured from LastAbsTop, the first row on the current page. A row that
             ' would end below MgnHeight opens a new page.
             If repRows(lpRow).Top - LastAbsTop + repRows(lpRow).Height > MgnHeight Then
@@ -111,10 +115,6 @@ Module modPDF
                 LastAbsTop = repRows(lpRow).Top
                 LastID = -1
                 lastObj = -1
-            End If
-
-            If repRows(lpRow) Is Nothing Then
-                Exit For
             End If
 
             ' Only cells that have both text and a tab stop in the row's tab set are written.
@@ -162,7 +162,7 @@ Module modPDF
             If IO.File.Exists(Filename) Then
                 IO.File.Delete(Filename)
             End If
-            IO.File.WriteAllText(Filename, sb.ToString)
+            IO.File.WriteAllText(Filename, sb.ToString, System.Text.Encoding.GetEncoding(1252))
             Return 0
         Catch ex As Exception
             AddMsg("Error saving PDF: " & ex.Message, eMsgTyp.warn)
@@ -404,6 +404,7 @@ Module modPDF
                             strm &= "/F" & .iFont.ToString & " " & .dSize.ToString("0.###") & " Tf" & vbCrLf
                             lastID = .iFont
                             lastFontSize = .dSize
+                            If reportfont IsNot Nothing Then reportfont.Dispose()
                             reportfont = New Font("Arial", Convert.ToSingle(.dSize))
                             Dim mySize As RectangleF = MeasureText("My", reportfont, gDefault)
                             lastHt = mySize.Height / 2
@@ -442,6 +443,7 @@ Module modPDF
                 End With
             Next
             strm &= "ET" & vbCrLf
+            If reportfont IsNot Nothing Then reportfont.Dispose()
 
             Dim code As String = ""
             ' The length counts the characters in the stream.
