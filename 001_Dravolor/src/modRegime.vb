@@ -92,7 +92,7 @@ Module modRegime
         ' attempts so the window stays responsive.
         While True
             Try
-                fLines = File.ReadAllLines(path + Filename, System.Text.Encoding.UTF7)
+                fLines = File.ReadAllLines(path + Filename, System.Text.Encoding.UTF8)
             Catch ex As Exception
                 If (Now - t).TotalSeconds > 10 Then
                     MessageBox.Show("File was not readable after 10 seconds" + vbCrLf + ex.Message)
@@ -238,6 +238,7 @@ Module modRegime
             ' Stems, height, IDs and CT links are copied without the factors.
             nExisting.StemsGross = oExisting.StemsGross
             nExisting.StemsMerch = oExisting.StemsMerch
+            nExisting.VptGross = oExisting.VptGross * rgm.dCurOAF1 * dDecayOAF2
             nExisting.VptMerch = oExisting.VptMerch * rgm.dCurOAF1 * dDecayOAF2
             nExisting.LRF = oExisting.LRF * rgm.dCurOAF1 * dDecayOAF2
             ReDim nExisting.LogVolBySpec(oExisting.LogVolBySpec.GetUpperBound(0))
@@ -656,7 +657,7 @@ Module modRegime
         CompareChanges = 0
     End Sub
     ''' <summary>
-    ''' Returns True if the user cancels the file dialog, otherwise False.
+    ''' Returns True if the user cancels the file dialog or the file cannot be written, otherwise False.
     ''' </summary>
     Friend Function SaveProject(Optional ByVal ForceSaveAs As Boolean = False) As Boolean
 
@@ -728,6 +729,7 @@ Module modRegime
             System.IO.File.WriteAllText(ProjectPath & ProjectFilename, sb.ToString)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "SaveProject()")
+            Return True
         End Try
 
         ProjectChanges = 0
@@ -737,7 +739,7 @@ Module modRegime
     End Function
 
     ''' <summary>
-    ''' Returns True if the user cancels the dialog.
+    ''' Returns True if the user cancels the dialog or the file cannot be written.
     ''' </summary>
     Friend Function SaveRegEcoFile(ByRef eco As clsEconomics, ByRef rgm As clsRegime, ByVal ForceSaveAs As Boolean) As Boolean
 
@@ -753,6 +755,7 @@ Module modRegime
 
         WriteRGM(sb, rgm)
         WriteTCL(sb, rgm.AppInfo, False)
+        Dim iChanges = eco.ChangesSinceLastSave
         ' A shared name means one combined file. Otherwise the economics file is written
         ' separately after the regime file.
         If rgm.filename = eco.Header.Name Then
@@ -766,6 +769,8 @@ Module modRegime
             System.IO.File.WriteAllText(rgm.path + rgm.filename, sb.ToString)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "SaveRegEcoFile()")
+            eco.ChangesSinceLastSave = iChanges
+            Return True
         End Try
 
         If rgm.filename <> eco.Header.Name Then
@@ -796,6 +801,7 @@ Module modRegime
 
         Dim sb As New System.Text.StringBuilder
 
+        Dim iChanges = eco.ChangesSinceLastSave
         WriteECO(sb, eco)
 
         Try
@@ -805,6 +811,8 @@ Module modRegime
             System.IO.File.WriteAllText(eco.Header.Path & eco.Header.Name, sb.ToString)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "SaveEcoFile()")
+            eco.ChangesSinceLastSave = iChanges
+            Exit Sub
         End Try
         AddMsg("Saved: " + eco.Header.Name, eMsgTyp.info)
     End Sub
@@ -1151,7 +1159,7 @@ Module modRegime
                     For i As Integer = 0 To amtType
                         Dim ProdName As String = lnParts(i + 1).Trim
                         If ProdName.Contains("Residual") Then ProdName = ProdName.Replace("Residual", "Mill Residues") 'Change Residual to Mill Residues
-                        If ProdName.Contains("degrade") Then ProdName = ProdName.Replace("degrade", "") 'Change degrade "Molder degrade" to "Molder"
+                        If ProdName.Contains("degrade") Then ProdName = ProdName.Replace("degrade", "").Trim 'Change degrade "Molder degrade" to "Molder"
 
                         .cProductGroups(curProdGrp).cProdSpec(curProdSpec).cSubType(i) = New clsSubType
                         ReDim .cProductGroups(curProdGrp).cProdSpec(curProdSpec).cSubType(i).dVolumePreOAF(-1)
@@ -1646,9 +1654,10 @@ Module modRegime
 
         If ReportAgeMode Then
             Dim hasCT As Boolean = False
-            ' A trailing CT row is not a growth row, so it is stepped over, as are trailing lines
-            ' starting with "--".
-            If rgm.cEconDataPreOAF.GetUpperBound(0) <> -1 Then hasCT = (rgm.cEconDataPreOAF(rgm.cEconDataPreOAF.GetUpperBound(0)).eCT = eCTType.CT)
+            ' A trailing CT row read from the file is not a growth row, so it is stepped over, as
+            ' are trailing lines starting with "--". A rebuilt CT row links to its own index and
+            ' has no raw data line, so nothing is stepped over for it.
+            If rgm.cEconDataPreOAF.GetUpperBound(0) <> -1 Then hasCT = (rgm.cEconDataPreOAF(rgm.cEconDataPreOAF.GetUpperBound(0)).eCT = eCTType.CT AndAlso rgm.cEconDataPreOAF(rgm.cEconDataPreOAF.GetUpperBound(0)).CTid <> rgm.cEconDataPreOAF.GetUpperBound(0))
             Dim Ln As String
             Dim idx As Integer = rgm.Data.GetUpperBound(0)
             If idx > -1 Then
@@ -1714,7 +1723,7 @@ Module modRegime
                 If hasCT Then
                     CTdata = .Data(srcRowIndex)
                     srcRowIndex -= 1
-                    ctCTdata = .cEconData(srcRowIndex)
+                    ctCTdata = .cEconData(.cEconData.GetUpperBound(0))
                 End If
 
                 Dim oldLastRowIndex As Integer = srcRowIndex
