@@ -109,7 +109,7 @@ Module modTCL
                             ReDim Preserve ApIn.Col(ApIn.Col.GetUpperBound(0) + 1)
                             With ApIn.Col(ApIn.Col.GetUpperBound(0))
                                 ' A non-numeric id leaves the new element's default of 0.
-                                If IsNumeric(s(0).Trim) Then .id = Convert.ToInt32(s(0))
+                                If IsNumeric(s(0).Trim) Then .id = CInt(s(0))
                                 .name = s(1).Trim
                                 .units = ""
                                 ' These defaults stand whenever an optional field is missing or
@@ -118,10 +118,10 @@ Module modTCL
                                 .decPlaces = 1
                                 .headerID = 0
                                 If s.GetUpperBound(0) >= 2 Then .units = s(2).Trim
-                                If s.GetUpperBound(0) >= 3 Then If IsNumeric(s(3).Trim) Then .decPlaces = Convert.ToInt32(s(3))
+                                If s.GetUpperBound(0) >= 3 Then If IsNumeric(s(3).Trim) Then .decPlaces = CInt(s(3))
                                 If s.GetUpperBound(0) >= 4 Then .desc = s(4).Trim
-                                If s.GetUpperBound(0) >= 5 Then If IsNumeric(s(5).Trim) Then .width = Convert.ToInt32(s(5))
-                                If s.GetUpperBound(0) >= 6 Then If IsNumeric(s(6).Trim) Then .headerID = Convert.ToInt32(s(6))
+                                If s.GetUpperBound(0) >= 5 Then If IsNumeric(s(5).Trim) Then .width = CInt(s(5))
+                                If s.GetUpperBound(0) >= 6 Then If IsNumeric(s(6).Trim) Then .headerID = CInt(s(6))
 
                                 ' Only name and units get superscripts, so "m3" becomes "m³".
                                 ' String.Replace is ordinal, unaffected by Option Compare.
@@ -175,13 +175,15 @@ Module modTCL
                                                 If IsNumeric(SubSplit(0)) Then I1to2(0) = Convert.ToInt32(SubSplit(0))
                                                 If IsNumeric(SubSplit(1)) Then I1to2(1) = Convert.ToInt32(SubSplit(1))
 
-                                                Dim NextI As Integer = .ColID.GetUpperBound(0) + 1
-                                                ' Grows ColID by (end - start + 1) slots. For "4-6",
-                                                ' that is 3 slots.
-                                                ReDim Preserve .ColID(NextI + I1to2(1) - I1to2(0))
-                                                For r As Integer = 0 To I1to2(1) - I1to2(0)
-                                                    .ColID(NextI + r) = I1to2(0) + r
-                                                Next r
+                                                If I1to2(1) >= I1to2(0) Then
+                                                    Dim NextI As Integer = .ColID.GetUpperBound(0) + 1
+                                                    ' Grows ColID by (end - start + 1) slots. For "4-6",
+                                                    ' that is 3 slots.
+                                                    ReDim Preserve .ColID(NextI + I1to2(1) - I1to2(0))
+                                                    For r As Integer = 0 To I1to2(1) - I1to2(0)
+                                                        .ColID(NextI + r) = I1to2(0) + r
+                                                    Next r
+                                                End If
                                             End If
                                         Else
                                             ' A slot is added even when the item is not numeric,
