@@ -47,7 +47,7 @@ Module modUser
     Friend shadow As New SolidBrush(Color.FromArgb(64, 0, 0, 0))
 
     ''' <summary>
-    ''' InputName only decides whether anything is written; the value itself goes to edtGlobalID. It
+    ''' InputName picks the input whose global variable receives the value. It
     ''' falls back to the current section when no edit section is set.
     ''' </summary>
     Friend Sub AddUserValue(ByRef eco As clsEconomics, ByVal InputName As String, ByVal Val As Double, ByVal RndFormat As String)
@@ -58,7 +58,7 @@ Module modUser
             ' The same formatted text is used as value and description. For example, 1234.5678
             ' with "0.00" gives "1234.57".
             Dim s As String = Val.ToString(RndFormat)
-            AddUserValue(eco, edtGlobalID, s, s)
+            AddUserValue(eco, cFormVars(curFormID).cSecVar(edtSectionID).InputVarID(edtInputID), s, s)
         End If
     End Sub
     Friend Sub addRegimeValue(ByRef Rgm As clsRegime, ByVal GlobalID As Integer, ByVal strVal As String, ByVal strDesc As String, ByVal GYLocked As Boolean)
@@ -109,7 +109,7 @@ Module modUser
 
         With eco.cUserField(eco.cUserField.GetUpperBound(0))
             .CreatedOn = Now()
-            .GlobalID = edtInputID
+            .GlobalID = globalID
             .nxtFieldID = -1
             .InputName = GlobalVars(globalID).Name
             .prvFieldID = eco.iFieldIndex(globalID)
@@ -366,7 +366,7 @@ Module modUser
                 ' that is a 30 px square 10 px down.
                 If RegimeSet Then gComp.DrawRectangle(cPen(GetPenID("Disabled")).P, Xoffset + drwInp.Region.X / formScale, Yoffset + (drwInp.Region.Y + 20) / formScale, (drwInp.Region.Height - 40) / formScale, (drwInp.Region.Height - 40) / formScale)
 
-                TextValue = UserField.Value
+                If UserField IsNot Nothing Then TextValue = UserField.Value
                 ' The first list item's key is the checked state.
                 If TextValue = input.ListItems(0).Key() Then
                     gComp.DrawString("ü", cFont(fntWing).F, BrushForeGround, rectD.X - 2, rectD.Y) 'No perform a check test
@@ -405,6 +405,7 @@ Module modUser
             gPanel.DrawImage(bComp, rectSRC, rectD, GraphicsUnit.Pixel)
         End If
 nope:
+        If f IsNot cFont(con.FontID).F Then f.Dispose()
     End Sub
 
     Friend Function GetUserField(ByRef eco As clsEconomics, ByVal GlobalID As Integer) As clsUserField
@@ -714,7 +715,8 @@ nope:
                 .ExpandableID = -1
                 .Collapsible = False
                 'Set lock to current lock status
-                Dim n As Integer = rgm.iFieldIndex(cActTemp(i).gidActOn)
+                Dim n As Integer = -1
+                If cActTemp(i).gidActOn <> -1 Then n = rgm.iFieldIndex(cActTemp(i).gidActOn)
                 If n <> -1 Then
                     .Locked = rgm.cUserField(n).GYLocked
                 End If
@@ -780,8 +782,8 @@ nope:
                         ' Parameters that are neither numeric nor references stay Nothing in
                         ' param. Referenced values are converted by the declared parameter type,
                         ' and non-numeric text becomes 0 or 0.0.
-                        If IsNumeric(.Parameters(i)) Then
-                            param(i) = Convert.ToInt32(.Parameters(i))
+                        If IsNumeric(.Parameters(i).Name) Then
+                            param(i) = Convert.ToInt32(.Parameters(i).Name)
                         ElseIf .Parameters(i).Name.StartsWith("{") Then
                             tempVal = GetValue(eco, rgm, .Parameters(i), ActID)
                             If cForm(FormID).cClass.cFuncMPS(.FuncID).paramType(i) = "integer" Then
