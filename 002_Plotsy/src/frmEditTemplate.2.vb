@@ -427,6 +427,8 @@ Partial Public Class frmEditTemplate
         ' A graph with no application type is not loaded, and every control keeps its earlier
         ' contents.
         If edtGraph.AppTypeID = -1 Then Exit Sub
+        ' Hidden while the controls are filled, so the change handlers ignore these changes.
+        Me.tbsEditGraph.Visible = False
 
         ' The index is the enum value itself, so the GraphType array built in Setup must stay in
         ' the same order as eGraphType.
