@@ -232,6 +232,7 @@ Partial Public Class frmEditTemplate
             e.DrawFocusRectangle()
 
         End If
+        mcolor.Dispose()
     End Sub
 
     Private Sub cmbSymbol_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbSymbol.SelectedIndexChanged
@@ -399,6 +400,8 @@ Partial Public Class frmEditTemplate
                 frmPLOTSY.RefreshPagesVisible(True, eRedraw.Axis1 + additional)
             Case 2
                 frmPLOTSY.RefreshPagesVisible(True, eRedraw.Axis2 + additional)
+            Case Else
+                frmPLOTSY.RefreshPagesVisible(True, eRedraw.RefreshAll)
         End Select
 
     End Sub
