@@ -134,8 +134,8 @@ Partial Public Class frmPLOTSY
                 strfmt.Alignment = StringAlignment.Near
                 Y1 = CL.ay2.x - curAxis.TicSizeLeft
                 Y2 = Y1 + curAxis.TicSizeLeft + curAxis.TicSizeRight
-                LY1 = CL.ay2.x + curAxis.TicSizeLeft / 2
-                LY2 = LY1 - curAxis.TicSizeLeft / 2 - curAxis.TicSizeRight / 2
+                LY1 = CL.ay2.x - curAxis.TicSizeLeft / 2
+                LY2 = LY1 + curAxis.TicSizeLeft / 2 + curAxis.TicSizeRight / 2
                 YS = Y2 + 20
         End Select
 
@@ -229,6 +229,7 @@ Partial Public Class frmPLOTSY
         End If
         fntLabel.Dispose()
         pn.Dispose()
+        pnm.Dispose()
         brlbl.Dispose()
         strfmt.Dispose()
 
@@ -474,7 +475,7 @@ Partial Public Class frmPLOTSY
                         Ser = XClustSer(sx)
                     End If
                     If Ser <> -1 Then
-                        If XClustSer(sx) = -1 OrElse (curGraph.SerThm(XClustSer(sx)).YAxisID >= 0 AndAlso curGraph.SerThm(XClustSer(sx)).YAxisID + 1 <= curGraph.Axes.GetUpperBound(0) AndAlso curGraph.Axes(curGraph.SerThm(XClustSer(sx)).YAxisID).calcScale <> 0 AndAlso curGraph.Axes(curGraph.SerThm(XClustSer(sx)).YAxisID).calcMax - curGraph.Axes(curGraph.SerThm(sx).YAxisID).calcMin > 0) Then
+                        If XClustSer(sx) = -1 OrElse (curGraph.SerThm(XClustSer(sx)).YAxisID >= 0 AndAlso curGraph.SerThm(XClustSer(sx)).YAxisID + 1 <= curGraph.Axes.GetUpperBound(0) AndAlso curGraph.Axes(curGraph.SerThm(XClustSer(sx)).YAxisID).calcScale <> 0 AndAlso curGraph.Axes(curGraph.SerThm(XClustSer(sx)).YAxisID).calcMax - curGraph.Axes(curGraph.SerThm(XClustSer(sx)).YAxisID).calcMin > 0) Then
 
                             If curGraph.GraphType = eGraphType.BarSeries Then
 
