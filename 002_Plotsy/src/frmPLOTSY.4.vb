@@ -530,6 +530,7 @@ Partial Public Class frmPLOTSY
 
             tfmt.Dispose()
             LegendFnt.Dispose()
+            LegendTitleFnt.Dispose()
             LegendBrush.Dispose()
             plnLines.Dispose()
             plnBoundaries.Dispose()
