@@ -70,7 +70,7 @@ Partial Public Class frmPLOTSY
             Dim CurScaleUnits As String
             Dim ds() As clsDataSource
 
-            ' Overlay keeps only runs whose template X axis has the same units as the first run's.
+            ' Overlay keeps only runs whose template X axis has the same units as the first kept run's.
             ' Runs without a template are skipped. If none qualify, n stays -1 and ds becomes
             ' empty, which the check below catches.
             If curDisplayMode = eDisplayMode.Overlay Then
@@ -83,7 +83,7 @@ Partial Public Class frmPLOTSY
                         SetDataSourceCurGraphTemplate(curDataSource(i))
                     End If
                     If (curDataSource(i).curGraphTemplateID <> -1) _
-                            AndAlso (Graph(curDataSource(i).curGraphTemplateID).Axes(0).calcUnits = Graph(curDataSource(0).curGraphTemplateID).Axes(0).calcUnits) Then
+                            AndAlso (n = -1 OrElse Graph(curDataSource(i).curGraphTemplateID).Axes(0).calcUnits = Graph(ds(0).curGraphTemplateID).Axes(0).calcUnits) Then
                         n += 1
                         ds(n) = curDataSource(i)
                     End If
@@ -196,7 +196,7 @@ Partial Public Class frmPLOTSY
                         With CL
                             Dim yHT2 As Single = CL.ay2.ht
                             If (Graph(ds(0).curGraphTemplateID).Axes(2).LockXAxis = 1) Then yHT2 = CSng((Graph(ds(0).curGraphTemplateID).Axes(2).calcMax - Graph(ds(0).curGraphTemplateID).Axes(2).calcMin) * Graph(ds(0).curGraphTemplateID).Axes(2).calcScale)
-                            gr.DrawLine(p, .ay2.x, .ay2.y, .ay2.x, .ay2.y + .ay2.ht)
+                            gr.DrawLine(p, .ay2.x, .ay2.y + .ay2.ht - yHT2, .ay2.x, .ay2.y + .ay2.ht)
                         End With
                     End If
 
@@ -433,7 +433,7 @@ Partial Public Class frmPLOTSY
         pathImport = pathUser
         pathTemplates = pathUser & "templates\"
 
-        If OnLoadDeleteTemp = True Then
+        If OnLoadDeleteTemp = True AndAlso IO.Directory.Exists(pathTemp) Then
             ' Only .tdt files last written more than 30 seconds ago are deleted.
             Dim LesserDT As DateTime = DateAdd(DateInterval.Second, -30, Now())
             Dim FileList() As String = IO.Directory.GetFiles(pathTemp, "*.tdt")
@@ -460,10 +460,11 @@ Partial Public Class frmPLOTSY
         ' stays.
         pathImport = rgkPlotsy.GetValue("ImportPath", pathImport).ToString()
 
-        ' The form closes when the temp folder still does not exist.
+        ' The form closes, and loads nothing more, when the temp folder still does not exist.
         If IO.Directory.Exists(pathTemp) = False Then
             MessageBox.Show("Temp path wasn't created: " & pathTemp)
             Me.Close()
+            Exit Sub
         End If
 
         If IO.File.Exists(pathProg & "style.txt") Then
@@ -620,7 +621,7 @@ Partial Public Class frmPLOTSY
             ' Printing left a printer-mode layout with hard-margin offsets, so the screen layout
             ' is rebuilt.
             CalcPageLayout(curLayoutID, 0, 0)
-            CalcGraphLayout(curLayoutID, glbGraphID, False, eMode.screen)
+            CalcGraphLayout(curLayoutID, glbGraphID, chkGraphOnly.Checked, eMode.screen)
             RefreshPagesVisible(False, 1023)
 
         End If
