@@ -827,7 +827,7 @@ Module modPLOTSY
                                             If IsNumeric(itm(0).Trim) = True Then
                                                 ' A non-numeric id leaves .id at 0. Lookups
                                                 ' elsewhere use the array index, not .id.
-                                                .id = Convert.ToInt32(itm(0))
+                                                .id = CInt(itm(0))
                                             End If
                                             .name = itm(1).Trim
                                             .units = ""
@@ -838,16 +838,16 @@ Module modPLOTSY
                                                 .units = itm(2).Trim
                                             End If
                                             If itm.GetUpperBound(0) >= 3 Then
-                                                If IsNumeric(itm(3).Trim) = True Then .decPlaces = Convert.ToInt32(itm(3))
+                                                If IsNumeric(itm(3).Trim) = True Then .decPlaces = CInt(itm(3))
                                             End If
                                             If itm.GetUpperBound(0) >= 4 Then
                                                 .desc = itm(4).Trim
                                             End If
                                             If itm.GetUpperBound(0) >= 5 Then
-                                                If IsNumeric(itm(5).Trim) = True Then .width = Convert.ToInt32(itm(5))
+                                                If IsNumeric(itm(5).Trim) = True Then .width = CInt(itm(5))
                                             End If
                                             If itm.GetUpperBound(0) >= 6 Then
-                                                If IsNumeric(itm(6).Trim) = True Then .headerID = Convert.ToInt32(itm(6))
+                                                If IsNumeric(itm(6).Trim) = True Then .headerID = CInt(itm(6))
                                             End If
                                             ' Superscripts are put in for display, so "m3/ha"
                                             ' becomes "m³/ha". FixFilename turns them back into
@@ -910,11 +910,13 @@ Module modPLOTSY
                                                             If IsNumeric(rng2(1)) Then
                                                                 tmpRng(1) = Convert.ToInt32(rng2(1))
                                                             End If
-                                                            Dim curcol As Integer = .ColID.GetUpperBound(0) + 1
-                                                            ReDim Preserve .ColID(curcol + tmpRng(1) - tmpRng(0))
-                                                            For i3 As Integer = 0 To tmpRng(1) - tmpRng(0)
-                                                                .ColID(curcol + i3) = tmpRng(0) + i3
-                                                            Next i3
+                                                            If tmpRng(1) >= tmpRng(0) Then
+                                                                Dim curcol As Integer = .ColID.GetUpperBound(0) + 1
+                                                                ReDim Preserve .ColID(curcol + tmpRng(1) - tmpRng(0))
+                                                                For i3 As Integer = 0 To tmpRng(1) - tmpRng(0)
+                                                                    .ColID(curcol + i3) = tmpRng(0) + i3
+                                                                Next i3
+                                                            End If
                                                         End If
                                                     Else
                                                         ReDim Preserve .ColID(.ColID.GetUpperBound(0) + 1)
