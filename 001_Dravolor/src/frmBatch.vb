@@ -18,7 +18,7 @@ Public Class frmBatch
         'Create a fake ECO file and load values
         '
         Try
-            Dim aLine() As String = IO.File.ReadAllLines(path & Filename, System.Text.Encoding.UTF7)
+            Dim aLine() As String = IO.File.ReadAllLines(path & Filename, System.Text.Encoding.UTF8)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "LoadBatchEco()")
             Return -1
@@ -63,7 +63,7 @@ Public Class frmBatch
         'Read file
         '
         Try
-            aLine = IO.File.ReadAllLines(path & Filename, System.Text.Encoding.UTF7)
+            aLine = IO.File.ReadAllLines(path & Filename, System.Text.Encoding.UTF8)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "LoadBatchRgm()")
             Exit Sub
