@@ -500,8 +500,8 @@ Partial Module modDRAVOLOR
         Dim lns() As String
         Try
             ' Path and Name are joined directly, so Path must end with a separator. The file is
-            ' decoded as UTF-7.
-            lns = System.IO.File.ReadAllLines(eco.Header.Path & eco.Header.Name, System.Text.Encoding.UTF7)
+            ' decoded as UTF-8.
+            lns = System.IO.File.ReadAllLines(eco.Header.Path & eco.Header.Name, System.Text.Encoding.UTF8)
         Catch ex As Exception
             MessageBox.Show(ex.Message, "LoadECO()")
             Return
