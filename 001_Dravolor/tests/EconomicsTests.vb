@@ -147,6 +147,8 @@ Public Class EconomicsTests
             ShowSensitivity(m)
             Dim txt As String = ReportToText(False)
             Assert.StartsWith("Based On:  " & sSensitivityMode(m), Line(txt, "Based On"))
+            ' SV and NPV are in discounted dollars, and the page says so.
+            Assert.Equal(m <> eSensitivityMode.IRR, txt.Contains("Note: All values are in discounted dollars."))
             Dim row() As String = Line(txt, "60" & vbTab).Split(vbTab)
             Select Case m
                 Case eSensitivityMode.SV
@@ -201,10 +203,18 @@ Public Class EconomicsTests
     <Fact>
     Public Sub ReportPrintsAndSavesAsPdf()
         eco.HarvRow = 2
+        rgm.filename = "forêt.rgm"
         CalcReport(eco, rgm, cDIS(0))
+        rgm.filename = "stand.rgm"
         Dim pdf As String = Path.Combine(Path.GetTempPath(), "dravolor-economics", "report.pdf")
         Assert.Equal(0, ReportToPDF(pdf, False))
-        Assert.StartsWith("%PDF", File.ReadAllText(pdf))
+        ' One byte a character, in the font's WinAnsiEncoding: "ê" keeps its glyph, and startxref still gives
+        ' the byte offset of the xref table.
+        Dim written As String = Text.Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(pdf))
+        Assert.StartsWith("%PDF", written)
+        Assert.Contains("(forêt.rgm) Tj", written)
+        Dim xref As Integer = CInt(written.Substring(written.LastIndexOf("startxref") + 9).Trim.Split(vbCrLf.ToCharArray)(0))
+        Assert.Equal("xref", written.Substring(xref, 4))
         Using b As New Bitmap(850, 1100), g As Graphics = Graphics.FromImage(b)
             g.ScaleTransform(0.1F, 0.1F)
             PrinterPage = 1 : PrinterPageCount = 2

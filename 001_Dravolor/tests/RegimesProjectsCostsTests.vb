@@ -15,6 +15,12 @@ Public Class RegimesProjectsCostsTests
         "80" & vbTab & "80" & vbTab & "16" & vbTab & "290" & vbTab & "260" & vbTab & "1500" & vbTab & "780" & vbTab & "0.2" & vbTab & "0.3" & vbTab & "1" & vbTab & "260" & vbCrLf &
         "*Product" & vbCrLf & "Logs" & vbTab & "PL" & vbCrLf & "Link" & vbTab & "Logs" & vbCrLf & "Age" & vbTab & "Sawlog" & vbCrLf & "yrs" & vbCrLf & "40" & vbTab & "42" & vbCrLf & "80" & vbTab & "182" & vbCrLf & "*EOF"
 
+    Private Shared ReadOnly Thinned As String = String.Join(vbCrLf, "*AppType", "TIPSY", "*Header", "Thinned regime", "*Activities", "CT" & vbTab & vbTab & "YES" & vbTab & "40",
+        "*DravolorData", "#ID	Age	Ht	gVol	mVol	gStems	mStems	gVPT	mVPT	LRF	PL", "20	20	8	90	60	1500	180	0.1	0.3	1	60",
+        "40	40	14	250	200	1400	700	0.2	0.3	1	200", "40	40	14	150	120	800	400	0.2	0.3	1	120", "40	40	14	100	80	600	300	0.2	0.3	1	80",
+        "60	60	18	300	260	800	600	0.4	0.4	1	260", "80	80	22	420	380	780	600	0.5	0.6	1	380",
+        "*Product", "Logs	PL", "Link	Logs", "Age	Sawlog", "yrs", "20	40", "40	160", "40	100", "40	60", "60	200", "80	300")
+
     Public Sub New()
         If Main Is Nothing Then Start()
         ProjectChanges = 0 : CompareChanges = 0
@@ -174,6 +180,10 @@ Public Class RegimesProjectsCostsTests
         dlg.txtDiscountRate.Text = "6"
         CallPrivate(dlg, "txtDiscountRate_Leave", dlg, EventArgs.Empty)
         Assert.Equal(0.06, created.DiscountRate)
+        ' A duration in part-years is taken in whole years.
+        dlg.txtRealIncDuration.Text = "2.5"
+        CallPrivate(dlg, "txtRealIncDuration_Leave", dlg, EventArgs.Empty)
+        Assert.Equal(2, created.RealIncDuration)
 
         Dim sb As New Text.StringBuilder
         AddDiscountAssumptions(sb, created)
@@ -244,6 +254,7 @@ Public Class RegimesProjectsCostsTests
         eco.HarvRow = 6
         cRGM(0).path = pathUser : cRGM(0).filename = "Exported.rgm"
         cRGM(0).GYModelPath = pathUser & "tipsy.exe" : cRGM(0).GYModelName = "tipsy"
+        cRGM(0).Header = "Fd+Hw, 28 m³/ha"
         eco.Header.Path = pathUser : eco.Header.Name = "Exported.rgm"
         SaveRegEcoFile(eco, cRGM(0), False)
 
@@ -251,6 +262,7 @@ Public Class RegimesProjectsCostsTests
         Assert.Equal("1", GetUserValue(cECO(1), cRGM(1), cActTemp(Activity("ADMIN")).gidActOn))
         Assert.Equal(6, cECO(1).HarvRow)
         Assert.Equal("tipsy", cRGM(1).GYModelName)
+        Assert.Contains("Fd+Hw, 28 m³/ha", cRGM(1).Header)
 
         Main.UpdateDropDown()
         curRgmID = 0
@@ -274,6 +286,18 @@ Public Class RegimesProjectsCostsTests
             Assert.Equal(picks(i, 2), cECO(0).HarvRow)
             Assert.Equal(cRGM(0).cEconDataPreOAF(picks(i, 2)).YearSinceDisturbance, cECO(0).HarvAge)
         Next
+        ' A commercial thinning at 40 gives rows before, after and removed; the removal row is not listed, and
+        ' the 80-year item stays the 80-year row when the regime is shown again.
+        File.WriteAllText(pathUser & "Thinned.rgm", Thinned)
+        Import("Thinned.rgm")
+        Main.cmbRegime.Items.Clear()
+        Main.UpdateDropDown()
+        Main.cmbRegime.SelectedIndex = 1
+        Main.cmbHarvAge.SelectedIndex = Main.cmbHarvAge.FindStringExact("80.0")
+        Assert.Equal(80, cECO(1).HarvAge)
+        Main.cmbRegime.SelectedIndex = 0
+        Main.cmbRegime.SelectedIndex = 1
+        Assert.Equal("80.0", Main.cmbHarvAge.Text)
     End Sub
 
 End Class
