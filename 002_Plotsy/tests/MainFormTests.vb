@@ -112,15 +112,23 @@ Public Class MainFormTests
     <Fact>
     Public Sub ScreenLayoutsShowTwoSourcesSideBySideOrOverlaid()
         Dim frm As frmPLOTSY = ShowMain()
+        ' The first source, of another AppType, has no graph template; overlaid, the two after it are drawn.
+        File.WriteAllText(DataFile("OTHER.tcl"), "*COLUMNS" & vbLf & "0	Age	yrs" & vbLf & "1	Stems	/ha" & vbLf)
+        File.WriteAllText(DataFile("other.tdt"), "*AppType" & vbLf & "OTHER" & vbLf & "*Data" & vbLf & "10	900" & vbLf)
+        LoadDataSource(GetDataSource(DataFile("other.tdt"), frm.lstDataSource, Nothing))
         CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
         CallPrivate(frm, "LoadFile", DataFile("demo1.gph"))
-        frm.lstDataSource.SetSelected(0, True)
         frm.lstDataSource.SetSelected(1, True)
+        frm.lstDataSource.SetSelected(2, True)
         Try
             frm.optVert.Checked = True
             Assert.Equal(eDisplayMode.Vertical, curDisplayMode)
             frm.optOverlay.Checked = True
             Assert.Equal(eDisplayMode.Overlay, curDisplayMode)
+            ' Its AppType has no template yet, so the program asks for the columns of a new one: cancelled.
+            DialogTests.WhenOpen(Of frmColumns)(Sub(f) f.cmdCancel.PerformClick())
+            frm.lstDataSource.SetSelected(0, True)
+            Assert.Same(frm.lstDataSource.Items(0), curDataSource(0))
             Assert.True(frm.cmbOverlayMode.Enabled)
             Assert.Equal("Line Types", frm.cmbOverlayMode.Text)
         Finally
