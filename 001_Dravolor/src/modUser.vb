@@ -665,7 +665,7 @@ nope:
         Next
     End Sub
     Friend Sub setupActTemp(ByRef eco As clsEconomics, ByRef rgm As clsRegime)
-        'BUG 1153 - The expandable ID calculation relies upon the current activity being on or off by default.
+        'The expandable ID calculation relies upon the current activity being on or off by default.
         'STEP 0A - Calculate "On" variable for activities.
         For i As Integer = 0 To cActTemp.GetUpperBound(0)
             If cActTemp(i).gidActOn <> -1 Then
@@ -708,7 +708,7 @@ nope:
 
         Next
 
-        'BUG 1153 - Setup the "hot spot" expansion ID - based upon the duplicates and state of previous activities.
+        'Setup the "hot spot" expansion ID - based upon the duplicates and state of previous activities.
         For i As Integer = 0 To cActTemp.GetUpperBound(0)
             With cActTemp(i)
                 .Locked = False

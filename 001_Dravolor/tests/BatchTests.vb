@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 9: the batch run (frmBatch Start Batch) over two regimes, two discount sets and two harvest
+''' The batch run (frmBatch Start Batch) over two regimes, two discount sets and two harvest
 ''' ages, after the program's start-up steps (those of EconomicsTests, with its stand regime).
 ''' </summary>
 <Collection("Program state")>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 8: the Compare page and early stand replacement. Dravolor's start-up steps load the shipped
+''' The Compare page and early stand replacement. Dravolor's start-up steps load the shipped
 ''' styles and activities, the shipped sample regime is imported into the main window (not shown),
 ''' and its handlers are called as its controls call them; dialogs are answered once they are shown.
 ''' </summary>

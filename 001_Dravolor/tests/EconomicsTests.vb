@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 7: economics, the Benefits, Results, Report and Sensitivity pages, copy, save, print and
+''' Economics, the Benefits, Results, Report and Sensitivity pages, copy, save, print and
 ''' Send to Plotsy.
 ''' The program's start-up steps load the shipped styles and activities, then a small regime:
 ''' one stand, Douglas-fir and redcedar logs, harvest ages 40 to 70.

@@ -1,5 +1,5 @@
 ﻿''' <summary>
-''' Issue 10: the built-in help (help.ez as the build ships it in bin/Dravolor) and Return to TIPSY
+''' The built-in help (help.ez as the build ships it in bin/Dravolor) and Return to TIPSY
 ''' (the stand-in bin/TIPSY/wintipsy.exe).
 ''' </summary>
 <Collection("Program state")>

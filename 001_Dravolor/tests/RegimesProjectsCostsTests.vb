@@ -1,5 +1,5 @@
 ''' <summary>
-''' Regime files, projects, the Costs sheet, discount assumptions and location (issue 6). Dravolor is
+''' Regime files, projects, the Costs sheet, discount assumptions and location. Dravolor is
 ''' started as frmDravolor_Load and Start do, without showing the window: the program folder is the
 ''' build's bin/Dravolor, the user folder (holding the samples, as after a first run) and the temp
 ''' (drop) folder are new temp folders. Handlers are called as their menus and controls call them.

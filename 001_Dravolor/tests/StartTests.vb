@@ -4,7 +4,7 @@ Imports Microsoft.Win32
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The start and its jobs (issue 3), through the main window as the program starts it, with the test folder
+''' The start and its jobs, through the main window as the program starts it, with the test folder
 ''' as the program folder (Style.txt and Activities.ez are copied there). The user's Dravolor settings are put
 ''' back after each test.
 ''' </summary>
