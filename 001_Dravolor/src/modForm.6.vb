@@ -346,243 +346,243 @@ Partial Module modForm
             With cForm(FormID).cSect(SectID)
                 CreateFormBitmap(FormID, SectID, .bForm)
                 Dim g As Graphics = Graphics.FromImage(.bForm)
-                Dim prevBrushControl = BrushControl
+                Dim prevBrushControl As Brush = BrushControl
                 Try
-                ' BrushControl is module-wide. A grid section with its own cell colour uses its own
-                ' brush for this draw only; the previous brush is put back when the draw ends.
-                If .GridSectID <> -1 AndAlso cForm(FormID).cSect(SectID).CellBackCol > 0 Then BrushControl = New SolidBrush(cColor(cForm(FormID).cSect(SectID).CellBackCol).C)
-                g.Clear(cColor(cForm(FormID).cSect(SectID).PageBackCol).C)
-                ' Grid sections get a line along the top and bottom pixel rows, drawn with control
-                ' 0's pen. The bottom line sits at Height - 1 to stay inside the bitmap.
-                If .GridSectID <> -1 Then
-                    c = .cControl(0)
-                    If c.PenID <> 0 Then
-                        Dim backP = cPen(c.PenID).P
-                        g.DrawLine(backP, 0, 0, .bForm.Width, 0)
-                        g.DrawLine(backP, 0, (.bForm.Height - 1), .bForm.Width, (.bForm.Height - 1))
-                    End If
-                End If
-
-                Dim pb As String = "PAGE BREAK"
-                Dim iFontID As Integer = GetFontID("form")
-                Dim r As RectangleF = MeasureText(pb, cFont(iFontID).F, g)
-
-                t.X = (.PageSizeWidth / 2) / formScale - (r.Width / 2)
-                'Page break
-                For f = .PageSizeHeight To .PageHeight Step .PageSizeHeight
-                    t.Y = f / formScale
-                    ' Each half of the line stops 2 pixels short of the centred label.
-                    g.DrawLine(Pens.LightGray, 0, t.Y, CSng(((.PageSizeWidth / 2) / formScale) - (r.Width / 2) - 2), t.Y)
-                    g.DrawLine(Pens.LightGray, CSng(((.PageSizeWidth / 2) / formScale) + (r.Width / 2) + 2), t.Y, CSng(.PageSizeWidth / formScale), t.Y)
-                    g.DrawString(pb, cFont(iFontID).F, Brushes.LightGray, t.X, t.Y - (r.Height / 2))
-                Next
-
-                Dim r2 As RectangleF
-                For f = 0 To .cDrawShape.GetUpperBound(0)
-                    c = .cControl(.cDrawShape(f).ControlID)
-                    r2.X = .cDrawShape(f).Region.X / formScale
-                    r2.Y = .cDrawShape(f).Region.Y / formScale
-                    r2.Width = .cDrawShape(f).Region.Width / formScale
-                    r2.Height = .cDrawShape(f).Region.Height / formScale
-                    Select Case .cDrawShape(f).Shape
-                    Case eShape.Line : g.DrawLine(cPen(c.PenID).P, r2.X, r2.Y, r2.Right, r2.Bottom)
-                    Case eShape.Box : g.DrawRectangle(cPen(c.PenID).P, r2.X, r2.Y, r2.Width, r2.Height)
-                    End Select
-                Next
-                Dim r3 As RectangleF
-                For f = 0 To .cDrawInsert.GetUpperBound(0)
-                    c = .cControl(.cDrawInsert(f).ControlID)
-                    r3.X = .cDrawInsert(f).Region.X / formScale
-                    r3.Y = .cDrawInsert(f).Region.Y / formScale
-                    r3.Width = .cDrawInsert(f).Region.Width / formScale
-                    r3.Height = .cDrawInsert(f).Region.Height / formScale
-                    Select Case .cDrawInsert(f).InsertType
-                    Case eInsertType.Method
-                        ' A nested section's bitmap is reused as it stands. It is redrawn only
-                        ' while its bForm is Nothing, so changes to that section show here only
-                        ' after its bitmap is cleared.
-                        If cForm(FormID).cSect(.cDrawInsert(f).SectID).bForm Is Nothing Then
-                            DrawForm(FormID, .cDrawInsert(f).SectID)
+                    ' BrushControl is module-wide. A grid section with its own cell colour uses its own
+                    ' brush for this draw only; the previous brush is put back when the draw ends.
+                    If .GridSectID <> -1 AndAlso cForm(FormID).cSect(SectID).CellBackCol > 0 Then BrushControl = New SolidBrush(cColor(cForm(FormID).cSect(SectID).CellBackCol).C)
+                    g.Clear(cColor(cForm(FormID).cSect(SectID).PageBackCol).C)
+                    ' Grid sections get a line along the top and bottom pixel rows, drawn with control
+                    ' 0's pen. The bottom line sits at Height - 1 to stay inside the bitmap.
+                    If .GridSectID <> -1 Then
+                        c = .cControl(0)
+                        If c.PenID <> 0 Then
+                            Dim backP = cPen(c.PenID).P
+                            g.DrawLine(backP, 0, 0, .bForm.Width, 0)
+                            g.DrawLine(backP, 0, (.bForm.Height - 1), .bForm.Width, (.bForm.Height - 1))
                         End If
-                        ' Drawn unscaled because the nested bitmap is already at screen scale.
-                        g.DrawImageUnscaled(cForm(FormID).cSect(.cDrawInsert(f).SectID).bForm, r3.X, r3.Y)
-                        ' Hotspot slots are input index, text index and insert index, with -1 for
-                        ' the unused ones; this one records the insert.
-                        AddHotSpot(FormID, SectID, r3.X, r3.Y, r3.Width, r3.Height, -1, -1, f)
-                    Case eInsertType.Table
-                        Dim da As clsTable = GetTable(FormID, .cDrawInsert(f).SectID)
-                        ' Integer division truncates each height and width. With formScale 4, a
-                        ' 250-unit column becomes 62 pixels, so a table can come out narrower than
-                        ' its region.
-                        Dim cyh As Integer = da.HeaderRowHeight \ formScale
-                        Dim cyhd As Integer = da.RowHeight \ formScale
-                        Dim fontID As Integer = GetFontID("HeaderBold")
-                        Dim fontHID As Integer = GetFontID("Header")
-                        Dim r4 As Rectangle = New Rectangle()
-                        ' r4 is an integer Rectangle, so the position is rounded to whole pixels.
-                        r4.X = r3.X
-                        r4.Y = r3.Y
-                        r4.Height = cyh
-                        Dim fullHeader As String
-                        For col = 0 To da.Data.GetUpperBound(0)
-                            fullHeader = ""
-                            If da.ColLookupID(col) = -1 Then
-                                fullHeader = da.Header(col)
-                            Else
-                                fullHeader = da.LookupColHeader(da.ColLookupID(col))
+                    End If
+
+                    Dim pb As String = "PAGE BREAK"
+                    Dim iFontID As Integer = GetFontID("form")
+                    Dim r As RectangleF = MeasureText(pb, cFont(iFontID).F, g)
+
+                    t.X = (.PageSizeWidth / 2) / formScale - (r.Width / 2)
+                    'Page break
+                    For f = .PageSizeHeight To .PageHeight Step .PageSizeHeight
+                        t.Y = f / formScale
+                        ' Each half of the line stops 2 pixels short of the centred label.
+                        g.DrawLine(Pens.LightGray, 0, t.Y, CSng(((.PageSizeWidth / 2) / formScale) - (r.Width / 2) - 2), t.Y)
+                        g.DrawLine(Pens.LightGray, CSng(((.PageSizeWidth / 2) / formScale) + (r.Width / 2) + 2), t.Y, CSng(.PageSizeWidth / formScale), t.Y)
+                        g.DrawString(pb, cFont(iFontID).F, Brushes.LightGray, t.X, t.Y - (r.Height / 2))
+                    Next
+
+                    Dim r2 As RectangleF
+                    For f = 0 To .cDrawShape.GetUpperBound(0)
+                        c = .cControl(.cDrawShape(f).ControlID)
+                        r2.X = .cDrawShape(f).Region.X / formScale
+                        r2.Y = .cDrawShape(f).Region.Y / formScale
+                        r2.Width = .cDrawShape(f).Region.Width / formScale
+                        r2.Height = .cDrawShape(f).Region.Height / formScale
+                        Select Case .cDrawShape(f).Shape
+                        Case eShape.Line : g.DrawLine(cPen(c.PenID).P, r2.X, r2.Y, r2.Right, r2.Bottom)
+                        Case eShape.Box : g.DrawRectangle(cPen(c.PenID).P, r2.X, r2.Y, r2.Width, r2.Height)
+                        End Select
+                    Next
+                    Dim r3 As RectangleF
+                    For f = 0 To .cDrawInsert.GetUpperBound(0)
+                        c = .cControl(.cDrawInsert(f).ControlID)
+                        r3.X = .cDrawInsert(f).Region.X / formScale
+                        r3.Y = .cDrawInsert(f).Region.Y / formScale
+                        r3.Width = .cDrawInsert(f).Region.Width / formScale
+                        r3.Height = .cDrawInsert(f).Region.Height / formScale
+                        Select Case .cDrawInsert(f).InsertType
+                        Case eInsertType.Method
+                            ' A nested section's bitmap is reused as it stands. It is redrawn only
+                            ' while its bForm is Nothing, so changes to that section show here only
+                            ' after its bitmap is cleared.
+                            If cForm(FormID).cSect(.cDrawInsert(f).SectID).bForm Is Nothing Then
+                                DrawForm(FormID, .cDrawInsert(f).SectID)
                             End If
-                            r4.Width = da.ColWidth(col) \ formScale
-                            g.FillRectangle(cBrush(GetBrushID("HeaderFill")).B, r4)
-                            ' Every header uses Align(1); data cells use Align(ColAlign).
-                            g.DrawString(fullHeader, cFont(fontID).F, cBrush(c.FontBrushID).B, r4, Align(1))
-                            g.DrawRectangle(cPen(c.PenID).P, r4)
-                            r4.X += r4.Width
-                        Next
-                        r4.Y += r4.Height
-                        r4.Height = cyhd
-                        For rw = 0 To da.Data.GetUpperBound(1)
+                            ' Drawn unscaled because the nested bitmap is already at screen scale.
+                            g.DrawImageUnscaled(cForm(FormID).cSect(.cDrawInsert(f).SectID).bForm, r3.X, r3.Y)
+                            ' Hotspot slots are input index, text index and insert index, with -1 for
+                            ' the unused ones; this one records the insert.
+                            AddHotSpot(FormID, SectID, r3.X, r3.Y, r3.Width, r3.Height, -1, -1, f)
+                        Case eInsertType.Table
+                            Dim da As clsTable = GetTable(FormID, .cDrawInsert(f).SectID)
+                            ' Integer division truncates each height and width. With formScale 4, a
+                            ' 250-unit column becomes 62 pixels, so a table can come out narrower than
+                            ' its region.
+                            Dim cyh As Integer = da.HeaderRowHeight \ formScale
+                            Dim cyhd As Integer = da.RowHeight \ formScale
+                            Dim fontID As Integer = GetFontID("HeaderBold")
+                            Dim fontHID As Integer = GetFontID("Header")
+                            Dim r4 As Rectangle = New Rectangle()
+                            ' r4 is an integer Rectangle, so the position is rounded to whole pixels.
                             r4.X = r3.X
+                            r4.Y = r3.Y
+                            r4.Height = cyh
+                            Dim fullHeader As String
                             For col = 0 To da.Data.GetUpperBound(0)
                                 fullHeader = ""
                                 If da.ColLookupID(col) = -1 Then
-                                    fullHeader = da.Data(col, rw)
+                                    fullHeader = da.Header(col)
                                 Else
-                                    fullHeader = da.LookupData(da.ColLookupID(col), rw)
+                                    fullHeader = da.LookupColHeader(da.ColLookupID(col))
                                 End If
                                 r4.Width = da.ColWidth(col) \ formScale
-                                ' A ColNotes value of 1 gets a light yellow fill instead of the
-                                ' Control brush.
-                                If da.ColNotes(col) = 1 Then
-                                    g.FillRectangle(Brushes.LightYellow, r4)
-                                Else
-                                    g.FillRectangle(cBrush(GetBrushID("Control")).B, r4)
-                                End If
-                                g.DrawString(fullHeader, cFont(fontHID).F, cBrush(c.FontBrushID).B, r4, Align(da.ColAlign(col)))
+                                g.FillRectangle(cBrush(GetBrushID("HeaderFill")).B, r4)
+                                ' Every header uses Align(1); data cells use Align(ColAlign).
+                                g.DrawString(fullHeader, cFont(fontID).F, cBrush(c.FontBrushID).B, r4, Align(1))
                                 g.DrawRectangle(cPen(c.PenID).P, r4)
                                 r4.X += r4.Width
                             Next
                             r4.Y += r4.Height
-                        Next
-                    Case Else
-                        ' Any other insert type is filled red.
-                        g.FillRectangle(Brushes.Red, r3)
-                    End Select
-                Next
-
-                'Image
-                Dim bm As Bitmap
-                Dim r6 As RectangleF
-                For f = 0 To .cDrawImage.GetUpperBound(0)
-                    c = .cControl(.cDrawImage(f).ControlID)
-                    r6.X = .cDrawImage(f).Region.X / formScale
-                    r6.Y = .cDrawImage(f).Region.Y / formScale
-                    r6.Width = .cDrawImage(f).Region.Width / formScale
-                    r6.Height = .cDrawImage(f).Region.Height / formScale
-                    ' The file is loaded from ImagePath on every draw and disposed at once. A
-                    ' missing or unreadable file makes the Bitmap constructor throw.
-                    bm = New Bitmap(ImagePath & .cDrawImage(f).Filename)
-                    ' Scale stretches the image to its region; otherwise the image draws at native
-                    ' size, while the border still follows the region.
-                    If .cDrawImage(f).Scale Then
-                        g.DrawImage(bm, r6)
-                    Else
-                        g.DrawImageUnscaled(bm, r6.X, r6.Y)
-                    End If
-
-                    If c.PenID <> 0 Then
-                        g.DrawRectangle(cPen(c.PenID).P, r6.X, r6.Y, r6.Width, r6.Height)
-                    End If
-                    bm.Dispose()
-                Next
-
-                'Text
-                For f = 0 To .cDrawText.GetUpperBound(0)
-                    c = .cControl(.cDrawText(f).ControlID)
-                    t.X = .cDrawText(f).Region.X / formScale + TextOffset
-                    t.Y = (.cDrawText(f).Region.Y + cFont(c.FontID).VertOffset) / formScale + TextOffset
-                    Dim r7 As RectangleF = MeasureText(.cDrawText(f).Text, cFont(c.FontID).F, g)
-                    Select Case c.Align
-                    Case eAlign.Right : t.X = t.X - r7.Width
-                    Case eAlign.Middle : t.X = t.X - (r7.Width / 2)
-                    End Select
-                    If CType(c.Details, clsDetailText).LinkType = eLinkType.None Then
-                        g.DrawString(.cDrawText(f).Text, cFont(c.FontID).F, cBrush(c.FontBrushID).B, t)
-                    Else
-                        g.DrawString(.cDrawText(f).Text, cFont(c.FontID).Flink, BrushLink, t)
-                        ' The hotspot covers the measured text at its aligned position, not the
-                        ' whole region.
-                        AddHotSpot(FormID, SectID, t.X, t.Y, r7.Width, r7.Height, -1, f, -1)
-                    End If
-                Next
-                For f = 0 To .cDrawResult.GetUpperBound(0)
-                    c = .cControl(.cDrawResult(f).ControlID)
-                    t.X = .cDrawResult(f).Region.X / formScale
-                    t.Y = .cDrawResult(f).Region.Y / formScale
-                    width = .cDrawResult(f).Region.Width / formScale
-                    height = .cDrawResult(f).Region.Height / formScale
-                    If .cDrawResult(f).TextOnly = False Then
-                        g.FillRectangle(BrushControl, t.X, t.Y, width, height)
-                        If c.PenID <> 0 Then g.DrawRectangle(cPen(c.PenID).P, t.X, t.Y, width, height)
-                    End If
-                Next
-                Dim d As clsDetailInput
-                For f = 0 To .cDrawInp.GetUpperBound(0)
-                    c = .cControl(.cDrawInp(f).ControlID)
-                    t.X = .cDrawInp(f).Region.X / formScale
-                    t.Y = .cDrawInp(f).Region.Y / formScale
-                    width = .cDrawInp(f).Region.Width / formScale
-                    height = .cDrawInp(f).Region.Height / formScale
-                    d = CType(c.Details, clsDetailInput)
-                    If d.InputType = eInputType.Checkbox Then
-                        'Checkbox section
-                        g.FillRectangle(BrushControl, t.X, t.Y + (20 \ formScale), height - (40 \ formScale), height - (40 \ formScale))
-                        ' For checkboxes the hotspot covers the box only.
-                        AddHotSpot(FormID, SectID, t.X, t.Y + (20 \ formScale), height - (40 \ formScale), height - (40 \ formScale), f, -1, -1)
-                        If c.PenID <> 0 Then g.DrawRectangle(cPen(c.PenID).P, t.X, t.Y + (20 \ formScale), height - (40 \ formScale), height - (40 \ formScale))
-                    Else
-                        AddHotSpot(FormID, SectID, t.X, t.Y, width, height, f, -1, -1)
-                        Select Case d.InputType
-                        Case eInputType.Attachment
-                            MessageBox.Show("Attachment code needed here")
-
-                        Case eInputType.locked
-                            g.FillRectangle(BrushControl, t.X, t.Y, width, height)
-                            g.DrawString(.cDrawInp(f).Variable, cFont(c.FontID).F, cBrush(c.FontBrushID).B, t.X + TextOffset, t.Y + TextOffset)
-
-                        Case eInputType.list, eInputType.Method
-                            If .cDrawInp(f).Disabled Then
-                                g.FillRectangle(BrushDisabled, t.X, t.Y, width, height)
-                            Else
-                                g.FillRectangle(BrushControl, t.X, t.Y, width, height)
-                            End If
-                            ' At formScale 4, iw is 10: the triangle is 20 wide and 10 tall, and
-                            ' the strip is 10+10+5+5 = 30 pixels.
-                            Dim iw As Single = 40 \ formScale 'icon width
-                            Dim pf(2) As PointF 'function icon
-                            pf(0).X = t.X + width - iw - iw - (20 \ formScale)
-                            pf(1).X = pf(0).X + iw + iw
-                            pf(2).X = pf(0).X + iw
-                            pf(0).Y = t.Y + height / 2 - iw / 2
-                            pf(1).Y = pf(0).Y
-                            pf(2).Y = pf(0).Y + iw
-                            g.FillRectangle(cBrush(GetBrushID("ButtonFace")).B, t.X + width - iw - iw - (20 \ formScale) - (20 \ formScale), t.Y, iw + iw + (20 \ formScale) + (20 \ formScale), height)
-                            g.FillPolygon(cBrush(GetBrushID("Input")).B, pf)
-
+                            r4.Height = cyhd
+                            For rw = 0 To da.Data.GetUpperBound(1)
+                                r4.X = r3.X
+                                For col = 0 To da.Data.GetUpperBound(0)
+                                    fullHeader = ""
+                                    If da.ColLookupID(col) = -1 Then
+                                        fullHeader = da.Data(col, rw)
+                                    Else
+                                        fullHeader = da.LookupData(da.ColLookupID(col), rw)
+                                    End If
+                                    r4.Width = da.ColWidth(col) \ formScale
+                                    ' A ColNotes value of 1 gets a light yellow fill instead of the
+                                    ' Control brush.
+                                    If da.ColNotes(col) = 1 Then
+                                        g.FillRectangle(Brushes.LightYellow, r4)
+                                    Else
+                                        g.FillRectangle(cBrush(GetBrushID("Control")).B, r4)
+                                    End If
+                                    g.DrawString(fullHeader, cFont(fontHID).F, cBrush(c.FontBrushID).B, r4, Align(da.ColAlign(col)))
+                                    g.DrawRectangle(cPen(c.PenID).P, r4)
+                                    r4.X += r4.Width
+                                Next
+                                r4.Y += r4.Height
+                            Next
                         Case Else
-                            If .cDrawInp(f).Disabled Then
-                                g.FillRectangle(BrushDisabled, t.X, t.Y, width, height)
-                            Else
-                                g.FillRectangle(BrushControl, t.X, t.Y, width, height)
-                            End If
+                            ' Any other insert type is filled red.
+                            g.FillRectangle(Brushes.Red, r3)
                         End Select
-                        If c.PenID <> 0 Then g.DrawRectangle(cPen(c.PenID).P, t.X, t.Y, width, height)
-                    End If
-                Next
-                ' Only the Graphics is disposed; the bitmap stays in bForm for reuse as a nested
-                ' insert.
+                    Next
+
+                    'Image
+                    Dim bm As Bitmap
+                    Dim r6 As RectangleF
+                    For f = 0 To .cDrawImage.GetUpperBound(0)
+                        c = .cControl(.cDrawImage(f).ControlID)
+                        r6.X = .cDrawImage(f).Region.X / formScale
+                        r6.Y = .cDrawImage(f).Region.Y / formScale
+                        r6.Width = .cDrawImage(f).Region.Width / formScale
+                        r6.Height = .cDrawImage(f).Region.Height / formScale
+                        ' The file is loaded from ImagePath on every draw and disposed at once. A
+                        ' missing or unreadable file makes the Bitmap constructor throw.
+                        bm = New Bitmap(ImagePath & .cDrawImage(f).Filename)
+                        ' Scale stretches the image to its region; otherwise the image draws at native
+                        ' size, while the border still follows the region.
+                        If .cDrawImage(f).Scale Then
+                            g.DrawImage(bm, r6)
+                        Else
+                            g.DrawImageUnscaled(bm, r6.X, r6.Y)
+                        End If
+
+                        If c.PenID <> 0 Then
+                            g.DrawRectangle(cPen(c.PenID).P, r6.X, r6.Y, r6.Width, r6.Height)
+                        End If
+                        bm.Dispose()
+                    Next
+
+                    'Text
+                    For f = 0 To .cDrawText.GetUpperBound(0)
+                        c = .cControl(.cDrawText(f).ControlID)
+                        t.X = .cDrawText(f).Region.X / formScale + TextOffset
+                        t.Y = (.cDrawText(f).Region.Y + cFont(c.FontID).VertOffset) / formScale + TextOffset
+                        Dim r7 As RectangleF = MeasureText(.cDrawText(f).Text, cFont(c.FontID).F, g)
+                        Select Case c.Align
+                        Case eAlign.Right : t.X = t.X - r7.Width
+                        Case eAlign.Middle : t.X = t.X - (r7.Width / 2)
+                        End Select
+                        If CType(c.Details, clsDetailText).LinkType = eLinkType.None Then
+                            g.DrawString(.cDrawText(f).Text, cFont(c.FontID).F, cBrush(c.FontBrushID).B, t)
+                        Else
+                            g.DrawString(.cDrawText(f).Text, cFont(c.FontID).Flink, BrushLink, t)
+                            ' The hotspot covers the measured text at its aligned position, not the
+                            ' whole region.
+                            AddHotSpot(FormID, SectID, t.X, t.Y, r7.Width, r7.Height, -1, f, -1)
+                        End If
+                    Next
+                    For f = 0 To .cDrawResult.GetUpperBound(0)
+                        c = .cControl(.cDrawResult(f).ControlID)
+                        t.X = .cDrawResult(f).Region.X / formScale
+                        t.Y = .cDrawResult(f).Region.Y / formScale
+                        width = .cDrawResult(f).Region.Width / formScale
+                        height = .cDrawResult(f).Region.Height / formScale
+                        If .cDrawResult(f).TextOnly = False Then
+                            g.FillRectangle(BrushControl, t.X, t.Y, width, height)
+                            If c.PenID <> 0 Then g.DrawRectangle(cPen(c.PenID).P, t.X, t.Y, width, height)
+                        End If
+                    Next
+                    Dim d As clsDetailInput
+                    For f = 0 To .cDrawInp.GetUpperBound(0)
+                        c = .cControl(.cDrawInp(f).ControlID)
+                        t.X = .cDrawInp(f).Region.X / formScale
+                        t.Y = .cDrawInp(f).Region.Y / formScale
+                        width = .cDrawInp(f).Region.Width / formScale
+                        height = .cDrawInp(f).Region.Height / formScale
+                        d = CType(c.Details, clsDetailInput)
+                        If d.InputType = eInputType.Checkbox Then
+                            'Checkbox section
+                            g.FillRectangle(BrushControl, t.X, t.Y + (20 \ formScale), height - (40 \ formScale), height - (40 \ formScale))
+                            ' For checkboxes the hotspot covers the box only.
+                            AddHotSpot(FormID, SectID, t.X, t.Y + (20 \ formScale), height - (40 \ formScale), height - (40 \ formScale), f, -1, -1)
+                            If c.PenID <> 0 Then g.DrawRectangle(cPen(c.PenID).P, t.X, t.Y + (20 \ formScale), height - (40 \ formScale), height - (40 \ formScale))
+                        Else
+                            AddHotSpot(FormID, SectID, t.X, t.Y, width, height, f, -1, -1)
+                            Select Case d.InputType
+                            Case eInputType.Attachment
+                                MessageBox.Show("Attachment code needed here")
+
+                            Case eInputType.locked
+                                g.FillRectangle(BrushControl, t.X, t.Y, width, height)
+                                g.DrawString(.cDrawInp(f).Variable, cFont(c.FontID).F, cBrush(c.FontBrushID).B, t.X + TextOffset, t.Y + TextOffset)
+
+                            Case eInputType.list, eInputType.Method
+                                If .cDrawInp(f).Disabled Then
+                                    g.FillRectangle(BrushDisabled, t.X, t.Y, width, height)
+                                Else
+                                    g.FillRectangle(BrushControl, t.X, t.Y, width, height)
+                                End If
+                                ' At formScale 4, iw is 10: the triangle is 20 wide and 10 tall, and
+                                ' the strip is 10+10+5+5 = 30 pixels.
+                                Dim iw As Single = 40 \ formScale 'icon width
+                                Dim pf(2) As PointF 'function icon
+                                pf(0).X = t.X + width - iw - iw - (20 \ formScale)
+                                pf(1).X = pf(0).X + iw + iw
+                                pf(2).X = pf(0).X + iw
+                                pf(0).Y = t.Y + height / 2 - iw / 2
+                                pf(1).Y = pf(0).Y
+                                pf(2).Y = pf(0).Y + iw
+                                g.FillRectangle(cBrush(GetBrushID("ButtonFace")).B, t.X + width - iw - iw - (20 \ formScale) - (20 \ formScale), t.Y, iw + iw + (20 \ formScale) + (20 \ formScale), height)
+                                g.FillPolygon(cBrush(GetBrushID("Input")).B, pf)
+
+                            Case Else
+                                If .cDrawInp(f).Disabled Then
+                                    g.FillRectangle(BrushDisabled, t.X, t.Y, width, height)
+                                Else
+                                    g.FillRectangle(BrushControl, t.X, t.Y, width, height)
+                                End If
+                            End Select
+                            If c.PenID <> 0 Then g.DrawRectangle(cPen(c.PenID).P, t.X, t.Y, width, height)
+                        End If
+                    Next
                 Finally
                     If BrushControl IsNot prevBrushControl Then BrushControl.Dispose()
                     BrushControl = prevBrushControl
+                    ' Only the Graphics is disposed; the bitmap stays in bForm for reuse as a nested
+                    ' insert.
                     g.Dispose()
                 End Try
             End With
