@@ -19,7 +19,7 @@ Partial Public Class frmDravolor
             If .ShowDialog() = DialogResult.OK Then
                 ' CreateSubKey opens the key or creates it if absent; the new path is only read at
                 ' the next start, not applied to the running session.
-                Using key = My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey)
+                Using key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(DravolorCurUserKey)
                     key.SetValue("Activities", .FileName)
                 End Using
                 MessageBox.Show(ProductName & " has been updated to load your selected activites file on next start." & vbCrLf &

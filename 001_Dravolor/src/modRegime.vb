@@ -755,7 +755,7 @@ Module modRegime
 
         WriteRGM(sb, rgm)
         WriteTCL(sb, rgm.AppInfo, False)
-        Dim iChanges = eco.ChangesSinceLastSave
+        Dim iChanges As Integer = eco.ChangesSinceLastSave
         ' A shared name means one combined file. Otherwise the economics file is written
         ' separately after the regime file.
         If rgm.filename = eco.Header.Name Then
@@ -801,7 +801,7 @@ Module modRegime
 
         Dim sb As New System.Text.StringBuilder
 
-        Dim iChanges = eco.ChangesSinceLastSave
+        Dim iChanges As Integer = eco.ChangesSinceLastSave
         WriteECO(sb, eco)
 
         Try
