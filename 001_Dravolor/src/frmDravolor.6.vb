@@ -252,7 +252,7 @@ Partial Public Class frmDravolor
         SaveProject(False)
     End Sub
 
-    Private Sub tsmRegimeRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsmRegimeRemove.Click
+    Private Sub tsmRegimeRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         If curRgmID = -1 Then
             Exit Sub
         End If
@@ -713,7 +713,12 @@ Partial Public Class frmDravolor
                 End If
             End If
             If e.Location.Y - Me.TabCurrent.VerticalScroll.Value > Me.TabCurrent.Height Then
-                Me.TabCurrent.VerticalScroll.Value += 10
+                ' Nor above its maximum, so a step that would pass it lands on the maximum.
+                If Me.TabCurrent.VerticalScroll.Value > Me.TabCurrent.VerticalScroll.Maximum - 10 Then
+                    Me.TabCurrent.VerticalScroll.Value = Me.TabCurrent.VerticalScroll.Maximum
+                Else
+                    Me.TabCurrent.VerticalScroll.Value += 10
+                End If
             End If
 
             HighlightReport(hlMain, reptB, eHighLight.SelectText)
@@ -761,7 +766,13 @@ Partial Public Class frmDravolor
         Clipboard.SetText(strData)
     End Sub
 
-    Private Sub mnuRemoveRegime_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRemoveRegime.Click
+    Private Sub mnuRemoveRegime_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRemoveRegime.Click, tsmRegimeRemove.Click
+        ' The regime list's own Remove Regime comes here too, so compare columns follow either way.
+        ' That menu also opens with no regime loaded.
+        If curRgmID = -1 Then
+            Exit Sub
+        End If
+
         Dim intCount As Integer
         ' The combo item is removed first, so the renumbering loop below works on already shifted
         ' items.

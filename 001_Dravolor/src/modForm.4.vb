@@ -66,7 +66,7 @@ Partial Module modForm
                             Next i
                             top += ct.RowHeight
                         Next j
-                        .Region.Height = ct.Data.GetUpperBound(1) * ct.RowHeight + ct.HeaderRowHeight
+                        .Region.Height = (ct.Data.GetUpperBound(1) + 1) * ct.RowHeight + ct.HeaderRowHeight
                         ' The insert takes the whole line, so the next item starts at the left
                         ' below it.
                         cForm(FormID).cSect(SectID).CurLeft = 0

@@ -154,13 +154,15 @@ Partial Module modForm
             .formID = curFormID
             .time = Now()
         End With
-        Select Case MsgTyp
-            Case Is = eMsgTyp.warn
-                lblStat.Text = MsgText.Replace("&", "&&")
-            Case Else
-                lblStat.Text = MsgText.Replace("&", "&&")
+        If lblStat IsNot Nothing Then
+            Select Case MsgTyp
+                Case Is = eMsgTyp.warn
+                    lblStat.Text = MsgText.Replace("&", "&&")
+                Case Else
+                    lblStat.Text = MsgText.Replace("&", "&&")
 
-        End Select
+            End Select
+        End If
         If fMsg IsNot Nothing Then
             fMsg.lstMsg.Items.Add(MsgText)
             ' Selecting the newest entry scrolls it into view.

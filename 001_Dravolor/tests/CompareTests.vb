@@ -144,6 +144,25 @@ Public Class CompareTests
     End Sub
 
     <Fact>
+    Public Sub ARegimeRemovedFromItsListLeavesTheColumnsOfTheOthers()
+        Dim fix As Integer = 0
+        LoadRgmEco(SourceRoot & "data\samples\", "Sample.rgm", fix)
+        Main.UpdateDropDown()
+        Main.cmbRegime.SelectedIndex = 1
+        Send(9)
+        Dim shown() As String = Row("Final Harvest Age")
+        ' The first regime goes through the regime list's right-click menu.
+        Main.cmbRegime.SelectedIndex = 0
+        Main.tsmRegimeRemove.PerformClick()
+        Assert.Equal(0, cCompare.Single.RegID)
+        Assert.Equal(shown, Row("Final Harvest Age"))
+        ' With no regime left, the menu has nothing to remove.
+        Main.tsmRegimeRemove.PerformClick()
+        Main.tsmRegimeRemove.PerformClick()
+        Assert.Empty(cRGM)
+    End Sub
+
+    <Fact>
     Public Sub AProjectIsSavedAndReopenedWithItsCompareColumns()
         Send(eHarvAgeMode.MAI) : Send(9)
         ' The file keeps no base year for a column; one not edited comes back as its economics' own.

@@ -198,6 +198,13 @@ Public Class EconomicsTests
         HighlightReport(hl, b, eHighLight.SelectText)
         Assert.Equal(Line(ReportToText(False), "60" & vbTab) & vbCrLf, hl.SelectedToText)
         Assert.Contains("60,28.0,450.0,0,""32,940"",450.0", ReportToText(True))
+        ' A drag below a page scrolled to its end keeps it at the end.
+        Dim main As frmDravolor = ShowPage(ePage.Results)
+        Dim tab As TabPage = main.tabsMain.SelectedTab
+        tab.VerticalScroll.Value = tab.VerticalScroll.Maximum
+        CallPrivate(main, "pic_MouseDown", main.picResults, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        CallPrivate(main, "pic_MouseMove", main.picResults, New MouseEventArgs(MouseButtons.Left, 0, 5, tab.VerticalScroll.Value + tab.Height + 50, 0))
+        Assert.Equal(tab.VerticalScroll.Maximum, tab.VerticalScroll.Value)
     End Sub
 
     <Fact>

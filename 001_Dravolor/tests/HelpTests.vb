@@ -75,6 +75,17 @@ Public Class HelpTests
     End Sub
 
     <Fact>
+    Public Sub WhatFollowsATableOnAPageStartsBelowItsLastRow()
+        Dim page As String = Path.Combine(Path.GetTempPath, "dravolor-table.txt")
+        File.WriteAllText(page, "[PAGE,8500,11000,500,500,Control]" & vbCrLf & "[STYLE,Text,Text,Left][INSERT,TABLE,BEC]After[NL,220]", Text.Encoding.UTF8)
+        Dim id As Integer = LoadForm(page, eFileType.HelpForm, False)
+        Dim sect As clsSection = cForm(id).cSect(0)
+        Dim bec As clsTable = GetTable(-1, GetTableID(-1, "BEC"))
+        Dim lastRowBottom As Single = sect.cDrawInsert(0).Region.Y + bec.HeaderRowHeight + bec.Data.GetLength(1) * bec.RowHeight
+        Assert.True(sect.cDrawText.Last.Region.Y >= lastRowBottom)
+    End Sub
+
+    <Fact>
     Public Sub CopyPutsThePageTextOnTheClipboard()
         Show("Activity Costs & Product Prices")
         fHelp.tsbCopy.PerformClick()
