@@ -441,6 +441,14 @@ Module modPLOTSY
                 Catch ex As Exception
                     x = ex
                 End Try
+                ' A file still being written is tried again for two seconds. One that stays
+                ' unreadable, or is missing, is reported and the source is left without an AppType.
+                If ErrorCount >= 20 Then
+                    MessageBox.Show(x.Message)
+                    .AppTypeID = -1
+                    Exit Sub
+                End If
+                Threading.Thread.Sleep(100)
             Loop
             curFileTopic = eFileTopic.None
             ' View and graph hints are cleared, so values from an earlier load do not survive a
@@ -569,6 +577,7 @@ Module modPLOTSY
                                     .AppTypeID = LoadColumns(.Path, t)
                                     If .AppTypeID < 0 Then
                                         MessageBox.Show("AppType file could not be found: " & t)
+                                        Exit Sub
                                     End If
                                     .AppType = AppInfo(.AppTypeID).AppType
                                     .ColAmt = AppInfo(.AppTypeID).Col.GetUpperBound(0)
@@ -1770,9 +1779,11 @@ Module modPLOTSY
 
             For i As Integer = 0 To .SerThm.GetUpperBound(0)
                 With .SerThm(i)
-                    ' A name with no match gives column 0, not -1.
+                    ' A name with no match gives column 0, not -1. An empty theme column name is a
+                    ' series without a theme, -1.
                     .YColID = LookupColumnID(.YColName, Graph(ID).AppTypeID)
-                    .ThemeColID = LookupColumnID(.ThemeColName, Graph(ID).AppTypeID)
+                    .ThemeColID = -1
+                    If .ThemeColName <> "" Then .ThemeColID = LookupColumnID(.ThemeColName, Graph(ID).AppTypeID)
                     .LineTypeID = LookupLineStyleID(.LineType)
                     .ColorID = LookupColourID(.Color)
                     .ShapeFillColorID = LookupColourID(.ShapeFillColor)
@@ -1956,11 +1967,14 @@ Module modPLOTSY
             For i As Integer = 0 To .Data.GetUpperBound(1)
                 For j As Integer = 0 To colAmt
                     ' Numeric cells are written as numbers, so BADVAL is written as -100000000 and
-                    ' reloads as BADVAL. Other cells are written as their lookup word.
+                    ' reloads as BADVAL. Lookup cells are written as their word. BADVAL in a lookup
+                    ' column, and any cell of a column no file has typed, is written as "--".
                     If AppInfo(curDataSource.AppTypeID).Lookup(colids(j)).FieldType = eFieldType.numeric Then
                         txtSaveDataSource &= .Data(colids(j), i).ToString
-                    Else
+                    ElseIf AppInfo(curDataSource.AppTypeID).Lookup(colids(j)).FieldType = eFieldType.lookup AndAlso .Data(colids(j), i) <> BADVAL Then
                         txtSaveDataSource &= AppInfo(curDataSource.AppTypeID).Lookup(colids(j)).Words(Convert.ToInt32(.Data(colids(j), i)))
+                    Else
+                        txtSaveDataSource &= "--"
                     End If
                     If j <> colAmt Then
                         txtSaveDataSource &= tab
@@ -2178,11 +2192,13 @@ Module modPLOTSY
         Dim curAxisID As Integer = -1
         Dim errmsg As String = ""
         ReDim Preserve Graph(Graph.GetUpperBound(0) + 1)
-        Graph(Graph.GetUpperBound(0)) = New clsGraph
+        ' Kept, because loading the AppType's column file can auto-load more templates after it.
+        Dim curGraphID As Integer = Graph.GetUpperBound(0)
+        Graph(curGraphID) = New clsGraph
         Dim pos As Integer
         Dim Filename As String
         Dim Path As String
-        With Graph(Graph.GetUpperBound(0))
+        With Graph(curGraphID)
             ' Defaults apply for every line the file omits. GraphType stays RecordID unless a
             ' "GraphType" line appears.
             .GraphType = eGraphType.RecordID
@@ -2238,9 +2254,9 @@ Module modPLOTSY
                             Case "*HeadFoot" : curFileTopic = eFileTopic.grpHeadFoot
                             Case "*Notes" : curFileTopic = eFileTopic.grpNotes
                             Case "*Axis"
-                                ReDim Preserve Graph(Graph.GetUpperBound(0)).Axes(Graph(Graph.GetUpperBound(0)).Axes.GetUpperBound(0) + 1)
-                                Graph(Graph.GetUpperBound(0)).Axes(Graph(Graph.GetUpperBound(0)).Axes.GetUpperBound(0)) = New clsAxis
-                                curAxisID = Graph(Graph.GetUpperBound(0)).Axes.GetUpperBound(0)
+                                ReDim Preserve Graph(curGraphID).Axes(Graph(curGraphID).Axes.GetUpperBound(0) + 1)
+                                Graph(curGraphID).Axes(Graph(curGraphID).Axes.GetUpperBound(0)) = New clsAxis
+                                curAxisID = Graph(curGraphID).Axes.GetUpperBound(0)
                                 curFileTopic = eFileTopic.grpAxis
                             Case "*AppType", "*Run", "*Header", "*Data", "*ColID"
                                 curFileTopic = eFileTopic.None
@@ -2253,7 +2269,7 @@ Module modPLOTSY
                                 curFileTopic = eFileTopic.None
                         End Select
                     Case Else
-                        With Graph(Graph.GetUpperBound(0))
+                        With Graph(curGraphID)
                             ' A line holding only "Name" becomes 11 fields (indexes 0..10), so the
                             ' fixed indexes read below exist without bounds checks.
                             Dim itm() As String = (t & tab & tab & tab & tab & tab & tab & tab & tab & tab & tab).Split(Chr(9)) ' vvv: Excel sometimes does not save this tabs, and there is no other way withoiut upgrading to .xlsx
@@ -2369,7 +2385,7 @@ Module modPLOTSY
                                                 .ThemeString = itm(4).Trim
                                             End If
                                             .YColName = itm(5).Trim
-                                            .YColID = LookupColumnID(.YColName, Graph(Graph.GetUpperBound(0)).AppTypeID)
+                                            .YColID = LookupColumnID(.YColName, Graph(curGraphID).AppTypeID)
                                             .Color = itm(6).Trim
                                             .LineType = itm(7).Trim
                                             If IsNumeric(itm(8).Trim) Then .ShapeType = Convert.ToInt32(itm(8).Trim)
@@ -2386,10 +2402,10 @@ Module modPLOTSY
                                             If IsNumeric(itm(2).Trim) Then .SeriesType = Convert.ToInt32(itm(2).Trim)
                                             .Units = itm(3).Trim
                                             .YColName = itm(4).Trim
-                                            .YColID = LookupColumnID(.YColName, Graph(Graph.GetUpperBound(0)).AppTypeID)
+                                            .YColID = LookupColumnID(.YColName, Graph(curGraphID).AppTypeID)
                                             If IsNumeric(itm(5).Trim) Then .YAxisID = Convert.ToInt32(itm(5).Trim)
                                             .ThemeColName = itm(6).Trim
-                                            .ThemeColID = LookupColumnID(.ThemeColName, Graph(Graph.GetUpperBound(0)).AppTypeID)
+                                            .ThemeColID = LookupColumnID(.ThemeColName, Graph(curGraphID).AppTypeID)
                                             .ThemeString = itm(7).Trim
                                             .Color = itm(8).Trim
                                             .LineType = itm(9).Trim
@@ -2465,8 +2481,8 @@ Module modPLOTSY
 
         ' Names read from the file are turned into style and column IDs here. Unknown names fall
         ' back to index 0.
-        LookupGraphIDs(Graph.GetUpperBound(0))
-        Return Graph.GetUpperBound(0)
+        LookupGraphIDs(curGraphID)
+        Return curGraphID
     End Function
 
     ''' <summary>
@@ -2787,8 +2803,10 @@ Module modPLOTSY
             For i As Integer = 0 To frmCol.lstSelected.Items.Count - 1
                 Dim exists As Integer = -1
                 Dim glbColSel As typCol = DirectCast(frmCol.lstSelected.Items(i), typCol)
+                ' Series hold the column's position in AppInfo, which can differ from its id.
+                Dim colID As Integer = Array.IndexOf(AppInfo(glbGraph.AppTypeID).Col, glbColSel)
                 For i2 As Integer = 0 To glbGraph.SerThm.GetUpperBound(0)
-                    If glbGraph.SerThm(i2).SeriesKind = eSeriesKind.Series AndAlso glbGraph.SerThm(i2).YColID = glbColSel.id Then
+                    If glbGraph.SerThm(i2).SeriesKind = eSeriesKind.Series AndAlso glbGraph.SerThm(i2).YColID = colID Then
                         exists = i2
                         Exit For
                     End If
@@ -2797,7 +2815,7 @@ Module modPLOTSY
                     tmpSerThm1(i) = glbGraph.SerThm(exists)
                 Else
                     tmpSerThm1(i) = New clsSerThm
-                    AddTheme(tmpSerThm1(i), glbGraph.GraphType, glbGraph.AppTypeID, -1, glbColSel.id, i)
+                    AddTheme(tmpSerThm1(i), glbGraph.GraphType, glbGraph.AppTypeID, -1, colID, i)
                 End If
             Next i
             Dim tmpid As Integer = -1

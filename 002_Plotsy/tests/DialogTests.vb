@@ -88,6 +88,25 @@ Public Class DialogTests
                                 End Sub)
         SelectSeries(Graph(id))
         Assert.Equal(2, Graph(id).SerThm.Single.YColID)
+        ' Ids in the column file that start at 1 are not positions: Height is column 1.
+        File.WriteAllText(tmp & "FROM1.tcl", "*COLUMNS" & vbLf & "1	Age	yrs" & vbLf & "2	Height	m" & vbLf & "3	Volume	m3/ha" & vbLf & "*GROUPS" & vbLf & "All	0-2" & vbLf)
+        File.WriteAllText(tmp & "from1.tdt", "*AppType" & vbLf & "FROM1" & vbLf & "*Data" & vbLf & "10	5	40" & vbLf)
+        Dim ds As clsDataSource = GetDataSource(tmp & "from1.tdt", New ListBox, Nothing)
+        LoadDataSource(ds)
+        id = NewGraph("", ds.AppTypeID)
+        SetGraphDefaults(id, 0, -1)
+        For Each pass As Integer In {1, 2}
+            WhenOpen(Of frmColumns)(Sub(f)
+                                        If pass = 1 Then f.lstUnSelected.SelectedItem = AppInfo(Graph(id).AppTypeID).Col(1)
+                                        f.cmdAdd.PerformClick()
+                                        f.cmdOk.PerformClick()
+                                    End Sub)
+            Dim before() As clsSerThm = Graph(id).SerThm
+            SelectSeries(Graph(id))
+            Assert.Equal(1, Graph(id).SerThm.Single.YColID)
+            ' Chosen again, the series is kept as it was.
+            If pass = 2 Then Assert.Same(before.Single, Graph(id).SerThm.Single)
+        Next
     End Sub
 
     <Fact>
@@ -119,6 +138,30 @@ Public Class DialogTests
         Assert.Equal(Graph.GetUpperBound(0), loaded)
         Assert.Equal(eSeriesType.Visible Or eSeriesType.Point, Graph(loaded).SerThm(0).SeriesType)
         Assert.Equal(eShape.square Or eShape.filled, Graph(loaded).SerThm(0).ShapeType)
+        ' A series without a theme stays without one.
+        Assert.Equal(-1, Graph(loaded).SerThm(0).ThemeColID)
+        ' A template whose column file is read first, and brings templates of its own from AutoLoad, is
+        ' the one loaded.
+        pathUser = tmp
+        File.Copy(tmp & "TEST.tcl", tmp & "AUTO.tcl")
+        Directory.CreateDirectory(tmp & "AutoLoad/AUTO")
+        File.WriteAllText(tmp & "AutoLoad/AUTO/other.grt", "*Graph" & vbLf & "AppType	AUTO" & vbLf & "Name	Other" & vbLf)
+        File.WriteAllText(tmp & "mine.grt", "*Graph" & vbLf & "AppType	AUTO" & vbLf & "Name	Mine" & vbLf)
+        loaded = LoadGraphTemplate(tmp & "mine.grt")
+        Assert.Equal("Mine", Graph(loaded).Name)
+        Assert.Equal("Other", Graph(loaded + 1).Name)
+    End Sub
+
+    <Fact>
+    Public Sub SavedDataSourceKeepsItsCellsWithoutData()
+        ' Species begins with no data, and Stems is never read: both are written as no data, "--".
+        File.WriteAllText(tmp & "NODATA.tcl", "*COLUMNS" & vbLf & "0	Age	yrs" & vbLf & "1	Species" & vbLf & "2	Stems	/ha" & vbLf)
+        File.WriteAllText(tmp & "nodata.tdt", "*AppType" & vbLf & "NODATA" & vbLf & "*Data" & vbLf & "10	--" & vbLf & "20	Pine" & vbLf)
+        Dim ds As clsDataSource = GetDataSource(tmp & "nodata.tdt", New ListBox, Nothing)
+        LoadDataSource(ds)
+        Dim id As Integer = NewGraph("", ds.AppTypeID)
+        Dim saved As String = txtSaveDataSource(ds, Graph(id), False)
+        Assert.EndsWith("*Data" & nl & "10	--	--" & nl & "20	Pine	--" & nl, saved)
     End Sub
 
     <Fact>

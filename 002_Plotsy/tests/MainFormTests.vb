@@ -45,6 +45,13 @@ Public Class MainFormTests
         Assert.Equal(2, Graph(frm.lstGraphTemplate.SelectedIndex).SerThm.Length)
         Dim bmp As Bitmap = CType(frm.picMain.Image, Bitmap)
         Assert.NotNull(bmp)
+        ' A file that can't be read, or whose column file isn't there, is reported and listed without an AppType.
+        File.WriteAllText(DataFile("noapp.tdt"), "*AppType" & vbLf & "NOSUCH" & vbLf & "*Data" & vbLf & "10	900" & vbLf)
+        For Each name As String In {"missing.tdt", "noapp.tdt"}
+            DialogTests.WhenOpen(Of Form)(Sub(d) d.AcceptButton.PerformClick(), GetType(frmPLOTSY))
+            CallPrivate(frm, "LoadFile", DataFile(name))
+            Assert.Equal(-1, CType(frm.lstDataSource.Items(frm.lstDataSource.Items.Count - 1), clsDataSource).AppTypeID)
+        Next
         frm.Close()
     End Sub
 

@@ -7,5 +7,5 @@
 3	Gross Vol	m3/ha	0	Gross volume	7	1
 4	Merch Vol	m3/ha	0	Merchantable volume	7	1
 *GROUPS
-Stand	1-4
+Stand	0-3
 *EOF
