@@ -2804,7 +2804,7 @@ Module modPLOTSY
                 Dim exists As Integer = -1
                 Dim glbColSel As typCol = DirectCast(frmCol.lstSelected.Items(i), typCol)
                 ' Series hold the column's position in AppInfo, which can differ from its id.
-                Dim colID As Integer = Array.IndexOf(AppInfo(glbGraph.AppTypeID).Col, glbColSel)
+                Dim colID As Integer = LookupColumnID(glbColSel.name, glbGraph.AppTypeID)
                 For i2 As Integer = 0 To glbGraph.SerThm.GetUpperBound(0)
                     If glbGraph.SerThm(i2).SeriesKind = eSeriesKind.Series AndAlso glbGraph.SerThm(i2).YColID = colID Then
                         exists = i2
